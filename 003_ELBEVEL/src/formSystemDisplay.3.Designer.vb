@@ -1,0 +1,4 @@
+Partial Class formSystemDisplay
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,73 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class wizModelOpen
+    Inherits System.Windows.Forms.UserControl
+
+    'UserControl overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.OpenButton = New System.Windows.Forms.Button
+        Me.NewButton = New System.Windows.Forms.Button
+        Me.btnSetFilePath = New System.Windows.Forms.Button
+        Me.SuspendLayout()
+        '
+        'OpenButton
+        '
+        Me.OpenButton.BackColor = System.Drawing.SystemColors.ButtonFace
+        Me.OpenButton.Location = New System.Drawing.Point(176, 27)
+        Me.OpenButton.Name = "OpenButton"
+        Me.OpenButton.Size = New System.Drawing.Size(75, 23)
+        Me.OpenButton.TabIndex = 0
+        Me.OpenButton.Text = "Open..."
+        Me.OpenButton.UseVisualStyleBackColor = False
+        '
+        'NewButton
+        '
+        Me.NewButton.BackColor = System.Drawing.SystemColors.ButtonFace
+        Me.NewButton.Location = New System.Drawing.Point(48, 27)
+        Me.NewButton.Name = "NewButton"
+        Me.NewButton.Size = New System.Drawing.Size(75, 23)
+        Me.NewButton.TabIndex = 0
+        Me.NewButton.Text = "New..."
+        Me.NewButton.UseVisualStyleBackColor = False
+        '
+        'btnSetFilePath
+        '
+        Me.btnSetFilePath.BackColor = System.Drawing.SystemColors.ButtonFace
+        Me.btnSetFilePath.Location = New System.Drawing.Point(93, 56)
+        Me.btnSetFilePath.Name = "btnSetFilePath"
+        Me.btnSetFilePath.Size = New System.Drawing.Size(123, 23)
+        Me.btnSetFilePath.TabIndex = 0
+        Me.btnSetFilePath.Text = "Set Model Location"
+        Me.btnSetFilePath.UseVisualStyleBackColor = False
+        '
+        'wizModelOpen
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.Controls.Add(Me.btnSetFilePath)
+        Me.Controls.Add(Me.NewButton)
+        Me.Controls.Add(Me.OpenButton)
+        Me.Name = "wizModelOpen"
+        Me.Size = New System.Drawing.Size(293, 100)
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents OpenButton As System.Windows.Forms.Button
+    Friend WithEvents NewButton As System.Windows.Forms.Button
+    Friend WithEvents btnSetFilePath As System.Windows.Forms.Button
+
+End Class
