@@ -1,9 +1,9 @@
 Imports System.Windows.Media.Animation
-Imports Microsoft.Windows.Controls.Ribbon
+Imports System.Windows.Controls.Ribbon
 
 Imports GlbUtility.Util
 
-Partial Public Class TESRibbon
+Partial Public Class ELBEVELRibbon
     Inherits System.Windows.Controls.UserControl
 
     ''' <summary>

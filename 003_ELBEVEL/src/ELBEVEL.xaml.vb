@@ -497,10 +497,10 @@ Partial Public Class ELBEVELRibbon
     formSystemDisplay.CtlRibbon1.ElementHost1.Height = maxHeight
     ' The flag must be set before IsChecked changes below, because that change raises
     ' btnMinimize_Checked, which would otherwise toggle the ribbon a second time.
-    ADFloRibbon.isELBEVELMinimize = True
+    ADFloRibbon.isTESMinimize = True
     formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.Ribbon1.IsMinimized = False
     btnMinimize.IsChecked = False
-    ADFloRibbon.isELBEVELMinimize = False
+    ADFloRibbon.isTESMinimize = False
     HackForMinimize()
   End Sub
 
@@ -512,10 +512,10 @@ Partial Public Class ELBEVELRibbon
     formSystemDisplay.CtlRibbon1.ElementHost1.Height = minHeight
     ' Same guard as in MaximizeRibbon: setting btnMinimize.IsChecked below fires its handler,
     ' which has to see the flag as True and do nothing.
-    ADFloRibbon.isELBEVELMinimize = True
+    ADFloRibbon.isTESMinimize = True
     formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.Ribbon1.IsMinimized = True
     btnMinimize.IsChecked = True
-    ADFloRibbon.isELBEVELMinimize = False
+    ADFloRibbon.isTESMinimize = False
   End Sub
 
   Sub minimizeRibToggle(ByVal changeIsMinVar As Boolean)
@@ -551,14 +551,14 @@ Partial Public Class ELBEVELRibbon
   End Sub
 
   ''' <summary>
-  ''' Guards against re-entry. MaximizeRibbon and MinimizeRibbon set isELBEVELMinimize before they
+  ''' Guards against re-entry. MaximizeRibbon and MinimizeRibbon set isTESMinimize before they
   ''' change btnMinimize.IsChecked, so this handler skips the toggle when the change comes from
   ''' code. The Finally block also runs on Exit Sub, so the flag is always False once this returns.
   ''' </summary>
   Private Sub btnMinimize_Checked(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles btnMinimize.Checked, btnMinimize.Unchecked
     Try
-      If ADFloRibbon.isELBEVELMinimize = False Then
-        ADFloRibbon.isELBEVELMinimize = True
+      If ADFloRibbon.isTESMinimize = False Then
+        ADFloRibbon.isTESMinimize = True
         minimizeRibToggle(True)
       End If
 
@@ -566,7 +566,7 @@ Partial Public Class ELBEVELRibbon
     Catch ex As Exception
       GlbUtility.Util.PrintErr(ex)
     Finally
-      ADFloRibbon.isELBEVELMinimize = False
+      ADFloRibbon.isTESMinimize = False
     End Try
   End Sub
   ''' <summary>

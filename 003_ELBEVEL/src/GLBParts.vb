@@ -46,6 +46,7 @@ Public Module GlbParts
         HeatExchanger
         MixingChamber
         Divider
+        SetDensity
     End Enum
 
     ''' <summary>

@@ -113,6 +113,8 @@ Module GlbApplication
         Public isDrawPartNames As Boolean = True
         Public isDrawPortArrows As Boolean = True
         Public isUndoSaved As Boolean = True
+        Public isDrawSensorTextboxes As Boolean = True
+        Public isDrawNonSensorTextboxes As Boolean = True
 
         Public resTempUnit As Unit
         Public resPresUnit As Unit

@@ -142,10 +142,10 @@ Public Module GlbLoadSave
 
     Private Sub LoadPipesAndResistances(ByVal lstPTs As List(Of DynaComponentTypeProtoType))
         '' Manually add in Ideal Pipe
-        Dim pipeGalCat As Microsoft.Windows.Controls.Ribbon.RibbonGalleryCategory = formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.pgCat
-        Dim pipeGal As Microsoft.Windows.Controls.Ribbon.RibbonGallery = formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.pipeGal
-        Dim resistGalCat As Microsoft.Windows.Controls.Ribbon.RibbonGalleryCategory = formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.rgCat
-        Dim resistGal As Microsoft.Windows.Controls.Ribbon.RibbonGallery = formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.resGal
+        Dim pipeGalCat As System.Windows.Controls.Ribbon.RibbonGalleryCategory = formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.pgCat
+        Dim pipeGal As System.Windows.Controls.Ribbon.RibbonGallery = formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.pipeGal
+        Dim resistGalCat As System.Windows.Controls.Ribbon.RibbonGalleryCategory = formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.rgCat
+        Dim resistGal As System.Windows.Controls.Ribbon.RibbonGallery = formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.resGal
 
         pipeGalCat.Items.Add("Ideal")
 

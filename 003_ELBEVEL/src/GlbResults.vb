@@ -6,7 +6,7 @@ Imports System.Drawing.Drawing2D
 '''Module containing functions related to the results 
 ''' </summary>
 ''' <remarks></remarks>
-Module GlbResults
+Public Module GlbResults
     Public ColorSpec As System.Drawing.Graphics
     ''' <summary>
     ''' Filled by CreateColorSpectrum or CreateDelphiSpectrum. Each clears it first, so the last one
@@ -2754,6 +2754,14 @@ Module GlbResults
         Public Sub New()
 
         End Sub
+
+        Public Function getTemp() As Single
+            Return Util.Get_Value_From_SI(temperature, appInfo.resTempUnit)
+        End Function
+
+        Public Function getPressure() As Single
+            Return Util.Get_Value_From_SI(pressure, appInfo.resPresUnit)
+        End Function
     End Class
 
     ''' <summary>

@@ -360,6 +360,7 @@ Public Module GlbSensor
         End Function
 
         Public Enum SensorType
+            NoSensor = 0
             Temp = 1
             FlowRate = 2
             Pressure = 3

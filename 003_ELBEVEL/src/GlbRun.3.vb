@@ -282,12 +282,12 @@ Partial Public Module GlbRun
                         inpHX.HX_Type_ID_1 = inpVar.getSpropExpression(inpHX.prt, "HX_Type_1", True)
                         inpHX.HX_Type_ID_2 = inpVar.getSpropExpression(inpHX.prt, "HX_Type_2", True)
 
-                        SetTCPropIfSet(inpHX.prt, "NTU", inpHX.PropEnum.NTU, inpHX)
-                        SetTCPropIfSet(inpHX.prt, "UA_Coefficient", inpHX.PropEnum.UACoefficient, inpHX)
-                        SetTCPropIfSet(inpHX.prt, "Epsilon", inpHX.PropEnum.Epsilon, inpHX)
+                        SetTCPropIfSet(inpHX.prt, "NTU", inpFlowbarTC.PropEnum.NTU, inpHX)
+                        SetTCPropIfSet(inpHX.prt, "UA_Coefficient", inpFlowbarTC.PropEnum.UACoefficient, inpHX)
+                        SetTCPropIfSet(inpHX.prt, "Epsilon", inpFlowbarTC.PropEnum.Epsilon, inpHX)
 
                         'These are only some of the parameters which can be set to describe the heat rate specified between paths
-                        SetTCPropIfSet(inpHX.prt, "Heat_Rate_Between_Paths", inpHX.PropEnum.HeatRateBTWpaths, inpHX)
+                        SetTCPropIfSet(inpHX.prt, "Heat_Rate_Between_Paths", inpFlowbarTC.PropEnum.HeatRateBTWpaths, inpHX)
 
                         'Perimeter, Length, Area and Minor Loss Coefficient (K) can be set for the paths for each heat exchanger 
                         'type, with the exception of heat exchanger type 3 (otherwise it will cause a singularity)
@@ -296,16 +296,16 @@ Partial Public Module GlbRun
                         With inpHX.flowPath1
 
                             'these are dP specific
-                            SetTCPropIfSet(inpHX.prt, "Pressure_Drop_1", .PropEnum.PressureDrop, inpHX.flowPath1)
-                            SetTCPropIfSet(inpHX.prt, "Minor_Loss_1", .PropEnum.MinorLoss, inpHX.flowPath1)
+                            SetTCPropIfSet(inpHX.prt, "Pressure_Drop_1", inpFlowbarTC.PropEnum.PressureDrop, inpHX.flowPath1)
+                            SetTCPropIfSet(inpHX.prt, "Minor_Loss_1", inpFlowbarTC.PropEnum.MinorLoss, inpHX.flowPath1)
 
-                            SetTCPropIfSet(inpHX.prt, "Area_1", .PropEnum.Area, inpHX.flowPath1)
-                            SetTCPropIfSet(inpHX.prt, "Perimeter_1", .PropEnum.Perimeter, inpHX.flowPath1)
+                            SetTCPropIfSet(inpHX.prt, "Area_1", inpFlowbarTC.PropEnum.Area, inpHX.flowPath1)
+                            SetTCPropIfSet(inpHX.prt, "Perimeter_1", inpFlowbarTC.PropEnum.Perimeter, inpHX.flowPath1)
 
                             'These are only relevent for Regular flowbars (because we calulate dP)
-                            SetTCPropIfSet(inpHX.prt, "Length_1", .PropEnum.Length, inpHX.flowPath1)
-                            SetTCPropIfSet(inpHX.prt, "Friction_1", .PropEnum.Friction, inpHX.flowPath1)
-                            SetTCPropIfSet(inpHX.prt, "Surface_Roughness_1", .PropEnum.SurfaceRoughness, inpHX.flowPath1)
+                            SetTCPropIfSet(inpHX.prt, "Length_1", inpFlowbarTC.PropEnum.Length, inpHX.flowPath1)
+                            SetTCPropIfSet(inpHX.prt, "Friction_1", inpFlowbarTC.PropEnum.Friction, inpHX.flowPath1)
+                            SetTCPropIfSet(inpHX.prt, "Surface_Roughness_1", inpFlowbarTC.PropEnum.SurfaceRoughness, inpHX.flowPath1)
 
                             ' Thermo paths already received their values through inpTCFB in
                             ' SetTCPropIfSet. This branch copies the path's values into its
@@ -314,14 +314,14 @@ Partial Public Module GlbRun
                                 ' A given pressure drop becomes the regular flow bar's pressure
                                 ' change. In that case none of the geometry, loss or friction
                                 ' values are copied over.
-                                If .dicProps.ContainsKey(.PropEnum.PressureDrop) Then
-                                    .inpRegFB.Pressure_Change = .dicProps(.PropEnum.PressureDrop)
+                                If .dicProps.ContainsKey(inpFlowbarTC.PropEnum.PressureDrop) Then
+                                    .inpRegFB.Pressure_Change = .dicProps(inpFlowbarTC.PropEnum.PressureDrop)
                                 Else
                                     For Each kvp In .dicProps
                                         Select Case kvp.Key
-                                            Case .PropEnum.Length
+                                            Case inpFlowbarTC.PropEnum.Length
                                                 .inpRegFB.Length = kvp.Value
-                                            Case .PropEnum.Friction
+                                            Case inpFlowbarTC.PropEnum.Friction
                                                 ' A friction value is stored as a negative
                                                 ' roughness, so the sign tells a friction factor
                                                 ' from a surface roughness. For example, friction
@@ -332,14 +332,14 @@ Partial Public Module GlbRun
                                                 .inpRegFB.Calc_Wall_Friction = "1"
                                             ' Either roughness form switches wall friction
                                             ' calculation on.
-                                            Case .PropEnum.SurfaceRoughness
+                                            Case inpFlowbarTC.PropEnum.SurfaceRoughness
                                                 .inpRegFB.Roughness = kvp.Value
                                                 .inpRegFB.Calc_Wall_Friction = "1"
-                                            Case .PropEnum.MinorLoss
+                                            Case inpFlowbarTC.PropEnum.MinorLoss
                                                 .inpRegFB.Loss_Coefficient_K = kvp.Value
-                                            Case .PropEnum.Perimeter
+                                            Case inpFlowbarTC.PropEnum.Perimeter
                                                 .inpRegFB.Perimeter = kvp.Value
-                                            Case .PropEnum.Area
+                                            Case inpFlowbarTC.PropEnum.Area
                                                 .inpRegFB.Cross_Section_Area = kvp.Value
                                         End Select
                                     Next
@@ -350,38 +350,38 @@ Partial Public Module GlbRun
 
                         With inpHX.flowPath2
                             'these are dP specific
-                            SetTCPropIfSet(inpHX.prt, "Pressure_Drop_2", .PropEnum.PressureDrop, inpHX.flowPath2)
-                            SetTCPropIfSet(inpHX.prt, "Minor_Loss_2", .PropEnum.MinorLoss, inpHX.flowPath2)
+                            SetTCPropIfSet(inpHX.prt, "Pressure_Drop_2", inpFlowbarTC.PropEnum.PressureDrop, inpHX.flowPath2)
+                            SetTCPropIfSet(inpHX.prt, "Minor_Loss_2", inpFlowbarTC.PropEnum.MinorLoss, inpHX.flowPath2)
 
-                            SetTCPropIfSet(inpHX.prt, "Area_2", .PropEnum.Area, inpHX.flowPath2)
-                            SetTCPropIfSet(inpHX.prt, "Perimeter_2", .PropEnum.Perimeter, inpHX.flowPath2)
+                            SetTCPropIfSet(inpHX.prt, "Area_2", inpFlowbarTC.PropEnum.Area, inpHX.flowPath2)
+                            SetTCPropIfSet(inpHX.prt, "Perimeter_2", inpFlowbarTC.PropEnum.Perimeter, inpHX.flowPath2)
 
 
                             'These are only relevent for Regular flowbars (because we calulate dP)
-                            SetTCPropIfSet(inpHX.prt, "Length_2", .PropEnum.Length, inpHX.flowPath2)
-                            SetTCPropIfSet(inpHX.prt, "Friction_2", .PropEnum.Friction, inpHX.flowPath2)
-                            SetTCPropIfSet(inpHX.prt, "Surface_Roughness_2", .PropEnum.SurfaceRoughness, inpHX.flowPath2)
+                            SetTCPropIfSet(inpHX.prt, "Length_2", inpFlowbarTC.PropEnum.Length, inpHX.flowPath2)
+                            SetTCPropIfSet(inpHX.prt, "Friction_2", inpFlowbarTC.PropEnum.Friction, inpHX.flowPath2)
+                            SetTCPropIfSet(inpHX.prt, "Surface_Roughness_2", inpFlowbarTC.PropEnum.SurfaceRoughness, inpHX.flowPath2)
 
                             ' Same mapping as flow path 1. Keep the two blocks in step.
                             If Not .isThermo Then
-                                If .dicProps.ContainsKey(.PropEnum.PressureDrop) Then
-                                    .inpRegFB.Pressure_Change = .dicProps(.PropEnum.PressureDrop)
+                                If .dicProps.ContainsKey(inpFlowbarTC.PropEnum.PressureDrop) Then
+                                    .inpRegFB.Pressure_Change = .dicProps(inpFlowbarTC.PropEnum.PressureDrop)
                                 Else
                                     For Each kvp In .dicProps
                                         Select Case kvp.Key
-                                            Case .PropEnum.Length
+                                            Case inpFlowbarTC.PropEnum.Length
                                                 .inpRegFB.Length = kvp.Value
-                                            Case .PropEnum.Friction
+                                            Case inpFlowbarTC.PropEnum.Friction
                                                 .inpRegFB.Roughness = "-" & kvp.Value
                                                 .inpRegFB.Calc_Wall_Friction = "1"
-                                            Case .PropEnum.SurfaceRoughness
+                                            Case inpFlowbarTC.PropEnum.SurfaceRoughness
                                                 .inpRegFB.Roughness = kvp.Value
                                                 .inpRegFB.Calc_Wall_Friction = "1"
-                                            Case .PropEnum.MinorLoss
+                                            Case inpFlowbarTC.PropEnum.MinorLoss
                                                 .inpRegFB.Loss_Coefficient_K = kvp.Value
-                                            Case .PropEnum.Perimeter
+                                            Case inpFlowbarTC.PropEnum.Perimeter
                                                 .inpRegFB.Perimeter = kvp.Value
-                                            Case .PropEnum.Area
+                                            Case inpFlowbarTC.PropEnum.Area
                                                 .inpRegFB.Cross_Section_Area = kvp.Value
                                         End Select
                                     Next

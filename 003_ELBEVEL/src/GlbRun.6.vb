@@ -405,16 +405,16 @@ Partial Public Module GlbRun
             sw.WriteLine(numFunctions)
             Dim Ind As Integer = 1
             For Each de As DynaSolverExpression In lstDynaSolverExpressions
-                Ind = de.ind(lstOrderedVars)
+                Ind = de.OrderedID(lstOrderedVars)
                 sw.WriteLine(Ind & "," & de.name & "=" & de.expression)
             Next
             For Each de As DynaUserExpression In lstDynaUserExpressions
-                Ind = de.ind(lstOrderedVars)
+                Ind = de.OrderedID(lstOrderedVars)
                 sw.WriteLine(Ind & "," & de.name & "=" & de.expression)
             Next
 
             For Each se As Expression In lstSEs
-                Ind = se.ind(lstOrderedVars)
+                Ind = se.OrderedID(lstOrderedVars)
                 sw.WriteLine(Ind & "," & se.name & "=" & se.expression)
             Next
 
@@ -429,7 +429,7 @@ Partial Public Module GlbRun
                 sw.WriteLine("Name Order Step #Row IVFuntion")
                 For Each indt As inpTableDef In lstTableDefs
                     Dim tbl As Table = indt.tbl
-                    sw.WriteLine(tbl.name & " " & tbl.ind(lstOrderedVars) & " " & bool01(tbl.isStepFunction, False) & " " & tbl.tableProps.Count & " " & tbl.ivExpression)
+                    sw.WriteLine(tbl.name & " " & tbl.OrderedID(lstOrderedVars) & " " & bool01(tbl.isStepFunction, False) & " " & tbl.tableProps.Count & " " & tbl.ivExpression)
 
                     'write each row
                     For Each tbrw As TableProp In tbl.tableProps

@@ -21,7 +21,7 @@ Partial Public Module GlbRun
         Public Class PartMsg
             Public prt As GlbParts.Part
             Public msg As String
-            Public Sub New(ByVal message_ As String, ByVal part_ As GlbParts.Part)
+            Public Sub New(ByVal message_ As String, Optional ByVal part_ As GlbParts.Part = Nothing)
                 prt = part_
                 msg = message_
             End Sub

@@ -2864,7 +2864,7 @@ Module GlbUtility
                     Dim area As Single
                     ' Rectangle: perimeter is 2(w+h) and area is w*h. Any other shape is treated
                     ' as an ellipse with semi-axes w/2 and h/2.
-                    If seg.shape = BCFlowBar.DBFlowbar.DBFBSeg.DBFBSegShapeEnum.Rectangle Then
+                    If seg.shape = BCFlowBar.EFlowBar.FBTypeEnum.Rectangular Then
                         perim = CType(2, Single) * (wdth + hght)
                         area = wdth * hght
                     Else

@@ -75,6 +75,7 @@ Public Module GlbVariation
             Basic
             External_Input
             Output
+            External_Output
         End Enum
         Public Sub New()
 

@@ -1,14 +1,14 @@
 Imports System
 Imports Microsoft
 Imports Microsoft.Windows.Controls
-Imports Microsoft.Windows.Controls.Ribbon
+Imports System.Windows.Controls.Ribbon
 Imports System.Windows
 Imports ZedGraph
 Imports System.Web.Mail
 Imports Microsoft.Office.Interop
 Imports System.Windows.Controls.Primitives
 
-Partial Public Class TESRibbon
+Partial Public Class ELBEVELRibbon
     Inherits System.Windows.Controls.UserControl
 
     ''' <summary>

@@ -1,9 +1,9 @@
 Imports TES.GlbResults
 Imports System.Windows.Input
-Imports Microsoft.Windows.Controls.Ribbon.RibbonGallery
+Imports System.Windows.Controls.Ribbon.RibbonGallery
 Imports TES.GlbDocks
 
-Partial Public Class TESRibbon
+Partial Public Class ELBEVELRibbon
     Inherits System.Windows.Controls.UserControl
 
     ''' <summary>
@@ -90,7 +90,7 @@ Partial Public Class TESRibbon
         ' add opened models to the application menu
         open.Items.Clear()
         For Each model In GlbApplication.appInfo.openedModels
-            Dim rmi As New Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem
+            Dim rmi As New System.Windows.Controls.Ribbon.RibbonApplicationMenuItem
             Dim FileName As String = GlbUtility.Util.getNameFromFileName(model, False)
             rmi.Header = FileName
             ' The header shows only the file name, and the full path stays in Tag for the open
@@ -121,7 +121,7 @@ Partial Public Class TESRibbon
     Public Sub ShowModelTables()
         Dim ctl As New ctlTable()
         ctl.tableMode = ctlTable.enmTableMode.Model
-        Dim dck As DockContentModel = DockManager.ShowDockedCtl(ctl, "Tables", DockContentType.Tables, Nothing)
+        Dim dck As WeifenLuo.WinFormsUI.Docking.DockContent = DockManager.ShowDockedCtl(ctl, "Tables", DockContentType.Tables, Nothing)
     End Sub
 
     Private Sub RibbonButton3_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles btnFit.Click

@@ -1,8 +1,8 @@
 Imports System.Windows
 Imports System.Windows.Controls
-Imports Microsoft.Windows.Controls.Ribbon
+Imports System.Windows.Controls.Ribbon
 
-Partial Public Class TESRibbon
+Partial Public Class ELBEVELRibbon
     Inherits System.Windows.Controls.UserControl
 
 #Region "define variables"

@@ -1,7 +1,7 @@
 Imports System.Windows
-Imports Microsoft.Windows.Controls.Ribbon
+Imports System.Windows.Controls.Ribbon
 
-Partial Public Class TESRibbon
+Partial Public Class ELBEVELRibbon
     Inherits System.Windows.Controls.UserControl
 
     ''' <summary>

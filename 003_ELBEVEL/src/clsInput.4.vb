@@ -103,11 +103,11 @@ Partial Public Module GlbRun
 
             ExpID = 1
             For Each dynSolverExp As DynaSolverExpression In lstDynaSolverExpressions
-                ExpID = dynSolverExp.GetFunID(lstOrderedVars)
+                ExpID = dynSolverExp.OrderedID(lstOrderedVars)
                 SW.WriteLine(ExpID & "," & dynSolverExp.name & "=" & dynSolverExp.expression)
             Next
             For Each dynUserExp As DynaUserExpression In lstDynaUserExpressions
-                ExpID = dynUserExp.GetFunID(lstOrderedVars)
+                ExpID = dynUserExp.OrderedID(lstOrderedVars)
                 SW.WriteLine(ExpID & "," & dynUserExp.name & "=" & dynUserExp.expression)
             Next
 
@@ -115,7 +115,7 @@ Partial Public Module GlbRun
 
             Dim exp As String
             For Each gExp As Expression In lstGExp
-                ExpID = gExp.GetFunID(lstOrderedVars)
+                ExpID = gExp.OrderedID(lstOrderedVars)
                 exp = gExp.expression
                 exp = Util.EvaluateExpression(exp, Nothing, False, New List(Of String))
                 ' The evaluated text is kept on the expression as well as written.
@@ -168,7 +168,7 @@ Partial Public Module GlbRun
                 Next
                 For Each tI As inpTableInst In Orderedtabls.Values
                     Dim writtenTableID As Integer
-                    writtenTableID = tI.GetID(lstOrderedVars)
+                    writtenTableID = tI.OrderedID(lstOrderedVars)
                     ' This is the 1-based position of the definition in lstTableDefs, the same
                     ' number Input_Tables writes as the last field of each table line. A
                     ' definition that is not in the list gives -1 + 1 = 0.

@@ -255,7 +255,7 @@ Public Class ctlModifyMult
         ' runs. Text values and units go straight into the user property, and the unit only when
         ' the source has a unit list.
         toPctl.value = fromPCtl.value
-        Select Case (fromPCtl.controlType())
+        Select Case (fromPCtl.controlType)
             Case ControlType.CheckBox
                 toPctl.adCheck.getCheckBox().Checked = fromPCtl.adCheck.getCheckBox().Checked
                 setPropVal(prt, toPctl)

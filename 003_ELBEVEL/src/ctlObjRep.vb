@@ -141,7 +141,7 @@ Public Class ctlObjRep
             Dim part As DynaComponentTypeProtoType = iSetup.getPartTypeProto(objType)
             ' Path and file name are each quoted so spaces survive. PthGUI is joined directly, so
             ' it must end with a separator.
-            Dim cmd As String = """" & PthGUI & "TES.exe"" """ + part.FileName + """"
+            Dim cmd As String = """" & PthGUI & "ELBEVEL.exe"" """ + part.FileName + """"
             Shell(cmd, AppWinStyle.MaximizedFocus)
         Catch ex As Exception
             Util.PrintErr(ex, False, "")

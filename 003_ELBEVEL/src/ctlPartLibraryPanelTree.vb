@@ -328,8 +328,8 @@ Public Class ctlPartLibraryPanelTree
                 Dim ptp As DynaComponentTypeProtoType = iSetup.getPartTypeProto(partkey)
 
                 ' Both the program path and the part path are quoted so that paths with spaces
-                ' reach TES.exe as single arguments.
-                Dim launchStr As String = """" & PthGUI & "TES.exe"" """ & ptp.FileName & """"
+                ' reach ELBEVEL.exe as single arguments.
+                Dim launchStr As String = """" & PthGUI & "ELBEVEL.exe"" """ & ptp.FileName & """"
                 Shell(launchStr, AppWinStyle.MaximizedFocus)
             End If
 

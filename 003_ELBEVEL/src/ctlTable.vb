@@ -181,7 +181,7 @@ Public Class ctlTable
             End If
             Dim tabl As Table = CType(cbotable.SelectedItem, Table)
             ' This only warns; the modify goes ahead.
-            If IV <> tabl.ivExpression Then GlbUtility.Util.PrintWarn("If this table is already referenced, the new independent variable will not replace the old one in these existing instances.")
+            If IV <> tabl.ivExpression Then GlbUtility.Util.PrintWarn("If this table is already referenced, the new independent variable will not replace the old one in these existing instances.", MsgBoxStyle.OkOnly)
             ' The combo text names the table to replace, and NameTextBox gives its new name.
             t.modify_table(cbotable.Text, NameTextBox.Text, IV, tableProps, stp, lstTables(True), txtDescription.Text)
             GlbUtility.Util.DoCmd("Table modified")

@@ -156,7 +156,7 @@ Public Class ctlTaskListview
                     With CMod
                         If .modelVariables.IsComponent = 1 Then
                             'This is a component -
-                            Dim cmpx As ctlComplexPart = GetCmplxPrt("0")
+                            Dim cmpx As ctlComplexPart = drawWindows.GetCmplxPrt("0")
                             cmpx.TabControl1.SelectedTab = cmpx.tabTables
                             cmpx.ShowTab(ctlComplexPart.TabOfControl.Tables, tsk.propertyName)
                         Else

@@ -839,7 +839,6 @@ Partial Class formSystemDisplay
         DockPaneStripToolWindowGradient1.InactiveTabGradient = TabGradient7
         DockPaneStripSkin1.ToolWindowGradient = DockPaneStripToolWindowGradient1
         DockPanelSkin1.DockPaneStripSkin = DockPaneStripSkin1
-        Me.DockPanel1.Skin = DockPanelSkin1
         Me.DockPanel1.TabIndex = 1
         '
         'picIcon

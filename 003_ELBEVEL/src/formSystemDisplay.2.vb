@@ -3,7 +3,6 @@ Imports System.IO
 Imports WeifenLuo.WinFormsUI.Docking
 Imports TES.GlbUtility
 Imports TES.GlbUtility.Util
-Imports Microsoft.Win32
 Imports System.Runtime.InteropServices
 Imports System.ComponentModel
 Imports TES.GlbLoadSave

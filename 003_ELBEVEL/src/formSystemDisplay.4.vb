@@ -410,7 +410,7 @@ Partial Public Class formSystemDisplay
    Sub UpdateADFlo()
       ' Updating is refused while another instance is running; the user must close the others and
       ' choose Check for Updates again.
-      Dim twoVersionsRunning As Boolean = IsELBEVELOpenMultipleTimes()
+      Dim twoVersionsRunning As Boolean = IsTESOpenMultipleTimes()
       If twoVersionsRunning Then
          MsgBox("Multiple Instances of ELBEVEL are open. Please close all other instances of ELBEVEL and then click Check for Updates again.")
          Exit Sub

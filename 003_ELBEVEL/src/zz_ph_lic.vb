@@ -1,0 +1,5 @@
+Public Class frmRegistration
+    Inherits System.Windows.Forms.Form
+    Public Sub New(ByVal ID As String)
+    End Sub
+End Class
