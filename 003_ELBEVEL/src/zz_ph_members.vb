@@ -11,10 +11,6 @@ Partial Module GlbUtility
         Return Nothing
     End Function
 End Module
-Partial Module GlbReports
-    Public Sub CreateImagesAndReport(ByVal rInfo As GlbReports.reportInfo, ByVal makeWordDoc As Boolean, ByVal makeWebPage As Boolean)
-    End Sub
-End Module
 Partial Module GlbForms
     Public Sub showForm(ByVal frm As GlbForms.ADSimFormProps)
     End Sub

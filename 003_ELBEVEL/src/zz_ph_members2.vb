@@ -13,7 +13,3 @@ Partial Module GlbConnections
         End Property
     End Class
 End Module
-Partial Public Class ELBEVELRibbon
-    Private Sub InitializeComponent()
-    End Sub
-End Class

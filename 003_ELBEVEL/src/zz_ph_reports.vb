@@ -1,0 +1,4 @@
+Partial Module GlbReports
+    Public Sub CreateImagesAndReport(ByVal rInfo As GlbReports.reportInfo, ByVal makeWordDoc As Boolean, ByVal makeWebPage As Boolean)
+    End Sub
+End Module

@@ -1,0 +1,4 @@
+Partial Public Class ELBEVELRibbon
+    Private Sub InitializeComponent()
+    End Sub
+End Class
