@@ -2,6 +2,7 @@ using System;
 using System.IO;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
+using ELBEVEL;
 
 namespace GardeRia
 {
@@ -21,12 +22,12 @@ namespace GardeRia
         public static int Main()
         {
             // The log is overwritten on every run, so it only ever holds the latest outcome.
-            string text = GlbLicense.PthGUI + "licerr.txt";
+            string text = GlbUtility.PthGUI + "licerr.txt";
             int result;
             try
             {
                 GlbLicense.Get_Solver_Permission();
-                if (GlbLicense.isNotLicensed())
+                if (GlbUtility.Util.isNotLicensed())
                 {
                     File.WriteAllText(text, "Solver is not licensed");
                     result = 2;
@@ -35,7 +36,7 @@ namespace GardeRia
                 {
                     // Only checked once a licence exists, so "not licensed" takes precedence over
                     // "all seats used".
-                    if (GlbLicense.allLicensesUsed)
+                    if (GlbLicense.All_Solver_Licenses_Used())
                     {
                         File.WriteAllText(text, "All Solver Licenses used. Wait...");
                         result = 1;
@@ -75,7 +76,7 @@ namespace GardeRia
         /// </summary>
         public static void CallSolver()
         {
-            System.Diagnostics.Process.Start(GlbLicense.PthGUI + "TESolver.exe", SolverArguments);
+            System.Diagnostics.Process.Start(GlbUtility.PthGUI + "TESolver.exe", SolverArguments);
         }
 
         public static void KillSolverProcess(int pid)

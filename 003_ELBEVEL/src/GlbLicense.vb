@@ -9,7 +9,7 @@ Imports System.Collections.ObjectModel
 Imports System.Text.RegularExpressions
 Imports System.Net.Sockets
 
-Module GlbLicense
+Public Module GlbLicense
     Public Const PerMissIon_ As Short = 1
 
     Public EvaluatioN As Byte

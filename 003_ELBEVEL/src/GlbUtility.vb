@@ -8,7 +8,7 @@ Imports System.Web
 Imports ELBEVEL.GlbParts
 Imports ELBEVEL.GlbModel
 
-Module GlbUtility
+Public Module GlbUtility
     Public PART_PATH As String
 
     'Path to GUI.exe
