@@ -912,6 +912,35 @@ Module GlbReports
     End Sub
 
     ''' <summary>
+    ''' Writes the report beside the model file: the model drawing (prefix_mdl.jpg), the temperature
+    ''' sensor graph (prefix.jpg, only with results), an image of each complex part whose options ask
+    ''' for one, then the web page (prefix.html) and/or the Word document (prefix.doc).
+    ''' </summary>
+    Public Sub CreateImagesAndReport(ByVal rInfo As reportInfo, ByVal makeWordDoc As Boolean, ByVal makeWebPage As Boolean)
+        Dim prefix As String = GlbUtility.Model_Path & "report"
+        If GlbMain.CMod.fileName <> "" Then prefix = GlbUtility.Util.getFilePathAndNameFromFileName(GlbMain.CMod.fileName)
+
+        Dim lstImages As New List(Of ReportImage)
+        lstImages.Add(CreateMdlImage(prefix, Nothing, "Model"))
+        lstImages.Add(CreateGraphImage(prefix, GlbSensor.Sensor.SensorType.Temp, GlbMain.CMod.modelVariables.IsTransient = 1, "Temperature Sensors"))
+        For Each prt As GlbParts.Part In rInfo.listComplexPartReported
+            If rInfo.GetPartOptions(prt).image Then lstImages.Add(CreateMdlImage(prefix & "_" & prt.GlobalKey, prt, GlbUtility.Util.getPartNameWKey(prt)))
+        Next
+
+        If makeWebPage Then CreateReport(prefix & ".html", lstImages, rInfo)
+
+        If makeWordDoc Then
+            Dim oWord As Object = CreateObject("Word.Application")
+            Dim oDoc As Word.Document = oWord.Documents.Add()
+            insertAtBegining(oDoc, GlbUtility.Util.getNameFromFileName(prefix), 12)
+            insertAtBegining(oDoc, GlbMain.CMod.modelDescription, 12)
+            insertAtBegining(oDoc, countAllPartsWordDoc(""), 12)
+            saveDoc(oDoc, prefix & ".doc")
+            oWord.Quit()
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Despite the name, Paragraphs.Add with no range appends a new paragraph at the end of the
     ''' document content. The text is bold, and SpaceAfter is in points.
     ''' </summary>

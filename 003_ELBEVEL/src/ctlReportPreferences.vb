@@ -288,6 +288,14 @@ Public Class ctlReportPreferences
         End Try
     End Sub
 
+    Private Sub wordDoc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles wordDoc.Click, goButton.Click
+        Try
+            GlbReports.CreateImagesAndReport(rInfo, True, False)
+        Catch ex As Exception
+            GlbUtility.Util.PrintErr(ex, False, "")
+        End Try
+    End Sub
+
     Private Sub CheckBox4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox4.CheckedChanged
         Try
             'save all chnages to reportInfo
