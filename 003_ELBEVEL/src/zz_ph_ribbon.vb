@@ -1,4 +1,0 @@
-Partial Public Class ELBEVELRibbon
-    Private Sub InitializeComponent()
-    End Sub
-End Class
