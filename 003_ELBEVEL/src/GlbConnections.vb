@@ -609,6 +609,21 @@ Public Module GlbConnections
                 Me._id = value
             End Set
         End Property
+        ''' <summary>
+        ''' Built like Part.GlobalKey: the keys of the complex parts holding the node, then its Key.
+        ''' A node sits beside the parts it joins, so the holders are those of its first point's
+        ''' part; a node without points gives its Key.
+        ''' </summary>
+        Public ReadOnly Property GlobalKey() As String
+            Get
+                If flowCnxPts.Count > 0 AndAlso flowCnxPts(0).part IsNot Nothing Then
+                    Dim prt As Part = flowCnxPts(0).part
+                    Dim retStr As String = prt.getParentPartKey(prt)
+                    If retStr <> "" Then Return retStr & "." & Key
+                End If
+                Return CStr(Key)
+            End Get
+        End Property
 
         Public Sub New()
 

@@ -176,6 +176,35 @@ Public Module GlbDraw
             g.DrawLine(pen, x1, y1, x2, y2)
             g = Nothing
         End Sub
+        ''' <summary>
+        ''' Resistor symbol: straight leads over the outer thirds and a zig-zag of five peaks, 4
+        ''' units either side of the line, over the middle third. A plain line when
+        ''' isDrawResistZigZag is off or the ends meet.
+        ''' </summary>
+        Public Sub DrawZigZag(ByRef backImg As Image, ByVal pen As Pen, ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer)
+            If Not GlbApplication.appInfo.isDrawResistZigZag OrElse (x1 = x2 AndAlso y1 = y2) Then
+                DrawLine(backImg, pen, x1, y1, x2, y2)
+                Exit Sub
+            End If
+            ScaleAndOffset(x1, y1, x2, y2)
+            Dim len As Single = CSng(Math.Sqrt((x2 - x1) ^ 2 + (y2 - y1) ^ 2))
+            Dim ux As Single = (x2 - x1) / len
+            Dim uy As Single = (y2 - y1) / len
+            Dim amp As Single = 4 * zoomScale
+            Const N As Integer = 6
+            Dim pts(N + 2) As PointF
+            pts(0) = New PointF(x1, y1)
+            For k As Integer = 0 To N
+                Dim s As Single = len / 3 + k * len / (3 * N)
+                Dim off As Single = If(k = 0 OrElse k = N, 0, If(k Mod 2 = 1, amp, -amp))
+                pts(k + 1) = New PointF(x1 + ux * s - uy * off, y1 + uy * s + ux * off)
+            Next
+            pts(N + 2) = New PointF(x2, y2)
+            Dim g As Graphics = Graphics.FromImage(backImg)
+            g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
+            g.DrawLines(pen, pts)
+            g = Nothing
+        End Sub
         Public Sub DrawRectangle(ByRef backImg As Image, ByVal pen As Pen, ByVal rect As Rectangle)
             ScaleAndOffset(rect)
             Dim g As Graphics = Graphics.FromImage(backImg)

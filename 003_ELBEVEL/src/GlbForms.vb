@@ -980,6 +980,85 @@ Public Module GlbForms
 
 #Region "Displaying formscontent into the form"
 
+    ''' <summary>
+    ''' Builds the part's properties form in a new UserProperties dock: the form's image, then the
+    ''' layout's top nodes in order (properties outside frames share a plain panel, each frame is a
+    ''' collapse panel, hidden while its dependent says so), then OK and Cancel. setCPart must
+    ''' have run. Without a layout, every part control is shown in its list order.
+    ''' </summary>
+    Public Sub showForm(ByVal frm As ADSimFormProps)
+        Dim prt As Part = frm.getCPart
+        Dim lay As FormLayout = frm.frmLayout
+        If lay Is Nothing Then lay = New FormLayout(frm.partControls)
+        frm.dck = New DockContent
+        Dim ttip As New ToolTip
+        Dim lstFrames As New List(Of FormLayout.Frame)
+        Dim lstPanels As New List(Of Control)
+        Dim container As Control = Nothing
+        Dim ypos As Integer
+
+        If frm.formImgLoc <> "" AndAlso IO.File.Exists(GetImagesPath() & frm.formImgLoc) Then
+            Dim pic As New PictureBox
+            pic.Image = Image.FromFile(GetImagesPath() & frm.formImgLoc)
+            pic.SizeMode = PictureBoxSizeMode.AutoSize
+            pic.Dock = DockStyle.Top
+            lstPanels.Add(pic)
+        End If
+        For Each nd As FormLayout.Tree In lay.treeNd.nodes
+            If nd.str.StartsWith(FormLayout.FRAME_PRE) Then
+                Dim cpnl As ctlCollapse = getCollapsePanel(nd)
+                container = cpnl
+                ypos = cpnl.DocumentCaption.Height + 3
+                For Each it As FormLayout.Tree In GetAllNodesOfFrame(nd)
+                    addPCtlToForm(getPCTLbyAttr(frm.partControls, it.str), frm, ypos, ttip, container)
+                Next
+                lstPanels.Add(cpnl)
+                Dim fr As FormLayout.Frame = lay.getFrame(cpnl.CaptionTitle)
+                If fr IsNot Nothing Then
+                    lstFrames.Add(fr)
+                    If fr.isExpanded Then cpnl.Expand()
+                    If Not fr.isGoingToDisplay(prt) Then cpnl.Hide()
+                End If
+                container = Nothing
+            Else
+                If container Is Nothing Then
+                    container = getNonCollapsePanel()
+                    lstPanels.Add(container)
+                    ypos = 3
+                End If
+                addPCtlToForm(getPCTLbyAttr(frm.partControls, nd.str), frm, ypos, ttip, container)
+            End If
+        Next
+
+        Dim btnPnl As Panel = getNonCollapsePanel()
+        Dim btnOK As New EButton(frm)
+        Dim btnCancel As New ECancelButton(frm)
+        btnOK.btn.Text = "OK"
+        btnCancel.btn.Text = "Cancel"
+        btnOK.btn.Top = 3
+        btnCancel.btn.Top = 3
+        btnCancel.btn.Left = btnOK.btn.Right + 6
+        btnPnl.Controls.Add(btnOK.btn)
+        btnPnl.Controls.Add(btnCancel.btn)
+        lstPanels.Add(btnPnl)
+
+        ' Controls docked to the top are stacked from the last one in the collection, so each
+        ' panel is moved to the front to keep the display order.
+        For Each pnl As Control In lstPanels
+            frm.dck.Controls.Add(pnl)
+            pnl.BringToFront()
+        Next
+
+        Dim dckInfo As New DockUPropInfo(prt, lstFrames, lstPanels, frm.dck)
+        For Each pctl As PartControl In frm.partControls
+            If pctl.adDrop IsNot Nothing Then pctl.adDrop.dckInfo = dckInfo
+            If pctl.adCheck IsNot Nothing Then pctl.adCheck.dckInfo = dckInfo
+        Next
+        ' Added before ShowDockedCtl's own handler, so a cancelled close is not cleaned up.
+        AddHandler frm.dck.FormClosing, AddressOf frm.warnIfControlChanged
+        DockManager.ShowDockedCtl(frm.dck, frm.title, DockContentType.UserProperties, dckInfo)
+    End Sub
+
     Private Sub addPCtlToForm(ByVal pctl As PartControl, ByRef frm As ADSimFormProps, ByRef ypos As Integer,
                               ByRef ttip As ToolTip, ByRef container As Control)
         If pctl Is Nothing Then Exit Sub

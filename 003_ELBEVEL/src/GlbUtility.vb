@@ -52,6 +52,14 @@ Module GlbUtility
     End Function
 
     ''' <summary>
+    ''' The images folder of the library in its default place (Library Locations, Restore
+    ''' Defaults), whatever images folder the user chose.
+    ''' </summary>
+    Function GetImagesPathLibrary() As String
+        Return GetDocumentsPath() & "images\"
+    End Function
+
+    ''' <summary>
     ''' Creates the folder on first use, and the path ends with '\'.
     ''' </summary>
     Function GetAppDataPath() As String
@@ -324,12 +332,12 @@ Module GlbUtility
         End Function
 
         ''' <summary>
-        ''' Splits only on '\'. Without the extension, the name is cut at the first '.', so
+        ''' Splits on '\' or '/'. Without the extension, the name is cut at the first '.', so
         ''' "C:\m\pump.v2.adpt" gives "pump". With the extension, it gives "pump.v2.adpt".
         ''' </summary>
         Public Shared Function getNameFromFileName(ByVal fileName_ As String, Optional ByVal blnWithExtension As Boolean = False) As String
             Dim strs As String()
-            strs = fileName_.Split("\")
+            strs = fileName_.Split("\"c, "/"c)
             If blnWithExtension = False Then
                 strs = strs(strs.Length - 1).Split(".")
             Else
@@ -339,11 +347,11 @@ Module GlbUtility
         End Function
 
         ''' <summary>
-        ''' The input must contain a '\'. Otherwise Substring gets a length of -1 and throws.
+        ''' The input must contain a '\' or '/'. Otherwise Substring gets a length of -1 and throws.
         ''' </summary>
         Public Shared Function getFilePathFromFileName(ByVal fileName_ As String) As String
             Dim strReturn As String = fileName_
-            Dim spot As Integer = strReturn.LastIndexOfAny("\")
+            Dim spot As Integer = strReturn.LastIndexOfAny("\/")
             strReturn = strReturn.Substring(0, spot)
 
 
@@ -382,6 +390,14 @@ Module GlbUtility
             ' The stored folder must end with a separator, because callers append "ElectroFlo.exe"
             ' directly. A missing value gives an empty string.
             Return My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\ElectroFlo", "EFlodir", "")
+        End Function
+
+        ''' <summary>
+        ''' The fluid file of a Fluid part, in the fluids folder, as the solver input names it: a
+        ''' leading double quote, then the lower-cased path.
+        ''' </summary>
+        Public Shared Function GetFluidFullFileName(ByVal prt As Part) As String
+            Return """" & GetFluidsPath() & prt.getEvaluatedSPropVal("File_Name", "0", True, False).ToLower.TrimStart(""""c)
         End Function
 #End Region
 
@@ -2423,6 +2439,13 @@ Module GlbUtility
         Public Shared Sub RefreshPic()
             DrawWindow.Refresh()
         End Sub
+
+        ''' <summary>
+        ''' The font the part labels are drawn with (draw_labels), also used for the text boxes.
+        ''' </summary>
+        Public Shared Function GetLabelFont() As Font
+            Return formSystemDisplay.Font
+        End Function
 #End Region
 
         ''' <summary>

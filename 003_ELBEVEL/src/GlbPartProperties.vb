@@ -1,25 +1,61 @@
+''' <summary>
+''' The value of a part's user property together with the unit it was entered in. UserProp.setProp
+''' makes one subclass per unit type.
+''' </summary>
 Public Module GlbPartProperties
-    <Serializable()> Public Class clsPartProperty
+
+    ''' <summary>
+    ''' setUnit does not convert value: callers set the unit and then the value, or copy both.
+    ''' Unitless and string properties have no unit type, so they keep no unit and convert nothing.
+    ''' </summary>
+    <Serializable()> Public MustInherit Class clsPartProperty
         Public value As String
-        Public Sub setUnit(ByVal u As GlbUnit.Unit)
-        End Sub
-        Public ReadOnly Property si_value As Single
+        Private unitUsed As GlbUnit.Unit
+
+        ''' <summary>
+        ''' The unit type of getLstUnits is the class name after "prp", its words joined by "_":
+        ''' prpHeatPerLength gives "heat_per_length".
+        ''' </summary>
+        Private ReadOnly Property unitType() As String
             Get
-                Return 0
+                If TypeOf Me Is prpUnitless OrElse TypeOf Me Is prpString Then Return Nothing
+                Return Text.RegularExpressions.Regex.Replace(Me.GetType.Name.Substring(3), "(?<=.)([A-Z])", "_$1").ToLower
             End Get
         End Property
+
+        Public Sub setUnit(ByVal u As GlbUnit.Unit)
+            If unitType IsNot Nothing Then unitUsed = u
+        End Sub
+
         Public Function getUnit() As GlbUnit.Unit
-            Return Nothing
+            Return unitUsed
         End Function
-        Public Function Units() As List(Of GlbUnit.Unit)
-            Return Nothing
-        End Function
-        Public ReadOnly Property unit As String
+
+        ''' <summary>
+        ''' The unit's name, or "" with no unit, as UserProp.UnitName.
+        ''' </summary>
+        Public ReadOnly Property unit() As String
             Get
-                Return Nothing
+                If unitUsed Is Nothing Then Return ""
+                Return unitUsed.name
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The units of this type in the setup's unit library, or Nothing without a unit type.
+        ''' </summary>
+        Public Function Units() As List(Of GlbUnit.Unit)
+            If unitType Is Nothing Then Return Nothing
+            Return GlbUnit.Unit.getLstUnits(unitType)
+        End Function
+
+        Public ReadOnly Property si_value() As Single
+            Get
+                Return Util.Get_SI_Value(Me)
             End Get
         End Property
     End Class
+
     <Serializable()> Public Class prpTemperature
         Inherits clsPartProperty
     End Class
@@ -107,4 +143,5 @@ Public Module GlbPartProperties
     <Serializable()> Public Class prpHeatCapacityRate
         Inherits clsPartProperty
     End Class
+
 End Module
