@@ -1,0 +1,146 @@
+Imports ELBEVEL
+Imports ELBEVEL.GlbParts
+Imports ELBEVEL.GlbConnections
+
+''' <summary>
+''' The model behind the licence check: a new model with two boundary parts joined at a node, saved
+''' to .adfl and read back, complex parts, removal, undo snapshots and the drawing extents. The main
+''' form cannot be made here (its ribbon host needs WindowsFormsIntegration), so the steps of
+''' SaveModel and OpenModel that only write its status line or redraw it are left out; parts use
+''' the built-in types, which need no type file (writing one also reports to the status line).
+''' </summary>
+Public Class ModelTests
+    Private ReadOnly dir As String
+
+    Public Sub New()
+        dir = Path.Combine(Path.GetTempPath(), "mdltest" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        GlbUnit.CreateDefaultUnitsIfNeeded()
+        If GlbApplication._appInfo Is Nothing Then GlbApplication._appInfo = New GlbApplication.ApplicationInfo
+        GlbMain.CMod = New GlbModel.Model
+        GlbMain.CMod.fileName = FileName("m.adfl")
+        Util.SetModifyingObject(Nothing)
+    End Sub
+
+    ''' <summary>Paths as the program writes them, with backslashes.</summary>
+    Private Function FileName(ByVal name As String) As String
+        Return Path.Combine(dir, name).Replace("/", "\")
+    End Function
+
+    Private Function NewPart(ByVal x As Integer, ByVal y As Integer, Optional ByVal typeKey As String = "SetTemperature") As Part
+        Dim prt As New Part(typeKey)
+        Dim icon As Part.GraphicalIcon = prt.graphicRep
+        icon.xLoc = x : icon.yLoc = y
+        prt.setCnxPtReals()
+        Util.AddPart(prt)
+        Return prt
+    End Function
+
+    ''' <summary>Two parts joined through a node.</summary>
+    Private Function BuildModel() As GlbModel.Model
+        Dim ep1 As Part = NewPart(100, 100)
+        Dim ep2 As Part = NewPart(300, 200)
+        Dim nd As New FlowCnxNode(200, 150)
+        Util.CreateConnection(nd, ep1.lstFlowCnxPts(0))
+        Util.CreateConnection(nd, ep2.lstFlowCnxPts(0))
+        GlbMain.CMod.modelVariables.Ambient = 35
+        GlbMain.CMod.modelVariables.IsTransient = 1
+        Return GlbMain.CMod
+    End Function
+
+    ''' <summary>
+    ''' SaveModel's steps after its status line: PreSave, XML, zip as model.aflo, PostSave.
+    ''' </summary>
+    Private Sub Save(ByVal mdl As GlbModel.Model)
+        Dim xmlFile As String = FileName("m.backup")
+        mdl.PreSave()
+        GlbLoadSave.SerializeModel(xmlFile, mdl)
+        Dim zip As System.IO.Packaging.Package = ModZip.CreateZip(mdl.fileName)
+        ModZip.Add_ModFiletoZip(zip, xmlFile, ModZip.ZipPartEnum.Model)
+        ModZip.CloseZip(zip)
+        mdl.PostSave()
+    End Sub
+
+    <Fact>
+    Public Sub SavedModelOpensWithSamePartsConnectionsAndVariables()
+        Dim mdl As GlbModel.Model = BuildModel()
+        Save(mdl)
+
+        ' OpenModel's steps for a model file, without the drawing.
+        Assert.Equal(GlbLoadSave.EnumSerialFileType.Model_Regular, GlbLoadSave.getSerialFileType(mdl.fileName))
+        GlbMain.CMod = GlbLoadSave.DeserializeModel(mdl.fileName)
+        GlbMain.CMod.Load(True, Nothing)
+        Dim opened As GlbModel.Model = GlbMain.CMod
+
+        Assert.Equal(New String() {"1", "2"}, opened.parts.Select(Function(p) p.GlobalKey).ToArray())
+        Assert.Equal(GlbParts.PartTypeEnum.SetTemperature, opened.getPart("2").pType)
+        Dim nd As FlowCnxNode = Assert.Single(opened.nodes)
+        Assert.Same(nd, opened.parts(0).lstFlowCnxPts(0).cnxFlowNode)
+        Assert.Same(opened.parts(1), nd.flowCnxPts(1).part)
+        Assert.Equal(35.0F, opened.modelVariables.Ambient)
+        Assert.Equal(1, opened.modelVariables.IsTransient)
+        Assert.Equal(3, opened.GetNextPartID_NOincrement)
+    End Sub
+
+    <Fact>
+    Public Sub ComplexPartInnerPartsAreFoundDeepAndByGlobalKey()
+        ' A component model holding one part, placed as a complex part next to a plain part.
+        Dim cmp As GlbModel.Model = GlbMain.CMod
+        cmp.modelVariables.IsComponent = 1
+        cmp.complexDefinition = PartTypes.BaseTypeCreator.Create_Complex("cmp")
+        NewPart(10, 10)
+
+        GlbMain.CMod = New GlbModel.Model
+        NewPart(100, 100)
+        Dim cpx As New Part(cmp)
+        Util.AddPart(cpx)
+
+        Assert.Same(cpx.subParts(0), GlbMain.CMod.getPartWGlobalKey("2.1"))
+        Assert.Equal(New String() {"1", "2", "2.1"}, GlbMain.CMod.getDeepParts(True).Select(Function(p) p.GlobalKey).ToArray())
+        Assert.Equal(New String() {"2.1"}, GlbMain.CMod.getDeepParts(False).Select(Function(p) p.GlobalKey).ToArray())
+        Assert.Same(cpx, Assert.Single(GlbMain.CMod.getComplexParts()))
+    End Sub
+
+    <Fact>
+    Public Sub RemovedPartIsGoneAndItsKeyIsNotReused()
+        Dim mdl As GlbModel.Model = BuildModel()
+        mdl.parts(1).Delete()
+        Assert.Null(mdl.getPart("2"))
+        Assert.Empty(mdl.nodes)
+        Dim ep3 As Part = NewPart(50, 50)
+        Assert.Equal(3, ep3.Key)
+    End Sub
+
+    <Fact>
+    Public Sub UndoSnapshotRestoresTheModel()
+        Dim mdl As GlbModel.Model = BuildModel()
+        GlbUndo.undo.SaveUndo("build")
+        mdl.parts(1).Delete()
+        GlbUndo.undo.SaveUndo("delete")
+
+        Dim stub As String = Util.getFileNameWOextFromFileName(mdl.fileName)
+        Dim restored As GlbModel.Model
+        Using fs As New FileStream(stub & ".undo1", FileMode.Open)
+            restored = New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter().Deserialize(fs)
+        End Using
+        GlbMain.CMod = restored
+        restored.PostLoadFromBinary()
+
+        Assert.Equal(2, restored.parts.Count)
+        Assert.Equal(2, restored.nodes(0).flowCnxPts.Count)
+        Assert.Same(restored.parts(0).partTypeLink, restored.GetDCTFromModelPartTypes(restored.parts(0).prtTypeKey, restored.parts(0).prtTypeDate))
+    End Sub
+
+    <Fact>
+    Public Sub ExtentsCoverPlacedPartsAndMoveEverythingShiftsThem()
+        Dim mdl As GlbModel.Model = BuildModel()
+        Dim xl, xr, yb, yt As Integer
+        mdl.getXYMinMaxOfModel(xl, xr, yb, yt)
+        Assert.Equal({100, 340, 100, 240}, {xl, xr, yb, yt})
+
+        mdl.MoveEverything(-50, 20)
+        mdl.getXYMinMaxOfModel(xl, xr, yb, yt)
+        Assert.Equal({50, 290, 120, 260}, {xl, xr, yb, yt})
+        Assert.Equal(150, mdl.nodes(0).x)
+    End Sub
+End Class
