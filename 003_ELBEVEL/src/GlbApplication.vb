@@ -1,7 +1,7 @@
 Imports System.Xml.Serialization
 Imports System.IO
 
-Module GlbApplication
+Public Module GlbApplication
     'Version Number
     Public Const VERSION_MAJOR As Int16 = 2
     Public Const VERSION_MINOR As Int16 = 0
