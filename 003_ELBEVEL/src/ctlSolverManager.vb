@@ -233,11 +233,10 @@ Public Class ctlSolverManager
                 GlbUtility.Util.DoCmd("Reading Results...", False)
                 res.ReadResults(outFileName)
                 GlbMain.CMod.results = res
-                If GlbResults.Result.ResultMode = GlbResults.EnumResultMode.None Then
-                    'this is needed to update caption and buttons
-                    My.Forms.formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.radioTemp.IsChecked = True
-                    My.Forms.formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.setResultMode(GlbResults.EnumResultMode.Temperature)
+                If GlbResults.Result.ResultMode = GlbResults.EnumResultMode.None AndAlso RibbonShowsTemperature() Then
                 Else
+                    ' Without the ribbon (no WPF on this host) temperature is chosen here.
+                    If GlbResults.Result.ResultMode = GlbResults.EnumResultMode.None Then GlbResults.Result.ResultMode = GlbResults.EnumResultMode.Temperature
                     If GlbApplication.appInfo.isDrawContour Then
                         Call GlbResults.SetSpectrum()
                     End If
@@ -255,6 +254,25 @@ Public Class ctlSolverManager
                 MsgBox("Result was not created.", MsgBoxStyle.Critical)
             End If
         End If
+    End Sub
+
+    ''' <summary>
+    ''' The ribbon sets the mode, its radio button and redraws. False where the ribbon cannot be
+    ''' loaded; a separate method, so that its load failure can be caught by the caller.
+    ''' </summary>
+    Private Function RibbonShowsTemperature() As Boolean
+        Try
+            SelectTemperatureOnRibbon()
+            Return True
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
+    Private Sub SelectTemperatureOnRibbon()
+        'this is needed to update caption and buttons
+        My.Forms.formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.radioTemp.IsChecked = True
+        My.Forms.formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.setResultMode(GlbResults.EnumResultMode.Temperature)
     End Sub
 
     Private Sub chkUpdateSensors_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkUpdateSensors.CheckedChanged
