@@ -251,7 +251,8 @@ Public Module Solver
                 Block("Flow bar temperatures (C)", 3, bars.Select(Function(f) Row(f(0), Enumerable.Repeat(Num(f(16)), Nodes(f)))))
                 Dim titles As String() = {"Velocities (m/s)", "Mass flow rates (kg/s)", "Enthalpy flow rates (W)"}
                 For w As Integer = 0 To 2
-                    Block(titles(w), 3, bars.Select(Function(f) Row(f(0), Enumerable.Repeat(Flow(f, w), Nodes(f) - 1))))
+                    Dim ww As Integer = w
+                    Block(titles(w), 3, bars.Select(Function(f) Row(f(0), Enumerable.Repeat(Flow(f, ww), Nodes(f) - 1))))
                 Next
             Else
                 cur += 6
