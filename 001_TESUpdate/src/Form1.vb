@@ -60,7 +60,7 @@ Public Class Form1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & ex.StackTrace)
         Finally
-            Call Shell(GetTESLocation() & "TES.exe")
+            Call Shell(GetTESLocation() & "ELBEVEL.exe")
 
             End
         End Try
@@ -134,7 +134,7 @@ Public Class Form1
         Dim n = ""
         For Each p As Process In plist
             n += p.ProcessName & vbCrLf
-            If p.ProcessName = "TES" Then
+            If p.ProcessName = "ELBEVEL" Then
                 IsTESOpenV = True
                 Exit For
             End If

@@ -10,7 +10,7 @@ Module GlbUpdate
         For Each pc As Process In Processes
             ss = ss & pc.ProcessName & vbCrLf
             ' Exact, case-sensitive match.
-            If pc.ProcessName = "TES" Then CountProcess += 1
+            If pc.ProcessName = "ELBEVEL" Then CountProcess += 1
         Next
 
         ' The running copy counts itself, so only a second match means another instance.
