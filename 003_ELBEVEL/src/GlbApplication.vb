@@ -182,6 +182,8 @@ Public Module GlbApplication
                 Dim materialsLoc As String = GetDocumentsPath() & "materials"
                 If Not Directory.Exists(materialsLoc) Then
                     Directory.CreateDirectory(materialsLoc)
+                    ' A new folder starts with the fluids shipped in the program folder.
+                    If Directory.Exists(GlbUtility.PthGUI & "materials") Then My.Computer.FileSystem.CopyDirectory(GlbUtility.PthGUI & "materials", materialsLoc)
                 End If
                 GlbApplication._appInfo.materialsLocation = materialsLoc
             End If
