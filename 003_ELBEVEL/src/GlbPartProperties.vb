@@ -49,9 +49,12 @@ Public Module GlbPartProperties
             Return GlbUnit.Unit.getLstUnits(unitType)
         End Function
 
-        Public ReadOnly Property si_value() As Single
+        ''' <summary>
+        ''' In SI; an expression such as "Ambient[Celsius]" comes back as an expression in SI.
+        ''' </summary>
+        Public ReadOnly Property si_value() As String
             Get
-                Return Util.Get_SI_Value(Me)
+                Return Util.Get_SI_Value(value, unitUsed)
             End Get
         End Property
     End Class

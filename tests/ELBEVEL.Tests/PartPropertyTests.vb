@@ -21,7 +21,7 @@ Public Class PartPropertyTests
         Dim f = up.unitUsed
         Assert.IsType(Of prpTemperature)(up.prtProp)
         Assert.Equal(212 * f.conversionMult + f.conversionConst, up.si_value, 3)
-        Assert.Equal(100.0, up.prtProp.si_value, 2)
+        Assert.Equal(100.0, CDbl(up.prtProp.si_value), 2)
     End Sub
 
     <Fact>

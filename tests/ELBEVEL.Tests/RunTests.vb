@@ -12,19 +12,13 @@ Public Class RunTests
         Dim inp As String = dir & "\two.inp"
         File.WriteAllText(inp, text)
         GlbMain.CMod = New GlbModel.Model
-        GlbRun.clsInput.Create_FName(inp, "\")
-        Directory.SetCurrentDirectory(GetAppDataPath())
-        GlbRun.RunModel(True, inp, False)
+        RunSolver(inp)
         Return inp
     End Function
 
     <Fact>
     Public Sub RunResultsReadBackWhatTheInputSet()
-        Dim inp As String = Run(TwoBars)
-        Dim outFile As String = Util.getFileNameWOextFromFileName(inp) & ".OUT"
-        File.AppendAllText(outFile, File.ReadAllText(inp))  ' as ViewResults does before reading
-        Dim res As New GlbResults.Result
-        res.ReadResults(outFile)
+        Dim res As GlbResults.Result = ReadBack(Run(TwoBars))
         Assert.Equal({40.0F, 35.5F}, res.flowbarResults.Select(Function(f) f.temp(2)))
         Assert.Equal({200000.0F, 150000.0F, 101325.0F}, res.endpointResults.Select(Function(e) e.pressure))
         Assert.Equal(0.2F, res.flowbarResults(0).velocity(0), 5)

@@ -1,0 +1,139 @@
+Imports ELBEVEL
+Imports ELBEVEL.GlbParts
+Imports ELBEVEL.GlbConnections
+Imports ELBEVEL.GlbUtility
+Imports ELBEVEL.PartTypes
+
+''' <summary>
+''' Models built from the default part types (BaseTypeCreator), joined through connection nodes,
+''' written by clsInput.Create_Input_File, run by GlbRun.RunModel and read back by ReadResults.
+''' </summary>
+Public Class RunInputTests
+    Private ReadOnly dir As String
+
+    Public Sub New()
+        dir = Path.Combine(Path.GetTempPath(), "runinp" & Guid.NewGuid.ToString("N")).Replace("/", "\")
+        Directory.CreateDirectory(dir)
+        GlbUnit.CreateDefaultUnitsIfNeeded()
+        If GlbApplication._appInfo Is Nothing Then GlbApplication._appInfo = New GlbApplication.ApplicationInfo
+        MakeMainForm()
+        GlbMain.CMod = New GlbModel.Model
+        GlbMain.CMod.fileName = dir & "\m.adfl"
+        Util.SetModifyingObject(Nothing)
+    End Sub
+
+    Private Function Add(ByVal dpt As DynaPartType) As Part
+        Dim prt As New Part(dpt)
+        Util.AddPart(prt)
+        Return prt
+    End Function
+
+    ''' <summary>Joins flow points through a new connection node, as a drawn connection does.</summary>
+    Private Shared Sub Join(ByVal ParamArray pts As FlowCnxPt())
+        Dim nd As New FlowCnxNode(0, 0)
+        For Each pt As FlowCnxPt In pts
+            Util.CreateConnection(nd, pt)
+        Next
+    End Sub
+
+    Private Shared Sub SetVals(ByVal prt As Part, ByVal ParamArray nameVals As String())
+        For i As Integer = 0 To nameVals.Length - 1 Step 2
+            prt.setUserPropVal(nameVals(i), nameVals(i + 1))
+        Next
+    End Sub
+
+    Private Function WriteInput(ByVal inp As GlbRun.clsInput) As String
+        Dim fileName As String = dir & "\m.inp"
+        GlbRun.clsInput.Create_FName(fileName, "\")
+        inp.Create_Input_File(fileName, Nothing, False)
+        Return fileName
+    End Function
+
+    ''' <summary>end point - bar - node - bar - end point, water from the setup's fluids.</summary>
+    Private Function TwoBars() As Part()
+        If Not Util.ObjectExistsInList("Water", GlbInterfaceSetup.iSetup.fluids) Then
+            With GlbInterfaceSetup.iSetup.units
+                Call New GlbFluid.Fluid().create_fluid("Water", "[0 1000 4200 4200 0.6 0.001 0][100 960 4220 4220 0.68 0.0003 0]", .temperatureUnits(0), .densityUnits(0), .specificHeatUnits(0), .specificHeatUnits(0), .conductivityUnits(0), .viscosityUnits(0), .temperatureUnits(0), "0", .specificHeatUnits(0))
+            End With
+        End If
+        Dim fbT As DynaPartType = BaseTypeCreator.Create_FlowBar(dir & "\flowbar.adpt", False)
+        Dim epT As DynaPartType = BaseTypeCreator.Create_Endpoint(dir & "\endpoint.adpt")
+        Dim ep1 As Part = Add(epT), fb1 As Part = Add(fbT), fb2 As Part = Add(fbT), ep2 As Part = Add(epT)
+        Join(ep1.lstFlowCnxPts(0), fb1.lstFlowCnxPts(0))
+        Join(fb1.lstFlowCnxPts(1), fb2.lstFlowCnxPts(0))
+        Join(fb2.lstFlowCnxPts(1), ep2.lstFlowCnxPts(0))
+        SetVals(ep1, "Pressure", "2", "Temperature", "40")
+        SetVals(ep2, "Pressure", "1")
+        SetVals(fb1, "Temperature_Fluid", "40")
+        SetVals(fb2, "Temperature_Fluid", "35.5")
+        For Each fb As Part In {fb1, fb2}
+            SetVals(fb, "Number_of_Nodes", "5", "Cross_Section_Area", "0.01", "Wetted_Perimeter", "0.3")
+        Next
+        Return {ep1, fb1, fb2, ep2}
+    End Function
+
+    ''' <summary>Pump then pipe between two thermodynamic end points, the loop's fluid from a file.</summary>
+    Private Function PumpAndPipe(ByVal fluidFile As String) As Part()
+        Dim pmp As Part = Add(BaseTypeCreator.Create_Pump(dir & "\pump.adpt"))
+        Dim pipe As Part = Add(BaseTypeCreator.Create_PipeTC(dir & "\pipe.adpt"))
+        Dim io As DynaPartType = BaseTypeCreator.Create_InletOutletThermo(dir & "\io.adpt")
+        Dim a As Part = Add(io), b As Part = Add(io)
+        Dim fl As New Part("Fluid", -1)             ' Set Loop Fluid
+        Util.AddPart(fl)
+        Join(a.lstFlowCnxPts(0), pmp.lstFlowCnxPts(0), fl.lstFlowCnxPts(0))
+        Join(pmp.lstFlowCnxPts(1), pipe.lstFlowCnxPts(0))
+        Join(pipe.lstFlowCnxPts(1), b.lstFlowCnxPts(0))
+        SetVals(a, "Pressure", "100000", "Temperature", "20", "Mass_Flow_Rate", "2")
+        SetVals(pmp, "Pressure_Ratio", "3", "Efficiency", "0.8")
+        SetVals(pipe, "Pressure_Drop", "5000")
+        SetVals(fl, "File_Name", """" & fluidFile & """")
+        Return {a, pmp, pipe, b}
+    End Function
+
+    <Fact>
+    Public Sub TwoBarsRunAndReadBackWhatThePartsSet()
+        Dim p As Part() = TwoBars()
+        GlbMain.CMod.sensors.Add(New GlbSensor.Sensor("s1", GlbSensor.Sensor.SensorType.Temp, GlbSensor.Sensor.SensorObjType.FlowBar, p(1).GlobalKey, 1))
+        GlbMain.CMod.modelVariables.TimeEnd = 10
+        Dim inp As String = WriteInput(New GlbRun.clsInput)
+        RunSolver(inp)
+        Dim res As GlbResults.Result = ReadBack(inp)
+
+        Assert.False(GlbMain.CMod.IsModelThermo)
+        Assert.Equal({40.0F, 35.5F}, res.flowbarResults.Select(Function(f) f.temp(2)))
+        Assert.Equal({p(1).GlobalKey, p(2).GlobalKey}, res.flowbarResults.Select(Function(f) f.partKey))
+        Dim pa = Function(prt As Part) res.endpointResults.First(Function(e) e.partKey = prt.GlobalKey).pressure
+        Assert.Equal(202650.0F, pa(p(0)))       ' 2 atm
+        Assert.Equal(101325.0F, pa(p(3)))
+        Assert.Equal(10.0F, res.resInter.timeSteps.Last())
+    End Sub
+
+    <Fact>
+    Public Sub PumpAndPipeRunAsThermodynamicModel()
+        Dim fluidFile As String = GetFluidsPath() & "user\runtest.prp"
+        Directory.CreateDirectory(Util.getFilePathFromFileName(fluidFile))
+        File.WriteAllText(fluidFile, "")
+        Dim p As Part() = PumpAndPipe("user\runtest.prp")
+        Dim inp As String = WriteInput(New GlbRun.clsInput)
+        RunSolver(inp)
+        Dim res As GlbResults.Result = ReadBack(inp)
+
+        Assert.True(GlbMain.CMod.IsModelThermo)
+        Assert.Equal(100000.0F, res.TCendpointResults(0).pressure)
+        Assert.Equal(20.0F, res.TCendpointResults(0).temperature)
+        Assert.Equal({p(1).GlobalKey, p(2).GlobalKey}, res.flowbarResults.Select(Function(f) f.partKey))
+        Assert.Equal("0.8", res.flowbarResults(0).thermoResult.efficiency)
+        Assert.Equal("3", res.flowbarResults(0).thermoResult.pressRatio)
+        Assert.Equal("5000", res.flowbarResults(1).thermoResult.pressureDrop)
+    End Sub
+
+    <Fact>
+    Public Sub MissingFluidFileIsListedAsError()
+        PumpAndPipe("user\nowhere.prp")
+        Dim ci As New GlbRun.clsInput
+        WriteInput(ci)
+        Dim msg As GlbRun.clsInput.PartMsg = Assert.Single(ci.lstErrors)
+        Assert.Contains("Fluid File Missing", msg.ToString())
+        Assert.Contains("nowhere.prp", msg.ToString())
+    End Sub
+End Class
