@@ -136,4 +136,33 @@ Public Class RunInputTests
         Assert.Contains("Fluid File Missing", msg.ToString())
         Assert.Contains("nowhere.prp", msg.ToString())
     End Sub
+
+    <Fact>
+    Public Sub HeatExchangerRowsAndFunctionAndTableIdsInTheInput()
+        Dim hx As Part = Add(BaseTypeCreator.Create_HeatExchanger(dir & "\hx.adpt"))
+        Dim io As DynaPartType = BaseTypeCreator.Create_InletOutletThermo(dir & "\io.adpt")
+        For side As Integer = 0 To 1
+            Dim a As Part = Add(io), b As Part = Add(io)
+            Join(a.lstFlowCnxPts(0), hx.lstFlowCnxPts(2 * side))
+            Join(hx.lstFlowCnxPts(2 * side + 1), b.lstFlowCnxPts(0))
+            SetVals(a, "Pressure", "100000", "Temperature", CStr(20 + 60 * side))
+        Next
+        Dim rows As New List(Of GlbVariation.TableProp) From {New GlbVariation.TableProp With {.iv1 = 0, .value = "0.5"}, New GlbVariation.TableProp With {.iv1 = 10, .value = "0.7"}}
+        Call New GlbVariation.Table().create_model_table("tb", "TIME", rows, "False", "")
+        SetVals(hx, "Flow_Path_Type_1", "2", "Flow_Path_Type_2", "2", "HX_Type_1", "1", "HX_Type_2", "1",
+                "Epsilon", "T#tb[TIME]", "Pressure_Drop_1", "1000+TIME", "Pressure_Drop_2", "2000")
+        Dim lines As String() = File.ReadAllLines(WriteInput(New GlbRun.clsInput))
+        Dim after = Function(marker As String, n As Integer) lines.Skip(Array.IndexOf(lines, marker) + 1).Take(n).ToArray()
+
+        ' Component rows: the exchanger with its epsilon (24) from F_1, its two paths with their pressure drops (5).
+        Assert.Equal({"1" & vbTab & "10" & vbTab & "1" & vbTab & "1" & vbTab & "24,F_1 " & vbTab & "2" & vbTab & "1 3" & vbTab & "2" & vbTab & "2 4" & vbTab & "1",
+                      "2" & vbTab & "11" & vbTab & "0" & vbTab & "1" & vbTab & "5,F_2 " & vbTab & "1" & vbTab & "1" & vbTab & "1" & vbTab & "2" & vbTab & "-dynamic-",
+                      "3" & vbTab & "11" & vbTab & "0" & vbTab & "1" & vbTab & "5,2000 " & vbTab & "1" & vbTab & "3" & vbTab & "1" & vbTab & "4" & vbTab & "-dynamic-"},
+                     after("TC Components:", 6).Skip(3).Select(Function(l) l.TrimEnd()))
+        Assert.Equal(String.Join(vbTab, {"1", "1", "1", "2", "2", "2", "2", "2", "3", "1"}), after("Heat Exchangers:", 4)(3).TrimEnd())
+        ' Ordered ids: the table instance first, then F_2, then F_1, which reads the table.
+        Assert.Equal({"3,F_1=T#tb$1", "2,F_2=1000+(TIME)", "4,D_TIME_VAR=1"}, after("FUNCTIONS", 3))
+        Assert.StartsWith("1 1 TIME", after("Order ID IVFuntion", 1)(0))
+        Assert.Equal({"T#tb 0 2 1", "0 0.5", "10 0.7"}, after("Name Step #Row", 3))
+    End Sub
 End Class
