@@ -757,7 +757,10 @@ Module GlbReports
                 End If
                 Dim img As Image = ctlGraph.ZedGraphControl1.GetImage
                 imageName = fileNamePrefix & imExt
-                img.Save(imageName, imFmt)
+                ' Through a file stream: GDI+ would take the path as it is, not mapped for this system.
+                Using fs As FileStream = File.Create(imageName)
+                    img.Save(fs, imFmt)
+                End Using
                 success = True
             End If
         End If
@@ -793,7 +796,9 @@ Module GlbReports
 
         ' What is saved is whatever the draw calls just above painted into the picture box
         ' background, so those calls must run first.
-        GlbMain.DrawWindowPicBox.BackgroundImage.Save(imageName, imFmt)
+        Using fs As FileStream = File.Create(imageName)
+            GlbMain.DrawWindowPicBox.BackgroundImage.Save(fs, imFmt)
+        End Using
 
         GlbUtility.Util.SetModifyingObject(oldModPart)
 

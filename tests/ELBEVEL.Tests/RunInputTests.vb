@@ -165,4 +165,39 @@ Public Class RunInputTests
         Assert.StartsWith("1 1 TIME", after("Order ID IVFuntion", 1)(0))
         Assert.Equal({"T#tb 0 2 1", "0 0.5", "10 0.7"}, after("Name Step #Row", 3))
     End Sub
+
+    <Fact>
+    Public Sub ReportOfARunModelHasItsImagesAndWordHeadings()
+        ' End point icons from the images folder, as an icon chosen for a part type.
+        GlbApplication.appInfo.imagesLocation = dir
+        Using bmp As New Drawing.Bitmap(40, 40)
+            bmp.Save(dir.Replace("\", "/") & "/ep.png", Drawing.Imaging.ImageFormat.Png)   ' GDI+ takes "/" only
+        End Using
+        For Each ep As Part In TwoBars().Where(Function(p) p.pType = PartTypeEnum.EndPoint)
+            ep.imgLocation = "ep.png"
+        Next
+        GlbMain.CMod.modelDescription = "Two bars"
+        Dim inp As String = WriteInput(New GlbRun.clsInput)
+        RunSolver(inp)
+        GlbMain.CMod.results = ReadBack(inp)
+        ' The model's drawing as LoadModel makes it, in the full model window as ShowFullModelWindow opens it.
+        GlbMain.FullModelDraw = New GlbDraw.ADSimDraw(GlbMain.CMod, Nothing)
+        Dim dw As ctlDrawWindow = Nothing
+        Global.ELBEVEL.My.MyProject.Forms.formSystemDisplay.LoadMainDrawWindow(dw)
+        dw.SetToFullModel()
+
+        GlbReports.CreateImagesAndReport(New GlbReports.reportInfo, True, True)
+
+        Dim html As String = File.ReadAllText(dir & "\m.html")
+        Assert.Contains("<h1>m</h1>", html)
+        Assert.Contains("<h2>Two bars</h2>", html)
+        Assert.Contains("2 Flow Bars<br/>", html)
+        Assert.Contains("<img src=""m_mdl.jpg"">", html)
+        Assert.Contains("<img src=""m.jpg"">", html)
+        Assert.True(File.Exists(dir & "\m_mdl.jpg") AndAlso File.Exists(dir & "\m.jpg"))
+        ' The Word stand-in writes each paragraph as text, bold ones between **.
+        Dim doc As String = File.ReadAllText(dir & "\m.doc")
+        Assert.StartsWith("**m**", doc)
+        Assert.True(doc.IndexOf("**Two bars**") > 0 AndAlso doc.IndexOf("2 Flow Bars") > doc.IndexOf("**Two bars**"))
+    End Sub
 End Class
