@@ -26,8 +26,10 @@ Partial Public Class formSystemDisplay
         currDraw.ClearDrawingWindow()
 
         ShowFullModelWindow()
-        CtlRibbon1.AdFloTestRibbon1.ShowModelTabs()
-        CtlRibbon1.AdFloTestRibbon1.MaximizeRibbon()
+        If CtlRibbon1.AdFloTestRibbon1 IsNot Nothing Then
+            CtlRibbon1.AdFloTestRibbon1.ShowModelTabs()
+            CtlRibbon1.AdFloTestRibbon1.MaximizeRibbon()
+        End If
         ' A failure while filling the ribbon is ignored, so the caption and opened-model list are
         ' still updated.
         Try
@@ -93,8 +95,10 @@ Partial Public Class formSystemDisplay
         End If
         Set_MDI_Caption()
 
-        CtlRibbon1.AdFloTestRibbon1.MinimizeRibbon()
-        CtlRibbon1.AdFloTestRibbon1.HideModelTabs()
+        If CtlRibbon1.AdFloTestRibbon1 IsNot Nothing Then
+            CtlRibbon1.AdFloTestRibbon1.MinimizeRibbon()
+            CtlRibbon1.AdFloTestRibbon1.HideModelTabs()
+        End If
 
         Return True
     End Function
@@ -237,10 +241,11 @@ Partial Public Class formSystemDisplay
                     ' When no result mode is active yet, temperature is selected through the
                     ' ribbon. Otherwise the current mode is kept and the drawing is refreshed
                     ' here.
-                    If Result.ResultMode = EnumResultMode.None Then
+                    If Result.ResultMode = EnumResultMode.None AndAlso CtlRibbon1.AdFloTestRibbon1 IsNot Nothing Then
                         CtlRibbon1.AdFloTestRibbon1.radioTemp.IsChecked = True
                         CtlRibbon1.AdFloTestRibbon1.setResultMode(EnumResultMode.Temperature)
                     Else
+                        If Result.ResultMode = EnumResultMode.None Then Result.ResultMode = EnumResultMode.Temperature 'no ribbon to set it
                         If appInfo.isDrawContour Then
                             SetSpectrum()
                         End If

@@ -123,6 +123,7 @@ Public Module GlbLoadSave
 
         '' Clear the Panel
         If formSystemDisplay.pnlPartReps Is Nothing Then formSystemDisplay.InitializePanelPartReps()
+        If formSystemDisplay.CtlRibbon1.AdFloTestRibbon1 Is Nothing Then Return
         formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.pgCat.Items.Clear()
         formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.rgCat.Items.Clear()
     End Sub
@@ -196,8 +197,8 @@ Public Module GlbLoadSave
             lstPTs.Add(dpt)
         Next
 
-        '' Load Pipes and Resistances to CurrLib
-        LoadPipesAndResistances(lstPTs)
+        '' Load Pipes and Resistances to CurrLib (the ribbon's galleries; its WPF types load only where it is hosted)
+        If formSystemDisplay.CtlRibbon1.AdFloTestRibbon1 IsNot Nothing Then LoadPipesAndResistances(lstPTs)
 
         '' Make Sure that if the "Fluid" dpt isn't existing, then create it
         '' This will be the case before globals 2.0
@@ -1071,8 +1072,10 @@ Public Module GlbLoadSave
             End Select
 
             ''Display Tabs And Maximize
-            formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.ShowModelTabs()
-            formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.MaximizeRibbon()
+            If formSystemDisplay.CtlRibbon1.AdFloTestRibbon1 IsNot Nothing Then
+                formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.ShowModelTabs()
+                formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.MaximizeRibbon()
+            End If
         Else
             mdl = CMod
         End If
@@ -1128,6 +1131,7 @@ Public Module GlbLoadSave
         End Try
 
         ''Display Tabs And Maximize
+        If formSystemDisplay.CtlRibbon1.AdFloTestRibbon1 Is Nothing Then Return
         formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.ShowModelTabs()
         formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.MaximizeRibbon()
     End Sub

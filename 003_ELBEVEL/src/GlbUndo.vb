@@ -195,11 +195,13 @@ Module GlbUndo
             End Try
 
 
-            formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.thermal_btn.IsChecked = currDraw.blnThermalMode
-            If currDraw.blnMovePipesMode Then
-                formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.move_btn.IsChecked = True
-            Else
-                formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.connect_btn.IsChecked = True
+            If formSystemDisplay.CtlRibbon1.AdFloTestRibbon1 IsNot Nothing Then
+                formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.thermal_btn.IsChecked = currDraw.blnThermalMode
+                If currDraw.blnMovePipesMode Then
+                    formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.move_btn.IsChecked = True
+                Else
+                    formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.connect_btn.IsChecked = True
+                End If
             End If
 
             GlbUtility.Util.DoCmd("Undo - " + numUndos.ToString + " commands undone, starting with ( " + strLastCommand + " )")
@@ -386,13 +388,17 @@ Module GlbUndo
 
         End Sub
         Public Sub DisableUndo()
-            formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.RibbonSplitButton1.IsEnabled = False
-            formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.RibbonSplitButton2.IsEnabled = False
+            If formSystemDisplay.CtlRibbon1.AdFloTestRibbon1 IsNot Nothing Then
+                formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.RibbonSplitButton1.IsEnabled = False
+                formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.RibbonSplitButton2.IsEnabled = False
+            End If
             Reset()
         End Sub
         Public Sub EnableUndo()
-            formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.RibbonSplitButton1.IsEnabled = True
-            formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.RibbonSplitButton2.IsEnabled = True
+            If formSystemDisplay.CtlRibbon1.AdFloTestRibbon1 IsNot Nothing Then
+                formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.RibbonSplitButton1.IsEnabled = True
+                formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.RibbonSplitButton2.IsEnabled = True
+            End If
             SaveUndoFiles()
         End Sub
     End Class

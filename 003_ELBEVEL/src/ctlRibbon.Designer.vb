@@ -22,8 +22,13 @@ Partial Class ctlRibbon
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.ElementHost1 = New System.Windows.Forms.Integration.ElementHost
-        Me.AdFloTestRibbon1 = New ELBEVELRibbon
+        Try
+            Me.HostRibbon()
+        Catch ex As Exception When TypeOf ex Is TypeLoadException OrElse TypeOf ex Is IO.FileNotFoundException
+            'No WPF here: an empty control keeps the layout, and the form's menu strip stands in for the ribbon.
+            Me.ElementHost1 = New System.Windows.Forms.Control
+            Me.Visible = False
+        End Try
         Me.SuspendLayout()
         '
         'ElementHost1
@@ -37,7 +42,6 @@ Partial Class ctlRibbon
         Me.ElementHost1.Size = New System.Drawing.Size(878, 69)
         Me.ElementHost1.TabIndex = 0
         Me.ElementHost1.Text = "ElementHost1"
-        Me.ElementHost1.Child = Me.AdFloTestRibbon1
         '
         'ctlRibbon
         '
@@ -53,7 +57,7 @@ Partial Class ctlRibbon
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents ElementHost1 As System.Windows.Forms.Integration.ElementHost
-    Friend AdFloTestRibbon1 As ELBEVELRibbon
+    Friend WithEvents ElementHost1 As System.Windows.Forms.Control
+    Friend AdFloTestRibbon1 As Object
 
 End Class

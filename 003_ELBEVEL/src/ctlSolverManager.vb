@@ -233,11 +233,12 @@ Public Class ctlSolverManager
                 GlbUtility.Util.DoCmd("Reading Results...", False)
                 res.ReadResults(outFileName)
                 GlbMain.CMod.results = res
-                If GlbResults.Result.ResultMode = GlbResults.EnumResultMode.None Then
+                If GlbResults.Result.ResultMode = GlbResults.EnumResultMode.None AndAlso My.Forms.formSystemDisplay.CtlRibbon1.AdFloTestRibbon1 IsNot Nothing Then
                     'this is needed to update caption and buttons
                     My.Forms.formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.radioTemp.IsChecked = True
                     My.Forms.formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.setResultMode(GlbResults.EnumResultMode.Temperature)
                 Else
+                    If GlbResults.Result.ResultMode = GlbResults.EnumResultMode.None Then GlbResults.Result.ResultMode = GlbResults.EnumResultMode.Temperature 'no ribbon to set it
                     If GlbApplication.appInfo.isDrawContour Then
                         Call GlbResults.SetSpectrum()
                     End If

@@ -157,7 +157,7 @@ Partial Class formSystemDisplay
         Me.MenuStrip1.Size = New System.Drawing.Size(1276, 24)
         Me.MenuStrip1.TabIndex = 10
         Me.MenuStrip1.Text = "MenuStrip1"
-        Me.MenuStrip1.Visible = False
+        Me.MenuStrip1.Visible = Me.CtlRibbon1.AdFloTestRibbon1 Is Nothing 'shown where the ribbon cannot be hosted
         '
         'FileToolStripMenuItem
         '
@@ -839,6 +839,7 @@ Partial Class formSystemDisplay
         DockPaneStripToolWindowGradient1.InactiveTabGradient = TabGradient7
         DockPaneStripSkin1.ToolWindowGradient = DockPaneStripToolWindowGradient1
         DockPanelSkin1.DockPaneStripSkin = DockPaneStripSkin1
+        Me.DockPanel1.Theme = New DockTheme.PlainTheme(DockPanelSkin1)
         Me.DockPanel1.TabIndex = 1
         '
         'picIcon

@@ -422,8 +422,10 @@ Partial Public Class formSystemDisplay
             SwitchComponentMode(False)
             currDraw.ClearDrawingWindow()
             ShowFullModelWindow()
-            Me.CtlRibbon1.AdFloTestRibbon1.ShowModelTabs()
-            Me.CtlRibbon1.AdFloTestRibbon1.MaximizeRibbon()
+            If Me.CtlRibbon1.AdFloTestRibbon1 IsNot Nothing Then
+                Me.CtlRibbon1.AdFloTestRibbon1.ShowModelTabs()
+                Me.CtlRibbon1.AdFloTestRibbon1.MaximizeRibbon()
+            End If
             ' Errors while loading ribbon values are ignored so the rest of the new-model setup
             ' still runs.
             Try
