@@ -28,7 +28,7 @@ Public Class ResourcesTests
         Assert.Contains("air", sel.lboxUserFluids.Items.Cast(Of Object).Select(Function(i) i.ToString()))
     End Sub
 
-    <Fact(Skip:="formSystemDisplay cannot be loaded under Mono while ctlRibbon holds typed WPF fields")>
+    <Fact>
     Public Sub SetPartsLocationWritesDefaultPartsThatTheLibraryLists()
         GlbLoadSave.LoadSetup()
         GlbApplication.appInfo.partsLocation = ""

@@ -3,20 +3,9 @@ Imports ELBEVEL.GlbUtility
 
 ''' <summary>What tests of the run need of the program behind the licence check.</summary>
 Public Module TestProgram
-    ''' <summary>
-    ''' The main form's default instance, made but never shown: its status line is what DoCmd writes.
-    ''' Where the form's ribbon host cannot be loaded (no WindowsFormsIntegration), an instance
-    ''' without its designer controls but with the status line stands in for it.
-    ''' </summary>
+    ''' <summary>The main form's default instance, made but never shown: its status line is what DoCmd writes.</summary>
     Public Sub MakeMainForm()
-        Try
-            Dim f As formSystemDisplay = Global.ELBEVEL.My.MyProject.Forms.formSystemDisplay
-        Catch ex As InvalidOperationException
-            Dim f As formSystemDisplay = System.Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(formSystemDisplay))
-            GC.SuppressFinalize(f)
-            f.ToolStripStatusLabel1 = New Windows.Forms.ToolStripStatusLabel
-            Global.ELBEVEL.My.MyProject.Forms.m_formSystemDisplay = f
-        End Try
+        Dim f As formSystemDisplay = Global.ELBEVEL.My.MyProject.Forms.formSystemDisplay
     End Sub
 
     ''' <summary>Names the files in FNS_FName.dat and runs the solver as the Solver Manager does.</summary>
