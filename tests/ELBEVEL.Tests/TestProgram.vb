@@ -8,6 +8,22 @@ Public Module TestProgram
         Dim f As formSystemDisplay = Global.ELBEVEL.My.MyProject.Forms.formSystemDisplay
     End Sub
 
+    ''' <summary>
+    ''' What the main form's Load runs after the licence check (InitializeADFlo's LoadSetup and
+    ''' LoadAppInfo, then SetPartsLocation), on the never-shown main form; once per test process.
+    ''' </summary>
+    Public Function StartProgram() As formSystemDisplay
+        Dim frm As formSystemDisplay = Global.ELBEVEL.My.MyProject.Forms.formSystemDisplay
+        If Not started Then
+            GlbLoadSave.LoadSetup()
+            GlbApplication.LoadAppInfo()
+            frm.SetPartsLocation()
+            started = True
+        End If
+        Return frm
+    End Function
+    Private started As Boolean
+
     ''' <summary>Names the files in FNS_FName.dat and runs the solver as the Solver Manager does.</summary>
     Public Sub RunSolver(ByVal inp As String)
         GlbRun.clsInput.Create_FName(inp, "\")
