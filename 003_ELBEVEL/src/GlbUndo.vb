@@ -204,7 +204,7 @@ Module GlbUndo
                 End If
             End If
 
-            GlbUtility.Util.DoCmd("Undo - " + numUndos.ToString + " commands undone, starting with ( " + strLastCommand + " )")
+            GlbUtility.Util.DoCmd("Undo - " + numUndos.ToString + " commands undone, starting with ( " + strLastCommand + " )", False)
         End Sub
 
         Private Sub AddFileIfExists(fileName As String, ByRef lstFileNames As List(Of String), ByRef numFileUndos As Integer)
@@ -274,7 +274,7 @@ Module GlbUndo
             ' even of $ didn't modify the model.
 
             If RedoStack.Count = 0 Then
-                GlbUtility.Util.DoCmd("No commands to redo")
+                GlbUtility.Util.DoCmd("No commands to redo", False)
                 Exit Sub
             End If
 
@@ -293,7 +293,7 @@ Module GlbUndo
             ' ok, verify we have file to redo with
             If Not File.Exists(strFileName) Then
                 RedoStack.Clear()
-                GlbUtility.Util.DoCmd("Redo state not available")
+                GlbUtility.Util.DoCmd("Redo state not available", False)
                 Exit Sub   ' no sense trying to recover from having an empty command redo stack
             End If
 
@@ -377,9 +377,9 @@ Module GlbUndo
                 If RedoStack.Count > 0 Then
                     Dim strLastCommand As String = RedoStack.Pop
                     UndoStack.Push(strLastCommand)
-                    GlbUtility.Util.DoCmd("Redo - " + strLastCommand)
+                    GlbUtility.Util.DoCmd("Redo - " + strLastCommand, False)
                 Else
-                    GlbUtility.Util.DoCmd("No commands to redo")
+                    GlbUtility.Util.DoCmd("No commands to redo", False)
                 End If
 
             Catch ex As Exception

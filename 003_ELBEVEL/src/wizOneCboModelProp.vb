@@ -101,7 +101,7 @@ Public Class wizOneCboModelProp
             Exit Sub
         End Try
     End Sub
-    Private Sub txtValue_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtValue_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboValue.Leave
         Try
             setPropsValue(cboValue.Text)
         Catch ex As Exception

@@ -1,0 +1,220 @@
+Imports System.Windows.Forms
+Imports WeifenLuo.WinFormsUI.Docking
+Imports ELBEVEL
+Imports ELBEVEL.GlbParts
+
+''' <summary>
+''' View and navigation, undo, the model wizard, the update gate and the licence dialog, run from the
+''' never-shown main form's menu items behind the licence check.
+''' </summary>
+Public Class JobsViewTests
+    Private ReadOnly frm As formSystemDisplay = TestProgram.StartProgram()
+    Private ReadOnly dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "view" & Guid.NewGuid.ToString("N"))).FullName
+
+    ''' <summary>A new model saved under a fresh folder, holding two set-temperature parts.</summary>
+    Private Function NewModel() As GlbModel.Model
+        GlbMain.NewModel()
+        GlbMain.CMod.fileName = Path.Combine(dir, "m.adfl").Replace("/", "\")
+        For Each x In {100, 300}
+            Dim prt As New Part("SetTemperature")
+            CType(prt.graphicRep, Part.GraphicalIcon).xLoc = x
+            CType(prt.graphicRep, Part.GraphicalIcon).yLoc = x
+            prt.setCnxPtReals()
+            GlbUtility.Util.AddPart(prt)
+        Next
+        Return GlbMain.CMod
+    End Function
+
+    ''' <summary>Docks close (and unregister) only while their panel has a window, so it is shown in a form of the test.</summary>
+    Private Sub WithDockPanelShown(ByVal a As Action)
+        Using host As New Form
+            host.Controls.Add(frm.DockPanel1)
+            host.Show()
+            Try
+                a()
+            Finally
+                frm.Controls.Add(frm.DockPanel1)
+            End Try
+        End Using
+    End Sub
+
+    Private Function DockTitles() As String()
+        Return frm.DockPanel1.Contents.Cast(Of DockContent).Select(Function(c) c.Text).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub ViewMenuDocksPanelsAndCloseExtraTabsKeepsModelAndLibrary()
+        NewModel()
+        WithDockPanelShown(Sub()
+                               frm.ShowFullModelToolStripMenuItem.PerformClick()
+                               frm.ShowLibraryComponentsToolStripMenuItem.PerformClick()
+                               frm.TreeviewToolStripMenuItem.PerformClick()
+                               frm.ModelListViewToolStripMenuItem.PerformClick()
+                               frm.SearchToolStripMenuItem.PerformClick()
+                               Assert.Subset(DockTitles().ToHashSet(), {"Full Model", "Library Components", "Model Tree", "Model Listview", "Search"}.ToHashSet())
+                               Dim tree As ctlModelTree = frm.DockPanel1.Contents.Cast(Of DockContent).Last(Function(c) c.Text = "Model Tree").Controls(0)
+                               Assert.Equal({"1", "2"}, tree.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Name).ToArray())
+
+                               frm.ClosePropertyTabsToolStripMenuItem.PerformClick()
+                               Assert.Equal({"Full Model", "Library Components"}, DockTitles().OrderBy(Function(t) t).ToArray())
+                           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SearchFindsModelPartsByKey()
+        NewModel()
+        Dim ctl As New ctlSearch
+        ctl.rdbModelParts.Checked = True
+        Assert.Equal({"2"}, ctl.getModelParts("2").Select(Function(p) p.GlobalKey).ToArray())
+        Assert.Equal(2, ctl.getModelParts("").Count)
+    End Sub
+
+    <Fact>
+    Public Sub ZoomMenuScalesTheCanvasAndFitToModelShrinksIt()
+        Dim mdl = NewModel()
+        frm.ShowFullModelToolStripMenuItem.PerformClick()
+        frm.ResetZoomToolStripMenuItem1.PerformClick()
+        frm.ZoomInToolStripMenuItem.PerformClick()
+        Assert.Equal(1.1F, GlbDraw.currDraw.zoomScale, 3)
+        Assert.Equal(CInt(mdl.modelVariables.CanvasWidth * 1.1F), GlbMain.DrawWindowPicBox.Width)
+
+        frm.FitCanvasToModelToolStripMenuItem.PerformClick()
+        Dim xl, xr, yb, yt As Integer
+        mdl.getXYMinMaxOfModel(xl, xr, yb, yt)
+        Assert.Equal(CInt((xr - xl) * 1.25), CInt(mdl.modelVariables.CanvasWidth))
+        Assert.Equal(CInt((xr - xl) * 0.125), xl)
+    End Sub
+
+    ''' <summary>The ribbon's display toggles set these flags; the drawn label follows them.</summary>
+    <Fact>
+    Public Sub PartLabelFollowsTheDisplayToggles()
+        Dim prt As Part = NewModel().getPart("2")
+        Dim info = GlbApplication.appInfo
+        Dim name As String = GlbUtility.Util.getPartName(prt)
+        info.isDrawPartNames = True : info.isDrawPartKeys = True
+        Assert.Equal(name & " 2", GlbUtility.Util.getPartDisplayName(prt))
+        info.isDrawPartNames = False
+        Assert.Equal(" 2", GlbUtility.Util.getPartDisplayName(prt))
+        info.isDrawPartKeys = False
+        Assert.Equal("", GlbUtility.Util.getPartDisplayName(prt))
+        info.isDrawPartNames = True : info.isDrawPartKeys = True
+    End Sub
+
+    <Fact>
+    Public Sub ShowHideRibbonTogglesIt()
+        Using host As New Form
+            host.Controls.Add(frm.CtlRibbon1)
+            host.Show()
+            Dim shown As Boolean = frm.CtlRibbon1.Visible
+            frm.ShowHideRibbonToolStripMenuItem.PerformClick()
+            Assert.NotEqual(shown, frm.CtlRibbon1.Visible)
+            frm.RibbonToolStripMenuItem.PerformClick()
+            Assert.Equal(shown, frm.CtlRibbon1.Visible)
+            frm.Controls.Add(frm.CtlRibbon1)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CollapsePanelShrinksToItsCaptionAndExpandsBack()
+        Dim pnl As New ctlCollapse With {.Height = 120}
+        Using host As New Form
+            host.Controls.Add(pnl)
+            host.Show()
+            pnl.Button1.PerformClick()
+            Assert.Equal(pnl.DocumentCaption.Height, pnl.Height)
+            pnl.Button1.PerformClick()
+            Assert.Equal(120, pnl.Height)
+        End Using
+    End Sub
+
+    ''' <summary>With undo saving off no snapshot is taken, and turning it off deletes the undo files.</summary>
+    <Fact>
+    Public Sub TurningUndoSavingOffDeletesSnapshots()
+        Dim mdl = NewModel()
+        Dim undo1 As String = Path.Combine(dir, "m.undo1")
+        GlbApplication.appInfo.isUndoSaved = True
+        GlbUtility.Util.DoCmd("one", True)
+        GlbUtility.Util.DoCmd("two", True)
+        Assert.True(File.Exists(undo1))
+        GlbApplication.appInfo.isUndoSaved = False
+        GlbUndo.undo.DisableUndo()
+        GlbUtility.Util.DoCmd("three", True)
+        Assert.False(File.Exists(undo1))
+        Assert.Empty(GlbUndo.undo.UndoStack)
+        GlbApplication.appInfo.isUndoSaved = True
+    End Sub
+
+    ''' <summary>
+    ''' The model wizard on a model holding part 35 and the InitialTemp expression: the engine page lists
+    ''' the library's part types of the engines folder and replaces the part; value pages write back on
+    ''' leaving their box; Next saves the model.
+    ''' </summary>
+    <Fact>
+    Public Sub ModelWizardReplacesPartAndSetsValues()
+        Dim mdl = NewModel()
+        mdl.addPart(New Part("SetTemperature", 35))
+        mdl.expressionInfos.Add(New GlbVariation.ExpressionInfo With {.name = "InitialTemp"})
+        mdl.loadCases.Add(New GlbVariation.LoadCase With {.values = New List(Of String) From {"20"}})
+        Dim engines As String = Path.Combine(GlbUtility.PART_PATH, "engines")
+        Directory.CreateDirectory(engines)
+        PartTypes.BaseTypeCreator.Create_FlowBar(Path.Combine(engines, "engine.adpt"), False)
+        GlbLoadSave.ClearParts() : GlbLoadSave.LoadParts()
+
+        Dim wiz As formWizardModel = ELBEVEL.My.MyProject.Forms.formWizardModel
+        wiz.wizSteps.Clear()
+        wiz.InitializeWizard()
+        Dim page As wizReplacePart = wiz.wizSteps(1).ctrl
+        page.LoadValues()
+        Dim proto = Assert.Single(page.lstParts.Items.Cast(Of DynaComponentTypeProtoType))
+        page.lstParts.SelectedItem = proto
+        Assert.Equal(proto.id, mdl.getPartWGlobalKey("35").DP_Type.id)
+
+        Dim temp As wizOneModelProp = wiz.wizSteps.First(Function(s) s.Name = "InitTemp").ctrl
+        temp.LoadValues()
+        Assert.Equal("20", temp.txtValue.Text)
+        Dim fluid As wizOneCboModelProp = wiz.wizSteps.First(Function(s) s.Name = "Fluid").ctrl
+        Using host As New Form
+            host.Controls.AddRange({temp, fluid})
+            host.Show()
+            temp.txtValue.Focus() : temp.txtValue.Text = "35"
+            fluid.cboValue.Focus() : fluid.cboValue.Text = "Oil"
+            temp.txtValue.Focus()
+        End Using
+        Assert.Equal("35", mdl.loadCases(0).values(0))
+        Assert.Equal("Oil", mdl.modelVariables.DefaultFluid)
+
+        wiz.currentWizStep = wiz.wizSteps(0)
+        wiz.NextStep()
+        Assert.Same(wiz.wizSteps(1), wiz.currentWizStep)
+        Assert.True(File.Exists(Path.Combine(dir, "m.adfl")))
+    End Sub
+
+    ''' <summary>Check for Updates refuses while a second process named ELBEVEL runs.</summary>
+    <Fact>
+    Public Sub UpdateSeesSeveralRunningInstances()
+        Assert.False(GlbUpdate.IsTESOpenMultipleTimes())
+        ' A program file named ELBEVEL runs as a process of that name.
+        Dim exe As String = Path.Combine(dir, "ELBEVEL")
+        File.Copy("/bin/sleep", exe)
+        Dim runs = Enumerable.Range(0, 2).Select(Function(i) Process.Start(exe, "20")).ToList()
+        Try
+            Threading.Thread.Sleep(300)
+            Assert.True(GlbUpdate.IsTESOpenMultipleTimes())
+        Finally
+            runs.ForEach(Sub(p) p.Kill())
+        End Try
+    End Sub
+
+    ''' <summary>The licence dialog's "I have a license" shows the find panel; "Free Version" closes it.</summary>
+    <Fact>
+    Public Sub LicenceDialogShowsFindPanelAndFreeVersionCloses()
+        Dim dlg As New frmLicense("No license file")
+        dlg.Show()
+        Assert.False(dlg.pnlHaveLicense.Visible)
+        dlg.btnIHaveLicense.PerformClick()
+        Assert.True(dlg.pnlHaveLicense.Visible)
+        dlg.btnFreeVersion.PerformClick()
+        Assert.True(dlg.IsDisposed)
+        Assert.False(File.Exists(GlbLicense.GetLicenseFileLocation()))
+    End Sub
+End Class
