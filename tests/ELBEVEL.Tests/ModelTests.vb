@@ -113,22 +113,22 @@ Public Class ModelTests
 
     <Fact>
     Public Sub UndoSnapshotRestoresTheModel()
+        TestProgram.StartProgram()
         Dim mdl As GlbModel.Model = BuildModel()
         GlbUndo.undo.SaveUndo("build")
         mdl.parts(1).Delete()
         GlbUndo.undo.SaveUndo("delete")
 
-        Dim stub As String = Util.getFileNameWOextFromFileName(mdl.fileName)
-        Dim restored As GlbModel.Model
-        Using fs As New FileStream(stub & ".undo1", FileMode.Open)
-            restored = New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter().Deserialize(fs)
-        End Using
-        GlbMain.CMod = restored
-        restored.PostLoadFromBinary()
+        GlbUndo.undo.UndoWithSerial(1)
+        Dim restored As GlbModel.Model = GlbMain.CMod
 
         Assert.Equal(2, restored.parts.Count)
         Assert.Equal(2, restored.nodes(0).flowCnxPts.Count)
         Assert.Same(restored.parts(0).partTypeLink, restored.GetDCTFromModelPartTypes(restored.parts(0).prtTypeKey, restored.parts(0).prtTypeDate))
+        ' Redo brings the deletion back.
+        GlbUndo.undo.RedoWithSerial()
+        Assert.Single(GlbMain.CMod.parts)
+        Assert.Equal("delete", GlbUndo.undo.UndoStack.Peek())
     End Sub
 
     <Fact>
