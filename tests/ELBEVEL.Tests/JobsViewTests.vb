@@ -71,14 +71,17 @@ Public Class JobsViewTests
 
     <Fact>
     Public Sub ZoomMenuScalesTheCanvasAndFitToModelShrinksIt()
+        ' A second new model: the canvas commands must act on it, not on the one before.
+        NewModel()
         Dim mdl = NewModel()
-        frm.ShowFullModelToolStripMenuItem.PerformClick()
-        frm.ResetZoomToolStripMenuItem1.PerformClick()
-        frm.ZoomInToolStripMenuItem.PerformClick()
-        Assert.Equal(1.1F, GlbDraw.currDraw.zoomScale, 3)
-        Assert.Equal(CInt(mdl.modelVariables.CanvasWidth * 1.1F), GlbMain.DrawWindowPicBox.Width)
-
-        frm.FitCanvasToModelToolStripMenuItem.PerformClick()
+        WithDockPanelShown(Sub()
+                               frm.ShowFullModelToolStripMenuItem.PerformClick()
+                               frm.ResetZoomToolStripMenuItem1.PerformClick()
+                               frm.ZoomInToolStripMenuItem.PerformClick()
+                               Assert.Equal(1.1F, GlbDraw.currDraw.zoomScale, 3)
+                               Assert.Equal(CInt(mdl.modelVariables.CanvasWidth * 1.1F), GlbMain.DrawWindowPicBox.Width)
+                               frm.FitCanvasToModelToolStripMenuItem.PerformClick()
+                           End Sub)
         Dim xl, xr, yb, yt As Integer
         mdl.getXYMinMaxOfModel(xl, xr, yb, yt)
         Assert.Equal(CInt((xr - xl) * 1.25), CInt(mdl.modelVariables.CanvasWidth))
