@@ -305,8 +305,9 @@ Public Class frmRun
             ' Builds the same input files as Run's load case path, but starts no solver.
             Dim lcs As List(Of LoadCase) = getEndLoadCases(lcsChkd, CMod.expressionInfos)
 
-            Dim cInp As New clsInput
             For Each lc As LoadCase In lcs
+                ' A new builder per case, as Run has: a used one still holds the last case's parts.
+                Dim cInp As New clsInput
                 Dim inpFName As String = strFNameWOext & "_" & lc.name & ".inp"
                 Util.DoCmd("Creating Input File..." & inpFName, False)
                 Util.DoEvents()
