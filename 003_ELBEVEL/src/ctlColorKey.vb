@@ -58,6 +58,38 @@ Public Class ctlColorKey
 
 
 
+        If blnDelphiSpectrum Then
+            GlbResults.CreateDelphiSpectrum()
+            ' The Delphi spectrum replaces NumColors with its own colour count.
+            NumColors = GlbResults.SpectrumColors.Count
+            gap2 = GlbResults.SpectrumColors.Count
+        Else
+            GlbResults.CreateColorSpectrum()
+            gap2 = GlbResults.SpectrumColors.Count
+        End If
+        '''' get spectrum for colformat
+
+        StepSize = 1
+
+
+        ' Same sampling, read from the start of the list. For example, 256 colours and 64 entries
+        ' give 3, so the last index is 189.
+        If NumColors > 1 And NumColors < (GlbResults.SpectrumColors.Count) Then
+            StepSize = Math.Floor(GlbResults.SpectrumColors.Count / (NumColors - 1))
+            If (NumColors * StepSize >= (GlbResults.SpectrumColors.Count)) Then
+                StepSize -= 1
+            End If
+        End If
+
+        GlbResults.lstSpectrumColors.Clear()
+        Dim s As String
+        For j = 0 To NumColors - 1
+            s = CStr(MinFringe + (j) * ((MaxFringe - MinFringe) / (NumColors - 1)))
+            col = GlbResults.SpectrumColors((StepSize * (j)))
+            GlbResults.lstSpectrumColors.Add(col)
+
+        Next j
+        ' The colours are set before the dock shows: showing it can redraw the model, which reads them.
         ' The dock window is created once and reused, and is created again only after it is closed
         ' and disposed.
         If dck Is Nothing OrElse dck.IsDisposed Then
@@ -75,15 +107,6 @@ Public Class ctlColorKey
         ' picbox.Image must already hold the bitmap that is set up in Load.
         g = Graphics.FromImage(picbox.Image)
         g.Clear(Color.Black)
-        If blnDelphiSpectrum Then
-            GlbResults.CreateDelphiSpectrum()
-            ' The Delphi spectrum replaces NumColors with its own colour count.
-            NumColors = GlbResults.SpectrumColors.Count
-            gap2 = GlbResults.SpectrumColors.Count
-        Else
-            GlbResults.CreateColorSpectrum()
-            gap2 = GlbResults.SpectrumColors.Count
-        End If
 
         ' True Spectrum Colors v1.15 ----------------------------------
 
@@ -152,28 +175,6 @@ Public Class ctlColorKey
         Next j
 
 
-        '''' get spectrum for colformat
-
-        StepSize = 1
-
-
-        ' Same sampling, read from the start of the list. For example, 256 colours and 64 entries
-        ' give 3, so the last index is 189.
-        If NumColors > 1 And NumColors < (GlbResults.SpectrumColors.Count) Then
-            StepSize = Math.Floor(GlbResults.SpectrumColors.Count / (NumColors - 1))
-            If (NumColors * StepSize >= (GlbResults.SpectrumColors.Count)) Then
-                StepSize -= 1
-            End If
-        End If
-
-        GlbResults.lstSpectrumColors.Clear()
-        Dim s As String
-        For j = 0 To NumColors - 1
-            s = CStr(MinFringe + (j) * ((MaxFringe - MinFringe) / (NumColors - 1)))
-            col = GlbResults.SpectrumColors((StepSize * (j)))
-            GlbResults.lstSpectrumColors.Add(col)
-
-        Next j
 
 
         ' For example, 64 bars of 4 px plus the 35 px margin give 291.
