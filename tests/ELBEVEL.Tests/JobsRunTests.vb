@@ -75,7 +75,7 @@ Public Class JobsRunTests
 
     ''' <summary>A new saved model as NewModelPrompt leaves it: end point - bar - bar - end point, a sensor on the first bar.</summary>
     Private Function TwoBars() As Part()
-        dir = Path.Combine(Path.GetTempPath(), "jrun" & Guid.NewGuid.ToString("N")).Replace("/", "\")
+        dir = Path.Combine(Path.GetTempPath(), "runjobs" & Guid.NewGuid.ToString("N")).Replace("/", "\")
         Directory.CreateDirectory(dir)
         GlbMain.NewModel()
         GlbMain.CMod.fileName = dir & "\m.adfl"
