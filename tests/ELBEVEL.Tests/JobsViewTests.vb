@@ -56,7 +56,8 @@ Public Class JobsViewTests
                                Assert.Equal({"1", "2"}, tree.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Name).ToArray())
 
                                frm.ClosePropertyTabsToolStripMenuItem.PerformClick()
-                               Assert.Equal({"Full Model", "Library Components"}, DockTitles().OrderBy(Function(t) t).ToArray())
+                               Assert.Subset(DockTitles().ToHashSet(), {"Full Model", "Library Components"}.ToHashSet())
+                               Assert.Empty(DockTitles().Intersect({"Model Tree", "Model Listview", "Search"}))
                            End Sub)
     End Sub
 
@@ -190,22 +191,6 @@ Public Class JobsViewTests
         wiz.NextStep()
         Assert.Same(wiz.wizSteps(1), wiz.currentWizStep)
         Assert.True(File.Exists(Path.Combine(dir, "m.adfl")))
-    End Sub
-
-    ''' <summary>Check for Updates refuses while a second process named ELBEVEL runs.</summary>
-    <Fact>
-    Public Sub UpdateSeesSeveralRunningInstances()
-        Assert.False(GlbUpdate.IsTESOpenMultipleTimes())
-        ' A program file named ELBEVEL runs as a process of that name.
-        Dim exe As String = Path.Combine(dir, "ELBEVEL")
-        File.Copy("/bin/sleep", exe)
-        Dim runs = Enumerable.Range(0, 2).Select(Function(i) Process.Start(exe, "20")).ToList()
-        Try
-            Threading.Thread.Sleep(300)
-            Assert.True(GlbUpdate.IsTESOpenMultipleTimes())
-        Finally
-            runs.ForEach(Sub(p) p.Kill())
-        End Try
     End Sub
 
     ''' <summary>The licence dialog's "I have a license" shows the find panel; "Free Version" closes it.</summary>

@@ -25,13 +25,22 @@ End Module
 
 <Collection("VendorServer")>
 Public Class OnlineTests
+    Implements IDisposable
     Private ReadOnly serverDir As String = NewFolder()
+    Private ReadOnly libraryPath As String
 
+    ''' <summary>The server offers a flow bar part named valve; the library is an empty folder.</summary>
     Public Sub New()
-        PART_PATH = NewFolder()
+        StartProgram()
+        libraryPath = PART_PATH
         Directory.CreateDirectory(Path.Combine(serverDir, "suite/parts"))
-        File.WriteAllText(Path.Combine(serverDir, "suite/parts/valve.adpt"), "<part/>")
+        PartTypes.BaseTypeCreator.Create_FlowBar(Path.Combine(serverDir, "suite/parts/valve.adpt"), False)
         File.WriteAllText(Path.Combine(serverDir, "suite/parts/parts.txt"), "valve.adpt" & vbNewLine)
+        PART_PATH = NewFolder()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        PART_PATH = libraryPath
     End Sub
 
     <Fact>
@@ -44,7 +53,9 @@ Public Class OnlineTests
         Finally
             server.Stop()
         End Try
-        Assert.Equal("<part/>", File.ReadAllText(Path.Combine(PART_PATH, "valve.adpt")))
+        Dim pnl As New ctlPartLibraryPanelTree
+        pnl.LoadLibraryParts()
+        Assert.Contains("valve", pnl.ListView1.Items.Cast(Of System.Windows.Forms.ListViewItem).Select(Function(i) i.Text))
     End Sub
 
     <Fact>
