@@ -1,0 +1,170 @@
+Imports System.Windows.Forms
+Imports WeifenLuo.WinFormsUI.Docking
+Imports ELBEVEL
+Imports ELBEVEL.GlbParts
+Imports ELBEVEL.GlbUtility
+Imports ELBEVEL.GlbDocks
+
+Public Class JobsPropsTests
+    Private ReadOnly frm As formSystemDisplay
+
+    Public Sub New()
+        frm = StartProgram()
+        GlbMain.NewModel()
+        GlbMain.CMod.fileName = (Path.GetTempPath() & "jp" & Guid.NewGuid.ToString("N") & ".adfl").Replace("/", "\")
+    End Sub
+
+    Private Function Docked(ByVal title As String) As DockContent
+        Return frm.DockPanel1.Contents.Cast(Of DockContent).LastOrDefault(Function(c) c.Text = title)
+    End Function
+
+    Private Function AddPart(ByVal typeKey As String) As Part
+        Dim prt As New Part(typeKey)
+        Util.AddPart(prt)
+        Return prt
+    End Function
+
+    <Fact>
+    Public Sub J62_PropertiesFormStoresValue()
+        Dim prt As Part = AddPart("SetTemperature")
+        prt.ShowForm()
+        Dim dck As DockContent = DockManager.UserPropsDockCont
+        Assert.NotNull(dck)
+        Dim txt As TextBox = All(dck).OfType(Of TextBox).First()
+        txt.Text = "42"
+        Dim ok As Button = All(dck).OfType(Of Button).First(Function(b) b.Text = "OK")
+        Shown(Sub() ok.PerformClick())
+        Assert.Equal("42", prt.getUserProp("Temperature").value)
+    End Sub
+
+
+    <Fact>
+    Public Sub J63_SolverPropertiesShowEvaluatedValue()
+        Dim prt As Part = AddPart("SetTemperature")
+        prt.setUserPropVal("Temperature", "25")
+        GlbDraw.currDraw.partSelected = prt
+        GlbMain.DrawWindow.DetailedPropertiesToolStripMenuItem.PerformClick()
+        Dim grid As DataGridView = All(Docked("SetTemperature Properties")).OfType(Of DataGridView).Single()
+        Assert.Equal("Temperature", grid.Rows(0).Cells(0).Value)
+        Assert.Equal("25", CStr(grid.Rows(0).Cells(3).Value))
+    End Sub
+
+    <Fact>
+    Public Sub J64_FluidPartTakesLibraryFluid()
+        Directory.CreateDirectory(GetFluidsPath() & "nist")
+        File.WriteAllText(GetFluidsPath() & "nist\WATER.FLD", "")
+        Dim prt As Part = AddPart("Fluid")
+        prt.ShowForm()
+        Dim sel As ctlFluidSelect = All(Docked("Set Fluid")).OfType(Of ctlFluidSelect).Single()
+        Shown(Sub()
+                  sel.rdbLibraryFluids.Checked = True
+                  sel.treeLibFluids.SelectedNode = sel.treeLibFluids.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "WATER")
+                  sel.btnSelectFluid.PerformClick()
+              End Sub)
+        Assert.Equal({"WATER", "1", """WATER.FLD"""}, {prt.getUserProp("Fluid").value, prt.getUserProp("Type").value, prt.getUserProp("File_Name").value})
+    End Sub
+
+    <Fact>
+    Public Sub J71_ModelParametersApply()
+        frm.ModelPropertiesToolStripMenuItem.PerformClick()
+        Dim ctl As ctlModelProps = GlbMain.GetModelPropsControl()
+        Shown(Sub()
+                  ctl.txtAmbientTemperature.Text = "33"
+                  ctl.cboTransientType.SelectedIndex = 1
+                  ctl.btnApply.PerformClick()
+              End Sub)
+        Assert.Equal(33.0F, GlbMain.CMod.modelVariables.Ambient)
+        Assert.Equal(2, GlbMain.CMod.modelVariables.IsTransient)
+    End Sub
+
+    <Fact>
+    Public Sub J73_SolverParametersApply()
+        GlbMain.CMod.modelVariables.IsStopFlow = 0
+        frm.SolverParamsToolStripMenuItem.PerformClick()
+        Dim ctl As ctlSolverParameters = GlbMain.GetSolverParamsControl()
+        Shown(Sub()
+                  ctl.txtPressure.Text = "200000"
+                  ctl.chkStopFlowAfter.Checked = True
+                  ctl.txtStopFlowAfter.Text = "7"
+                  ctl.btnApply.PerformClick()
+              End Sub)
+        Assert.Equal(200000.0F, GlbMain.CMod.modelVariables.PressureRef)
+        Assert.Equal({1, 7}, {GlbMain.CMod.modelVariables.IsStopFlow, GlbMain.CMod.modelVariables.StopFlowIters})
+    End Sub
+
+    <Fact>
+    Public Sub J68_ModelTableCreated()
+        frm.ShowModelTables()
+        Dim ctl As ctlTable = All(Docked("Tables")).OfType(Of ctlTable).Single()
+        Shown(Sub()
+                  ctl.NameTextBox.Text = "tab1"
+                  ctl.txtIVExpression.Text = "Ambient"
+                  ctl.dgvIVProps.Rows.Add(2)
+                  ctl.setCell(1, 0, "0") : ctl.setCell(2, 0, "1")
+                  ctl.setCell(1, 1, "10") : ctl.setCell(2, 1, "3")
+                  ctl.ApplyButton.PerformClick()
+              End Sub)
+        Dim t As GlbVariation.Table = GlbMain.CMod.tables.Single()
+        Assert.Equal("tab1", t.name)
+        Assert.Equal(2, t.tableProps.Count)
+    End Sub
+
+    <Fact>
+    Public Sub J75_ModifySeveralParts()
+        Dim p1 As Part = AddPart("SetTemperature"), p2 As Part = AddPart("SetTemperature")
+        GlbDraw.currDraw.lstPartsSelected.AddRange({p1, p2})
+        frm.ModifySelectedPartsToolStripMenuItem.PerformClick()
+        Dim ctl As ctlModifyMult = All(Docked("Modify Multiple Parts")).OfType(Of ctlModifyMult).Single()
+        Shown(Sub()
+                  All(ctl).OfType(Of CheckBox).First().Checked = True
+                  All(ctl).OfType(Of TextBox).First().Text = "55"
+                  ctl.btnApply.PerformClick()
+              End Sub)
+        Assert.Equal({"55", "55"}, {p1.getUserProp("Temperature").value, p2.getUserProp("Temperature").value})
+    End Sub
+
+    <Fact>
+    Public Sub J76_InputsOverviewListsPartInputs()
+        Dim prt As Part = AddPart("SetTemperature")
+        prt.setUserPropVal("Temperature", "")
+        frm.ModelPartInputsViewToolStripMenuItem.PerformClick()
+        Dim grid As DataGridView = Nothing
+        Shown(Sub() grid = All(Docked("Model Part Inputs View")).OfType(Of DataGridView).Single())
+        Assert.Equal("Temperature", grid.Rows(0).Cells(1).Value)
+    End Sub
+
+    <Fact>
+    Public Sub J78_ModelTreeListsParts()
+        Dim prt As Part = AddPart("SetTemperature")
+        frm.TreeviewToolStripMenuItem.PerformClick()
+        Dim tree As TreeView = Nothing
+        Shown(Sub() tree = All(Docked("Model Tree")).OfType(Of TreeView).Single())
+        Assert.Equal(prt.GlobalKey, tree.Nodes(0).Name)
+    End Sub
+
+    <Fact>
+    Public Sub J79_RangeLimitsSaved()
+        Dim f As New frmPartValueRangeCheck
+        f.Show()
+        f.dgvRangeValues.Item(1, 5).Value = "0.5"
+        f.btnApply.PerformClick()
+        Assert.Equal(0.5, CDbl(GlbApplication.appInfo.valueRanges.lengthMin))
+    End Sub
+
+    ' Buttons click only while shown: the dock panel is lent to a shown form.
+    Private Sub Shown(ByVal act As Action)
+        Using host As New Form
+            host.Controls.Add(frm.DockPanel1)
+            host.Show()
+            Try
+                act()
+            Finally
+                frm.Controls.Add(frm.DockPanel1)
+            End Try
+        End Using
+    End Sub
+
+    Private Shared Function All(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(All(x)))
+    End Function
+End Class
