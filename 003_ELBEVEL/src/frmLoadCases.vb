@@ -158,10 +158,12 @@ Public Class frmLoadCases
 
     ''' <summary>
     ''' Removes the same index from the expression list and from every load case's values so the
-    ''' parallel lists stay aligned with the grid rows.
+    ''' parallel lists stay aligned with the grid rows. Rows cleared while the form is disposed
+    ''' (Mono raises this then) are no deletions.
     ''' </summary>
     Private Sub dgvLoadCases_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles dgvLoadCases.RowsRemoved
         Try
+            If Disposing Then Exit Sub
             Dim index As Integer = e.RowIndex
             CMod.expressionInfos.RemoveAt(index)
             For Each lc As LoadCase In CMod.loadCases

@@ -151,6 +151,107 @@ Public Class JobsPropsTests
         Assert.Equal(0.5, CDbl(GlbApplication.appInfo.valueRanges.lengthMin))
     End Sub
 
+
+    <Fact>
+    Public Sub J65_MixtureFromTheMixPanel()
+        Directory.CreateDirectory(GetFluidsPath() & "nist")
+        File.WriteAllText(GetFluidsPath() & "nist\WATER.FLD", "")
+        File.WriteAllText(GetFluidsPath() & "nist\ETHANOL.FLD", "")
+        Dim prt As Part = AddPart("Fluid")
+        prt.ShowForm()
+        Dim sel As ctlFluidSelect = All(Docked("Set Fluid")).OfType(Of ctlFluidSelect).Single()
+        Dim mix As ctlFluidMix = sel.CtlFluidMix1
+        Shown(Sub()
+                  sel.rdbMixture.Checked = True
+                  For Each f In {"WATER", "ETHANOL"}
+                      mix.treeLibFluids.SelectedNode = mix.treeLibFluids.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = f)
+                      mix.txtPercent.Text = If(f = "WATER", "30", "10")
+                      mix.btnAdd.PerformClick()
+                  Next
+                  sel.btnSelectMixtureFluid.PerformClick()
+              End Sub)
+        Assert.Equal({"WATER ETHANOL", "3", "75 ""WATER.FLD"" 25 ""ETHANOL.FLD"""}, {prt.getUserProp("Fluid").value, prt.getUserProp("Type").value, prt.getUserProp("File_Name").value})
+    End Sub
+
+    <Fact>
+    Public Sub J66_FluidsEditorModifiesFluid()
+        If Not Util.ObjectExistsInList("Oil", GlbInterfaceSetup.iSetup.fluids) Then
+            With GlbInterfaceSetup.iSetup.units
+                Call New GlbFluid.Fluid().create_fluid("Oil", "[0 900 2000 2000 0.15 0.1 0]", .temperatureUnits(0), .densityUnits(0), .specificHeatUnits(0), .specificHeatUnits(0), .conductivityUnits(0), .viscosityUnits(0), .temperatureUnits(0), "0", .specificHeatUnits(0))
+            End With
+        End If
+        frm.FluidsToolStripMenuItem.PerformClick()
+        Dim f As frmFluid = Global.ELBEVEL.My.MyProject.Forms.frmFluid
+        f.rdbModify.Checked = True
+        f.cboFluid.SelectedItem = GlbFluid.Fluid.getFluidFromName("Oil")
+        f.dgvFluidProps.Item(1, 0).Value = "850"
+        f.btnApply.PerformClick()
+        f.Close()
+        Assert.Equal(850.0F, GlbFluid.Fluid.getFluidFromName("Oil").fluidProps(0).rho)
+        Assert.Contains("850", File.ReadAllText(GetDocumentsPath() & "Globals.xml"))
+    End Sub
+
+    <Fact>
+    Public Sub J67_MaterialsEditorCreatesMaterialFile()
+        Dim name As String = "mat" & Guid.NewGuid.ToString("N").Substring(0, 6)
+        frm.MaterialsToolStripMenuItem1.PerformClick()
+        Dim f As frmMaterial = Global.ELBEVEL.My.MyProject.Forms.frmMaterial
+        f.txtName.Text = name
+        f.rdbConstant.Checked = True
+        f.txtRho.Text = "2700" : f.txtSpecificHeat.Text = "900" : f.txtK.Text = "200"
+        f.btnApply.PerformClick()
+        f.Close()
+        Dim m As GlbMaterial.Material = GlbInterfaceSetup.iSetup.materials.Last()
+        Assert.Equal({name, "2700", "200"}, {m.Name, CStr(m.Rho), CStr(m.TempDepProps(0).K)})
+        Assert.True(File.Exists(GetMaterialsPath() & name & ".matl"))
+    End Sub
+
+    <Fact>
+    Public Sub J69_LoadCasesVariableWithParametricValue()
+        frm.LoadCasesToolStripMenuItem.PerformClick()
+        Dim f As frmLoadCases = Global.ELBEVEL.My.MyProject.Forms.frmLoadCases
+        f.txtAddVariable.Text = "q1"
+        f.btnAddVariable.PerformClick()
+        f.dgvLoadCases.CurrentCell = f.dgvLoadCases.Item(1, 0)
+        f.btnParametric.PerformClick()
+        Dim par As ctlParametric = Application.OpenForms.OfType(Of ADSimForm).Last().Controls.OfType(Of ctlParametric).Single()
+        par.txtLowValue.Text = "1" : par.txtHighValue.Text = "5" : par.txtInterSteps.Text = "3"
+        par.btnApply.PerformClick()
+        par.btnClose.PerformClick()
+        f.btnSaveValues.PerformClick()
+        f.Close()
+        Assert.Equal("Run1", GlbMain.CMod.loadCases.Single().name)
+        Assert.Equal("q1", GlbMain.CMod.expressionInfos.Single().name)
+        Assert.Equal("$PARA#1#5#3", GlbMain.CMod.loadCases(0).values(0))
+    End Sub
+
+    <Fact>
+    Public Sub J74_AdvancedParametersWriteModelVariables()
+        ' ShowModelParameters shows this control in a modal form; the form is shown here without waiting.
+        Dim ctl As New ctlModel
+        Using host As New Form
+            host.Controls.Add(ctl)
+            host.Show()
+            Dim row As DataGridViewRow = ctl.DataGridView1.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = "Gravity")
+            row.Cells(1).Value = "3.7"
+            ctl.btnApply.PerformClick()
+        End Using
+        Assert.Equal(3.7F, GlbMain.CMod.modelVariables.Gravity)
+    End Sub
+
+    <Fact>
+    Public Sub J77_ModelListViewRowPerFlowBar()
+        Dim dir As String = Path.GetDirectoryName(GlbMain.CMod.fileName.Replace("\", "/")).Replace("/", "\")
+        Dim bar As New Part(PartTypes.BaseTypeCreator.Create_FlowBar(dir & "\flowbar" & Guid.NewGuid.ToString("N") & ".adpt", False))
+        Util.AddPart(bar)
+        AddPart("SetTemperature")
+        frm.ModelListViewToolStripMenuItem.PerformClick()
+        Dim lv As ListView = Nothing
+        Shown(Sub() lv = All(Docked("Model Listview")).OfType(Of ListView).Single())
+        Assert.Equal(bar.GlobalKey, lv.Items.Cast(Of ListViewItem).Single().Text)
+        Assert.Equal(lv.Columns.Count, lv.Items(0).SubItems.Count)
+    End Sub
+
     ' Buttons click only while shown: the dock panel is lent to a shown form.
     Private Sub Shown(ByVal act As Action)
         Using host As New Form
