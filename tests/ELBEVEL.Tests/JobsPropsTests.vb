@@ -252,6 +252,29 @@ Public Class JobsPropsTests
         Assert.Equal(lv.Columns.Count, lv.Items(0).SubItems.Count)
     End Sub
 
+
+    <Fact>
+    Public Sub J70_CalculatorButtonOfPropertiesFormDocksCalculator()
+        Dim prt As Part = AddPart("SetTemperature")
+        prt.setUserPropVal("Temperature", "7")
+        prt.ShowForm()
+        Dim dck As DockContent = DockManager.UserPropsDockCont
+        Shown(Sub() All(dck).OfType(Of Button).First(Function(b) b.Image IsNot Nothing).PerformClick())
+        Assert.NotNull(Docked("Calculator"))
+        Assert.Same(All(dck).OfType(Of TextBox).First(), GlbForms.currentCalc.txtValue)
+        Assert.Equal("7", GlbForms.currentCalc.expression.Text)
+    End Sub
+
+    ' The ribbon's unit gallery converts the ambient box with this, then lists the presets in the new unit.
+    <Fact>
+    Public Sub J72_AmbientUnitChangeConvertsTheBox()
+        Dim c = GlbUnit.Unit.getUnit("Celsius", "temperature"), f = GlbUnit.Unit.getUnit("Fahrenheit", "temperature")
+        Dim txt As String = "20"
+        Util.Convert_Value_From_Unit_AtoB(txt, c, f)
+        Assert.Equal(68.0, CDbl(txt), 3)
+        Assert.Equal(-40.0F, Util.Get_Value_From_SI(-40.0F, f), 3)
+    End Sub
+
     ' Buttons click only while shown: the dock panel is lent to a shown form.
     Private Sub Shown(ByVal act As Action)
         Using host As New Form
