@@ -61,7 +61,7 @@ Public Class frmLoadCases
             ' The same list is passed to AddLoadCase, so the new load case holds exactly what its
             ' column shows. When unchecked, Nothing is passed.
             If chkCopyFromDefaultLC.Checked AndAlso dgvLoadCases.Columns.Count > 0 Then
-                Dim dgvColumn As DataGridViewColumn = dgvLoadCases.Columns(0)
+                Dim dgvColumn As DataGridViewColumn = dgvLoadCases.Columns(1) ' column 0 is the Type column
                 lastColumn = New List(Of String)
                 Dim val As String
                 For i As Integer = 0 To dgvLoadCases.RowCount - 1

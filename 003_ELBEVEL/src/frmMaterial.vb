@@ -153,6 +153,8 @@ Public Class frmMaterial
                 Util.setCboUnitFromUnitAndUnitList(cboDensityUnits, m.unitRho, iSetup.units.densityUnits)
                 Util.setCboUnitFromUnitAndUnitList(cboCpUnitsVar, m.unitCp, iSetup.units.specificHeatUnits)
                 Util.setCboUnitFromUnitAndUnitList(cboKUnitsVar, m.unitK, iSetup.units.conductivityUnits)
+                Util.setCboUnitFromUnitAndUnitList(cboCpUnitsCns, m.unitCp, iSetup.units.specificHeatUnits)
+                Util.setCboUnitFromUnitAndUnitList(cboKUnitsCns, m.unitK, iSetup.units.conductivityUnits)
                 Util.setCboUnitFromUnitAndUnitList(cboTempUnits, m.unitTemp, iSetup.units.temperatureUnits)
             End If
         Catch ex As Exception

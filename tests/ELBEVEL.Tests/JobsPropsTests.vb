@@ -206,6 +206,22 @@ Public Class JobsPropsTests
         Assert.True(File.Exists(GetMaterialsPath() & name & ".matl"))
     End Sub
 
+
+    <Fact>
+    Public Sub ModifyingConstantMaterialKeepsItsUnits()
+        Dim m As New GlbMaterial.Material
+        With GlbInterfaceSetup.iSetup.units
+            m.create_material("c" & Guid.NewGuid.ToString("N").Substring(0, 6), 0, "1000", "", "[0 0.2 5]", .densityUnits(0), GlbUnit.Unit.getUnit("Btu_per_lb_F", "specific_heat"), .conductivityUnits(0), Nothing, False)
+        End With
+        frm.MaterialsToolStripMenuItem1.PerformClick()
+        Dim f As frmMaterial = Global.ELBEVEL.My.MyProject.Forms.frmMaterial
+        f.rdbModify.Checked = True
+        f.cboMat.SelectedItem = m
+        f.btnApply.PerformClick()
+        f.Close()
+        Assert.Equal("Btu_per_lb_F", m.unitCp.name)
+    End Sub
+
     <Fact>
     Public Sub J69_LoadCasesVariableWithParametricValue()
         frm.LoadCasesToolStripMenuItem.PerformClick()
@@ -223,6 +239,20 @@ Public Class JobsPropsTests
         Assert.Equal("Run1", GlbMain.CMod.loadCases.Single().name)
         Assert.Equal("q1", GlbMain.CMod.expressionInfos.Single().name)
         Assert.Equal("$PARA#1#5#3", GlbMain.CMod.loadCases(0).values(0))
+    End Sub
+
+
+    <Fact>
+    Public Sub NewLoadCaseCopiesTheFirstLoadCaseValues()
+        GlbVariation.AddExpression("q2")
+        frm.LoadCasesToolStripMenuItem.PerformClick()
+        Dim f As frmLoadCases = Global.ELBEVEL.My.MyProject.Forms.frmLoadCases
+        f.setCell(1, 0, "5")
+        f.chkCopyFromDefaultLC.Checked = True
+        f.txtNewLoadCase.Text = "Run2"
+        f.btnAddLoadCase.PerformClick()
+        f.Close()
+        Assert.Equal("5", GlbMain.CMod.loadCases.Single(Function(l) l.name = "Run2").values.Single())
     End Sub
 
     <Fact>
