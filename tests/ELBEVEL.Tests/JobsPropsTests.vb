@@ -5,6 +5,10 @@ Imports ELBEVEL.GlbParts
 Imports ELBEVEL.GlbUtility
 Imports ELBEVEL.GlbDocks
 
+''' <summary>
+''' Properties, fluids, materials, tables, load cases and model parameters, each started where a user
+''' starts it (menu item, canvas menu, properties form) on the never-shown main form with a new model.
+''' </summary>
 Public Class JobsPropsTests
     Private ReadOnly frm As formSystemDisplay
 
@@ -35,8 +39,8 @@ Public Class JobsPropsTests
         Dim ok As Button = All(dck).OfType(Of Button).First(Function(b) b.Text = "OK")
         Shown(Sub() ok.PerformClick())
         Assert.Equal("42", prt.getUserProp("Temperature").value)
+        Assert.Null(DockManager.UserPropsDockCont)
     End Sub
-
 
     <Fact>
     Public Sub J63_SolverPropertiesShowEvaluatedValue()
