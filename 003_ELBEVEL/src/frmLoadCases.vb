@@ -61,7 +61,7 @@ Public Class frmLoadCases
             ' The same list is passed to AddLoadCase, so the new load case holds exactly what its
             ' column shows. When unchecked, Nothing is passed.
             If chkCopyFromDefaultLC.Checked AndAlso dgvLoadCases.Columns.Count > 0 Then
-                Dim dgvColumn As DataGridViewColumn = dgvLoadCases.Columns(0)
+                Dim dgvColumn As DataGridViewColumn = dgvLoadCases.Columns(1) ' column 0 is the Type column
                 lastColumn = New List(Of String)
                 Dim val As String
                 For i As Integer = 0 To dgvLoadCases.RowCount - 1
@@ -158,10 +158,12 @@ Public Class frmLoadCases
 
     ''' <summary>
     ''' Removes the same index from the expression list and from every load case's values so the
-    ''' parallel lists stay aligned with the grid rows.
+    ''' parallel lists stay aligned with the grid rows. Rows cleared while the form is disposed
+    ''' (Mono raises this then) are no deletions.
     ''' </summary>
     Private Sub dgvLoadCases_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles dgvLoadCases.RowsRemoved
         Try
+            If Disposing Then Exit Sub
             Dim index As Integer = e.RowIndex
             CMod.expressionInfos.RemoveAt(index)
             For Each lc As LoadCase In CMod.loadCases
