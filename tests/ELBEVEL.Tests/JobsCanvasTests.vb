@@ -1,0 +1,240 @@
+Imports System.Drawing
+Imports System.Reflection
+Imports System.Threading.Tasks
+Imports System.Windows.Forms
+Imports ELBEVEL
+Imports ELBEVEL.GlbParts
+Imports ELBEVEL.GlbConnections
+
+''' <summary>
+''' The canvas jobs, driven through the full model window's own mouse, key and drop handlers on a
+''' new model, with the default part types in the library.
+''' </summary>
+Public Class JobsCanvasTests
+    Private ReadOnly frm As formSystemDisplay
+    Private ReadOnly dw As ctlDrawWindow
+
+    ''' <summary>
+    ''' The main form is never shown; its dock panel shows in a form of the test, so that docks
+    ''' close as on screen (a dock that never showed is disposed without its closing events).
+    ''' </summary>
+    Private Shared host As Form
+
+    Public Sub New()
+        frm = StartProgram()
+        If host Is Nothing Then
+            host = New Form With {.Size = New Size(1000, 800)}
+            host.Controls.Add(frm.DockPanel1)
+            host.Show()
+        End If
+        If Not GlbInterfaceSetup.iSetup.partTypes.Any(Function(t) t.Name = "flowbar") Then
+            frm.CreateDefaultParts()
+            GlbLoadSave.LoadParts()
+        End If
+        ' What New Model runs after its file dialog.
+        GlbMain.NewModel()
+        GlbDraw.currDraw.ClearDrawingWindow()
+        frm.ShowFullModelWindow()
+        dw = GlbMain.DrawWindow
+    End Sub
+
+    Private Sub Fire(ByVal handler As String, ByVal e As EventArgs)
+        GetType(ctlDrawWindow).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dw, {dw, e})
+    End Sub
+    Private Sub Mouse(ByVal what As String, ByVal x As Integer, ByVal y As Integer, Optional ByVal btn As MouseButtons = MouseButtons.Left)
+        Fire("picbox_Mouse" & what, New MouseEventArgs(btn, 1, x, y, 0))
+    End Sub
+    Private Sub Drag(ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer)
+        Mouse("Down", x1, y1)
+        Mouse("Move", x2, y2)
+        Mouse("Up", x2, y2)
+    End Sub
+    ''' <summary>Drops a library item with the cursor at (x, y) of the canvas.</summary>
+    Private Function Drop(ByVal name As String, ByVal x As Integer, ByVal y As Integer) As Part
+        Dim key As String = GlbInterfaceSetup.iSetup.partTypes.First(Function(t) t.Name = name).id
+        Dim data As New DataObject(DataFormats.Text, key)
+        Cursor.Position = dw.PointToScreen(New Point(x, y))
+        Dim e As New DragEventArgs(data, 0, x, y, DragDropEffects.All, DragDropEffects.None)
+        Fire("ctlDrawWindow_DragEnter", e)
+        Assert.Equal(DragDropEffects.Move, e.Effect)
+        Fire("ctlDrawWindow_DragDrop", e)
+        Return GlbMain.CMod.getCurrWindowParts.LastOrDefault
+    End Function
+    ''' <summary>Answers the program's Yes/No question with its default button while act runs.</summary>
+    Private Shared Sub Answering(ByVal act As Action)
+        Dim done As Boolean = False
+        Dim t As Task = Task.Run(Sub()
+                                     Do Until done
+                                         Threading.Thread.Sleep(700)
+                                         If Not done Then Process.Start("xdotool", "key Return").WaitForExit()
+                                     Loop
+                                 End Sub)
+        act()
+        done = True
+        t.Wait()
+    End Sub
+
+    Private Shared Function Icon(ByVal prt As Part) As Part.GraphicalIcon
+        Return CType(prt.graphicRep, Part.GraphicalIcon)
+    End Function
+
+    <Fact>
+    Public Sub J23J24DropPlacesPartsAndNode()
+        Dim ep As Part = Drop("endpoint", 100, 100)
+        Dim fb As Part = Drop("flowbar", 300, 100)
+        Drop("ConnectionNode", 200, 200)
+        ' An icon's corner 20 px above and left of the cursor, a line centred on it, a node under it.
+        Assert.Equal(New Point(79, 79), Icon(ep).getRect.Location)
+        Assert.Equal({New Point(249, 99), New Point(349, 99)}, fb.getPoints())
+        Dim nd As FlowCnxNode = Assert.Single(GlbMain.CMod.getCurrWindowNodes)
+        Assert.Equal({199, 199}, {nd.XReal, nd.YReal})
+        Assert.Equal("Create New Part - " & fb.Key, frm.ToolStripStatusLabel1.Text)
+    End Sub
+
+    <Fact>
+    Public Sub J25ClickAndRubberBandSelect()
+        Dim ep As Part = Drop("endpoint", 100, 100)
+        Dim fb As Part = Drop("flowbar", 300, 100)
+        Drop("endpoint", 100, 300)
+        Mouse("Down", 85, 90) : Mouse("Up", 85, 90)
+        Assert.Same(ep, dw.draw.partSelected)
+        Drag(60, 60, 400, 150)
+        Assert.Equal({ep, fb}, dw.draw.lstPartsSelected)
+    End Sub
+
+    <Fact>
+    Public Sub J26DragMovesAndArrowNudges()
+        Dim ep As Part = Drop("endpoint", 100, 100)
+        Drag(85, 90, 125, 110)
+        Assert.Equal(New Point(119, 99), Icon(ep).getRect.Location)
+        Fire("ctlDrawWindow_KeyUp", New KeyEventArgs(Keys.Right))
+        Fire("ctlDrawWindow_KeyUp", New KeyEventArgs(Keys.Up))
+        Assert.Equal(New Point(120, 98), Icon(ep).getRect.Location)
+    End Sub
+
+    <Fact>
+    Public Sub J27J30ConnectPortsDirectlyOrThroughDefaultPipe()
+        Dim ep As Part = Drop("endpoint", 100, 100)
+        Dim fb As Part = Drop("flowbar", 300, 100)
+        Drag(100, 100, 250, 100)
+        Assert.Same(fb.lstFlowCnxPts(0), ep.lstFlowCnxPts(0).cnxFlowPt)
+        Assert.Same(ep.lstFlowCnxPts(0), fb.lstFlowCnxPts(0).cnxFlowPt)
+        ' With a default pipe, two icons are joined by a new pipe part.
+        Dim ep2 As Part = Drop("endpoint", 100, 300)
+        Dim ep3 As Part = Drop("endpoint", 300, 300)
+        GlbInterfaceSetup.iSetup.defaultPipe = fb.prtTypeKey
+        Try
+            Drag(100, 300, 300, 300)
+        Finally
+            GlbInterfaceSetup.iSetup.defaultPipe = ""
+        End Try
+        Dim pipe As Part = GlbMain.CMod.getCurrWindowParts.Last
+        Assert.Equal(4, GlbMain.CMod.getCurrWindowParts.IndexOf(pipe))
+        Assert.Same(ep2.lstFlowCnxPts(0), pipe.lstFlowCnxPts(0).cnxFlowPt)
+        Assert.Same(ep3.lstFlowCnxPts(0), pipe.lstFlowCnxPts(1).cnxFlowPt)
+    End Sub
+
+    <Fact>
+    Public Sub J28NodeStartsLinkOnlyInConnectionMode()
+        Drop("ConnectionNode", 101, 101)
+        Dim ep As Part = Drop("endpoint", 300, 100)
+        Dim nd As FlowCnxNode = GlbMain.CMod.getCurrWindowNodes.Single
+        dw.draw.changeConnectionMode(False)
+        dw.draw.changeMovePipesMode(True)
+        Drag(100, 100, 300, 100)
+        Assert.Empty(nd.flowCnxPts)
+        dw.draw.changeConnectionMode(True)
+        dw.draw.changeMovePipesMode(False)
+        Drag(100, 100, 300, 100)
+        Assert.Same(nd, ep.lstFlowCnxPts(0).cnxFlowNode)
+    End Sub
+
+    <Fact>
+    Public Sub J31DeleteKeyDeletesSelectedPartAfterYes()
+        Dim ep As Part = Drop("endpoint", 100, 100)
+        Mouse("Down", 85, 90) : Mouse("Up", 85, 90)
+        Answering(Sub() Fire("ctlDrawWindow_KeyUp", New KeyEventArgs(Keys.Delete)))
+        Assert.Empty(GlbMain.CMod.getCurrWindowParts)
+    End Sub
+
+    <Fact>
+    Public Sub J32J33J34ContextMenuOnConnectedPort()
+        Dim ep As Part = Drop("endpoint", 100, 100)
+        Dim fb As Part = Drop("flowbar", 300, 100)
+        Drag(100, 100, 250, 100)
+        Mouse("Down", 100, 100, MouseButtons.Right)
+        Assert.True(dw.InsertCnxNodeToolStripMenuItem.Visible)
+        dw.InsertCnxNodeToolStripMenuItem.PerformClick()
+        Dim nd As FlowCnxNode = GlbMain.CMod.getCurrWindowNodes.Single
+        Assert.Same(nd, ep.lstFlowCnxPts(0).cnxFlowNode)
+        Assert.Same(nd, fb.lstFlowCnxPts(0).cnxFlowNode)
+        Mouse("Down", nd.XReal, nd.YReal, MouseButtons.Right)
+        Assert.Same(nd, dw.draw.cnxSelected)
+        dw.SetPressureRefToolStripMenuItem.PerformClick()
+        dw.LinkToExternalNodeToolStripMenuItem.PerformClick()
+        Dim parts As List(Of Part) = GlbMain.CMod.getCurrWindowParts
+        Assert.Equal({"SetPressureRef", "LinkToExternalNode"}, parts.Skip(2).Select(Function(p) p.prtTypeKey))
+        Assert.Same(nd, parts(2).lstFlowCnxPts(0).cnxFlowNode)
+    End Sub
+
+    <Fact>
+    Public Sub J36RotateAndMirrorFromContextMenu()
+        Dim fb As Part = Drop("flowbar", 300, 100)
+        Mouse("Down", 300, 100, MouseButtons.Right)
+        Assert.True(dw.Rotate90DegreesToolStripMenuItem.Visible)
+        dw.Rotate90DegreesToolStripMenuItem.PerformClick()
+        Dim pts As Point() = fb.getPoints().ToArray
+        Assert.Equal(pts(0).X, pts(1).X)
+        dw.MirrorYToolStripMenuItem.PerformClick()
+        Assert.Equal(pts.Reverse, fb.getPoints())
+    End Sub
+
+    <Fact>
+    Public Sub J37AlignLeftsAndTops()
+        Dim a As Part = Drop("endpoint", 100, 100), b As Part = Drop("endpoint", 160, 300)
+        Drag(60, 60, 400, 400)
+        frm.AlignLeftsToolStripMenuItem.PerformClick()
+        frm.AlignTopsToolStripMenuItem.PerformClick()
+        Assert.Equal(Icon(a).getRect.Location, Icon(b).getRect.Location)
+    End Sub
+
+    <Fact>
+    Public Sub J38DragRightHandleWidensCanvas()
+        Dim w As Integer = GlbMain.CMod.modelVariables.CanvasWidth
+        Fire("pnlResizeRight_MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 3, 3, 0))
+        Fire("pnlResizeRight_MouseMove", New MouseEventArgs(MouseButtons.Left, 1, 53, 3, 0))
+        Fire("pnlResizeRight_MouseUp", New MouseEventArgs(MouseButtons.Left, 1, 3, 3, 0))
+        Assert.Equal(w + 50, GlbMain.CMod.modelVariables.CanvasWidth)
+        Assert.Equal(w + 50, dw.picbox.Image.Width)
+    End Sub
+
+    <Fact>
+    Public Sub ZoomInScalesCanvasAndHits()
+        Dim ep As Part = Drop("endpoint", 100, 100)
+        frm.ZoomInToolStripMenuItem.PerformClick()
+        Assert.Equal(1.1F, dw.draw.zoomScale, 3)
+        Mouse("Down", 125, 125) : Mouse("Up", 125, 125)
+        Assert.Same(ep, dw.draw.partSelected)
+        frm.ResetZoomToolStripMenuItem1.PerformClick()
+        Assert.Equal(1.0F, dw.draw.zoomScale)
+    End Sub
+
+    <Fact>
+    Public Sub J40BackgroundImageIsDrawn()
+        Dim img As String = Path.Combine(Path.GetTempPath(), "bk" & Guid.NewGuid.ToString("N") & ".png")
+        Using bmp As New Bitmap(10, 10)
+            bmp.SetPixel(5, 5, Color.Red)
+            bmp.Save(img)
+        End Using
+        frm.BackgroundImageToolStripMenuItem.PerformClick()
+        With Global.ELBEVEL.My.MyProject.Forms.frmBackImage
+            .txtFile.Text = img
+            .nudX.Value = 20 : .nudY.Value = 30 : .nudWidth.Value = 10 : .nudHeight.Value = 10
+            .btnApply.PerformClick()
+        End With
+        Assert.Equal({20, 30}, {GlbMain.CMod.backImg.xLoc, GlbMain.CMod.backImg.yLoc})
+        Assert.Equal(Color.Red.ToArgb, CType(dw.picbox.BackgroundImage, Bitmap).GetPixel(25, 35).ToArgb)
+    End Sub
+
+'SCRATCH
+End Class
