@@ -42,6 +42,7 @@ Module GlbMain
    ''' </summary>
    Public Sub NewModel()
       _CurrentDCT = New GlbModel.Model
+      FullModelDraw = Nothing
       DrawWindow.SetToFullModel()
       Util.SetModifyingObject(Nothing)
       currDraw.Clear_Selected()

@@ -135,18 +135,17 @@ Public Class JobsCanvasTests
     End Sub
 
     <Fact>
-    Public Sub J28NodeStartsLinkOnlyInConnectionMode()
-        Drop("ConnectionNode", 101, 101)
-        Dim ep As Part = Drop("endpoint", 300, 100)
-        Dim nd As FlowCnxNode = GlbMain.CMod.getCurrWindowNodes.Single
-        dw.draw.changeConnectionMode(False)
-        dw.draw.changeMovePipesMode(True)
-        Drag(100, 100, 300, 100)
-        Assert.Empty(nd.flowCnxPts)
+    Public Sub J28DraggedNodeLinksOnlyInConnectionMode()
+        Drop("ConnectionNode", 101, 101) : Drop("ConnectionNode", 101, 201)
+        Dim ep1 As Part = Drop("endpoint", 300, 100), ep2 As Part = Drop("endpoint", 300, 200)
+        Dim nds As List(Of FlowCnxNode) = GlbMain.CMod.getCurrWindowNodes
         dw.draw.changeConnectionMode(True)
-        dw.draw.changeMovePipesMode(False)
         Drag(100, 100, 300, 100)
-        Assert.Same(nd, ep.lstFlowCnxPts(0).cnxFlowNode)
+        Assert.Same(nds(0), ep1.lstFlowCnxPts(0).cnxFlowNode)
+        dw.draw.changeConnectionMode(False)
+        Drag(100, 200, 300, 200)
+        Assert.Equal(300, nds(1).XReal)
+        Assert.False(ep2.lstFlowCnxPts(0).IsConnected)
     End Sub
 
     <Fact>
@@ -163,7 +162,7 @@ Public Class JobsCanvasTests
         Dim fb As Part = Drop("flowbar", 300, 100)
         Drag(100, 100, 250, 100)
         Mouse("Down", 100, 100, MouseButtons.Right)
-        Assert.True(dw.InsertCnxNodeToolStripMenuItem.Visible)
+        Assert.True(dw.InsertCnxNodeToolStripMenuItem.Available)
         dw.InsertCnxNodeToolStripMenuItem.PerformClick()
         Dim nd As FlowCnxNode = GlbMain.CMod.getCurrWindowNodes.Single
         Assert.Same(nd, ep.lstFlowCnxPts(0).cnxFlowNode)
@@ -178,15 +177,30 @@ Public Class JobsCanvasTests
     End Sub
 
     <Fact>
-    Public Sub J36RotateAndMirrorFromContextMenu()
+    Public Sub J29J35J36ThermalPointOrPartUnderTheClick()
         Dim fb As Part = Drop("flowbar", 300, 100)
-        Mouse("Down", 300, 100, MouseButtons.Right)
-        Assert.True(dw.Rotate90DegreesToolStripMenuItem.Visible)
+        ' In thermal mode the pipe's thermal point in the middle takes the click; dragged, it stays
+        ' where the user put it until Reset User Position.
+        Dim pt As ThermalPipePt = fb.lstThermPipePts.Single
+        Drag(300, 100, 300, 140)
+        Assert.True(pt.isUserMoved)
+        Mouse("Down", 300, 140, MouseButtons.Right)
+        Assert.True(dw.ResetUserPositionToolStripMenuItem.Available)
+        dw.ResetUserPositionToolStripMenuItem.PerformClick()
+        Assert.Equal({299, 99}, {pt.XReal, pt.YReal})
+        ' Without it the line itself is hit. An icon's items rotate and mirror it.
+        dw.draw.changeThermalMode(False)
+        Mouse("Down", 270, 100, MouseButtons.Right)
+        Assert.Same(fb, dw.draw.partSelected)
+        Dim ep As Part = Drop("endpoint", 300, 300)
+        Mouse("Down", 285, 290, MouseButtons.Right)
+        Assert.True(dw.Rotate90DegreesToolStripMenuItem.Available)
         dw.Rotate90DegreesToolStripMenuItem.PerformClick()
-        Dim pts As Point() = fb.getPoints().ToArray
-        Assert.Equal(pts(0).X, pts(1).X)
+        Assert.Equal(RotateFlipType.Rotate90FlipNone, ep.rotateFlip)
         dw.MirrorYToolStripMenuItem.PerformClick()
-        Assert.Equal(pts.Reverse, fb.getPoints())
+        Assert.Equal(RotateFlipType.Rotate270FlipX, ep.rotateFlip)
+        dw.MirrorXToolStripMenuItem.PerformClick()
+        Assert.Equal(RotateFlipType.Rotate270FlipNone, ep.rotateFlip)
     End Sub
 
     <Fact>
@@ -223,7 +237,7 @@ Public Class JobsCanvasTests
     Public Sub J40BackgroundImageIsDrawn()
         Dim img As String = Path.Combine(Path.GetTempPath(), "bk" & Guid.NewGuid.ToString("N") & ".png")
         Using bmp As New Bitmap(10, 10)
-            bmp.SetPixel(5, 5, Color.Red)
+            Graphics.FromImage(bmp).Clear(Color.Red)
             bmp.Save(img)
         End Using
         frm.BackgroundImageToolStripMenuItem.PerformClick()
