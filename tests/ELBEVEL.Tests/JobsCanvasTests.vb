@@ -250,5 +250,36 @@ Public Class JobsCanvasTests
         Assert.Equal(Color.Red.ToArgb, CType(dw.picbox.BackgroundImage, Bitmap).GetPixel(25, 35).ToArgb)
     End Sub
 
-'SCRATCH
+    <Fact>
+    Public Sub J39PortRadiusAndGridTolerance()
+        Dim ep As Part = Drop("endpoint", 100, 100)
+        ' A press 6 px off the port is the icon with the default radius, the port with radius 8.
+        Dim r As Integer = GlbApplication.appInfo.portRadius
+        GlbApplication.appInfo.portRadius = 8
+        Try
+            Mouse("Down", 106, 100) : Mouse("Up", 106, 100)
+            Assert.Same(ep.lstFlowCnxPts(0), dw.draw.cnxSelected)
+        Finally
+            GlbApplication.appInfo.portRadius = r
+        End Try
+        ' A dragged node lands on the grid.
+        GlbMain.CMod.modelVariables.GridTolerance = 10
+        Drop("ConnectionNode", 201, 201)
+        Drag(200, 200, 213, 226)
+        Dim nd As FlowCnxNode = GlbMain.CMod.getCurrWindowNodes.Single
+        Assert.Equal({210, 230}, {nd.XReal, nd.YReal})
+    End Sub
+
+    <Fact>
+    Public Sub J42J43OpenTypeDefinitionAndElectroFloItem()
+        Dim ep As Part = Drop("endpoint", 100, 100)
+        Mouse("Down", 85, 90, MouseButtons.Right)
+        dw.OpenTypeDefinitionToolStripMenuItem.PerformClick()
+        Assert.IsType(Of ctlRegularPart)(GlbDocks.drawWindows.GetDock(ep.GlobalKey).Controls(0))
+        ' "Open ElectroFlo Model" shows only for a type made from an ElectroFlo model.
+        Assert.False(dw.OpenElectroFloModelToolStripMenuItem.Available)
+        ep.partTypeLink.GetDPT.electrofloInfo = New DynaPartType.ElectroFloInformation("m.eflo")
+        Mouse("Down", 85, 90, MouseButtons.Right)
+        Assert.True(dw.OpenElectroFloModelToolStripMenuItem.Available)
+    End Sub
 End Class
