@@ -53,9 +53,10 @@ Public Class OnlineTests
         Finally
             server.Stop()
         End Try
-        Dim pnl As New ctlPartLibraryPanelTree
-        pnl.LoadLibraryParts()
-        Assert.Contains("valve", pnl.ListView1.Items.Cast(Of System.Windows.Forms.ListViewItem).Select(Function(i) i.Text))
+        ' The library as Download Parts reloads it.
+        GlbLoadSave.ClearParts()
+        GlbLoadSave.LoadParts()
+        Assert.Contains("valve", StartProgram().pnlPartReps.ListView1.Items.Cast(Of System.Windows.Forms.ListViewItem).Select(Function(i) i.Text))
     End Sub
 
     <Fact>
