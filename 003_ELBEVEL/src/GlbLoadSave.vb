@@ -974,6 +974,7 @@ Public Module GlbLoadSave
             End Try
             mdl.fileName = filename
             DoCmd("Saved", False)
+            undo.savedSinceLastCmd = True
         Else
             DoCmd("Saving Failed. Make sure file is not open in another application, backup your '.cmod' file", True)
         End If

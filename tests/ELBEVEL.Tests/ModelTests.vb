@@ -4,10 +4,8 @@ Imports ELBEVEL.GlbConnections
 
 ''' <summary>
 ''' The model behind the licence check: a new model with two boundary parts joined at a node, saved
-''' to .adfl and read back, complex parts, removal, undo snapshots and the drawing extents. The main
-''' form cannot be made here (its ribbon host needs WindowsFormsIntegration), so the steps of
-''' SaveModel and OpenModel that only write its status line or redraw it are left out; parts use
-''' the built-in types, which need no type file (writing one also reports to the status line).
+''' to .adfl and read back through SaveModel and OpenModel, complex parts, removal, undo snapshots and
+''' the drawing extents. Parts use the built-in types, which need no type file.
 ''' </summary>
 Public Class ModelTests
     Private ReadOnly dir As String
@@ -48,29 +46,12 @@ Public Class ModelTests
         Return GlbMain.CMod
     End Function
 
-    ''' <summary>
-    ''' SaveModel's steps after its status line: PreSave, XML, zip as model.aflo, PostSave.
-    ''' </summary>
-    Private Sub Save(ByVal mdl As GlbModel.Model)
-        Dim xmlFile As String = FileName("m.backup")
-        mdl.PreSave()
-        GlbLoadSave.SerializeModel(xmlFile, mdl)
-        Dim zip As System.IO.Packaging.Package = ModZip.CreateZip(mdl.fileName)
-        ModZip.Add_ModFiletoZip(zip, xmlFile, ModZip.ZipPartEnum.Model)
-        ModZip.CloseZip(zip)
-        mdl.PostSave()
-    End Sub
-
     <Fact>
     Public Sub SavedModelOpensWithSamePartsConnectionsAndVariables()
+        StartProgram()
         Dim mdl As GlbModel.Model = BuildModel()
-        Save(mdl)
-
-        ' OpenModel's steps for a model file, without the drawing.
-        Assert.Equal(GlbLoadSave.EnumSerialFileType.Model_Regular, GlbLoadSave.getSerialFileType(mdl.fileName))
-        GlbMain.CMod = GlbLoadSave.DeserializeModel(mdl.fileName)
-        GlbMain.CMod.Load(True, Nothing)
-        Dim opened As GlbModel.Model = GlbMain.CMod
+        GlbLoadSave.SaveModel(mdl.fileName, mdl)
+        Dim opened As GlbModel.Model = GlbLoadSave.OpenModel(mdl.fileName)
 
         Assert.Equal(New String() {"1", "2"}, opened.parts.Select(Function(p) p.GlobalKey).ToArray())
         Assert.Equal(GlbParts.PartTypeEnum.SetTemperature, opened.getPart("2").pType)

@@ -1,0 +1,197 @@
+Imports System.Windows.Forms
+Imports WeifenLuo.WinFormsUI.Docking
+Imports ELBEVEL
+Imports ELBEVEL.GlbParts
+Imports ELBEVEL.GlbUtility
+Imports System.Drawing
+
+''' <summary>
+''' File and model management from the File menu of the never-shown main form. Its dock panel sits in a
+''' shown form of the test, so closed docks close as in the running program; file dialogs get the path
+''' typed in (Mono's dialogs return '/' paths) and message boxes are answered with Return.
+''' </summary>
+Public Class JobsFileTests
+    Implements IDisposable
+    Private ReadOnly frm As formSystemDisplay = StartProgram()
+    Private ReadOnly host As New Form With {.Text = "JobsFile host"}
+    Private ReadOnly dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "jobsfile" & Guid.NewGuid.ToString("N"))).FullName
+
+    Public Sub New()
+        host.Controls.Add(frm.DockPanel1)
+        host.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If GlbMain.CurrDCT IsNot Nothing Then GlbUndo.undo.savedSinceLastCmd = True : frm.CloseCurrent(False)
+        frm.Controls.Add(frm.DockPanel1)
+        host.Dispose()
+    End Sub
+
+    Private Shared Function Xdo(ByVal args As String) As String
+        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim out As String = p.StandardOutput.ReadToEnd().Trim()
+            p.WaitForExit()
+            Return out
+        End Using
+    End Function
+
+    ''' <summary>Answers the next window that shows: types the text (a dialog's file name), then Return.</summary>
+    Private Sub AnswerNextWindow(Optional ByVal text As String = Nothing)
+        Dim t As New Threading.Thread(
+            Sub()
+                For i = 1 To 100
+                    Threading.Thread.Sleep(200)
+                    For Each w As String In Xdo("search --onlyvisible --name .").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                        If Xdo("getwindowname " & w) = host.Text Then Continue For
+                        Xdo("windowfocus " & w)
+                        If text IsNot Nothing Then Xdo("type --delay 10 '" & text & "'")
+                        Xdo("key Return")
+                        Return
+                    Next
+                Next
+            End Sub) With {.IsBackground = True}
+        t.Start()
+    End Sub
+
+    Private Function DockTitles() As String()
+        Return frm.DockPanel1.Contents.Select(Function(c) CType(c, DockContent).Text).ToArray()
+    End Function
+
+    ''' <summary>Closes a model just saved: Close asks nothing then (else its prompt would block).</summary>
+    Private Sub CloseSaved()
+        Assert.True(GlbUndo.undo.savedSinceLastCmd)
+        frm.CloseCurrent(False)
+    End Sub
+
+    Private Function NewModelFromMenu(ByVal name As String) As String
+        Dim file As String = dir & "/" & name
+        AnswerNextWindow(file)
+        frm.NewToolStripMenuItem.PerformClick()
+        Return file
+    End Function
+
+    ''' <summary>J10, J15, J17: a new model is written at once; a part added and Save writes it; Close shows the start page.</summary>
+    <Fact>
+    Public Sub NewModelSaveAndClose()
+        Dim file As String = NewModelFromMenu("new.adfl")
+        Assert.Equal(GlbLoadSave.EnumSerialFileType.Model_Regular, GlbLoadSave.getSerialFileType(file))
+        Assert.Equal(file, GlbMain.CMod.fileName)
+        Assert.EndsWith(file, frm.Text)
+        Assert.Contains("Full Model", DockTitles())
+        Assert.Equal(file, GlbApplication.appInfo.openedModels(0))
+
+        Util.AddPart(New Part("SetTemperature"))
+        frm.SaveToolStripMenuItem.PerformClick()
+        Assert.Single(GlbLoadSave.DeserializeModel(file).parts)
+        Assert.True(GlbUndo.undo.savedSinceLastCmd)
+        Assert.Equal(MsgBoxResult.No, frm.PromptSaveCmod())   ' J8: just saved, so no prompt
+
+        frm.CloseToolStripMenuItem.PerformClick()
+        Assert.Null(GlbMain.CurrDCT)
+        Assert.Equal({"Start Page"}, DockTitles().Distinct())
+        Assert.Equal(MsgBoxResult.No, frm.PromptSaveCmod())   ' J8: no model
+    End Sub
+
+    ''' <summary>J11: a new complex part is a component model in an .adpt; the model-only menus hide.</summary>
+    <Fact>
+    Public Sub NewComplexPart()
+        Dim file As String = dir & "/cpx.adpt"
+        AnswerNextWindow(file)
+        frm.NewComplexToolStripMenuItem.PerformClick()
+        Assert.Equal(GlbLoadSave.EnumSerialFileType.Complex, GlbLoadSave.getSerialFileType(file))
+        Assert.Equal("cpx", GlbMain.CMod.complexDefinition.Name)
+        Assert.False(frm.RunToolStripMenuItem.Visible)
+        Assert.IsType(Of ctlComplexPart)(frm.DockPanel1.Contents.Cast(Of DockContent).First(Function(d) d.Text = "Full Model").Controls(0))
+        Util.SwitchComponentMode(False)
+    End Sub
+
+    ''' <summary>J12, J14: Open reads the model back and lists it first; a recent item opens it again.</summary>
+    <Fact>
+    Public Sub OpenModelAndRecentFile()
+        Dim file As String = NewModelFromMenu("open.adfl")
+        Util.AddPart(New Part("SetTemperature"))
+        frm.SaveToolStripMenuItem.PerformClick()
+        CloseSaved()
+        GlbApplication.appInfo.AddOpenedModel(dir & "/other.adfl")
+
+        AnswerNextWindow(file)
+        frm.OpenToolStripMenuItem.PerformClick()
+        Assert.Single(GlbMain.CMod.parts)
+        Assert.True(IO.File.Exists(dir & "/open.cmod"))
+        Assert.Equal(file, GlbApplication.appInfo.openedModels(0))
+        Assert.Contains("Full Model", DockTitles())
+
+        CloseSaved()
+        frm.RecentFilesToolStripMenuItem.DropDownItems(0).PerformClick()
+        Assert.Equal(file, GlbMain.CMod.fileName)
+    End Sub
+
+    ''' <summary>J13, J2: a part file opens in the part editor (OpenFile as for a file named on the command line).</summary>
+    <Fact>
+    Public Sub OpenPartFile()
+        Dim file As String = dir & "/ep.adpt"
+        PartTypes.BaseTypeCreator.Create_Endpoint(file)
+        frm.OpenFile(file, False)
+        Assert.IsType(Of DynaPartType)(GlbMain.CurrDCT)
+        Assert.IsType(Of ctlRegularPart)(frm.DockPanel1.Contents.Cast(Of DockContent).First(Function(d) d.Text = "Full Model").Controls(0))
+    End Sub
+
+    ''' <summary>J16, J19: Save As writes the model under the new name; Save Image writes the canvas.</summary>
+    <Fact>
+    Public Sub SaveAsAndSaveImage()
+        NewModelFromMenu("first.adfl")
+        Dim file As String = dir & "/second.adfl"
+        AnswerNextWindow(file)
+        frm.SaveAsToolStripMenuItem.PerformClick()
+        Assert.Equal(file, GlbMain.CMod.fileName)
+        Assert.Equal(GlbLoadSave.EnumSerialFileType.Model_Regular, GlbLoadSave.getSerialFileType(file))
+        Assert.EndsWith(file, frm.Text)
+
+        AnswerNextWindow(dir & "/canvas.bmp")
+        frm.SaveImageToolStripMenuItem.PerformClick()
+        Using img As Image = Image.FromFile(dir & "/canvas.bmp")
+            Assert.Equal(GlbMain.DrawWindowPicBox.BackgroundImage.Size, img.Size)
+        End Using
+    End Sub
+
+    ''' <summary>J18: a recovery file is loaded and written back as the model.</summary>
+    <Fact>
+    Public Sub OpenRecoveryResavesTheModel()
+        Dim file As String = NewModelFromMenu("rec.adfl")
+        Util.AddPart(New Part("SetTemperature"))
+        GlbUndo.undo.SaveUndoFiles()
+        frm.SaveToolStripMenuItem.PerformClick()
+        CloseSaved()
+        IO.File.Delete(file)
+
+        AnswerNextWindow(dir & "/rec.cmod")
+        frm.OpenRecoveryToolStripMenuItem.PerformClick()
+        Assert.Single(GlbMain.CMod.parts)
+        Assert.Single(GlbLoadSave.DeserializeModel(file).parts)
+    End Sub
+
+    ''' <summary>J21: Save Setup writes the setup to Globals.xml.</summary>
+    <Fact>
+    Public Sub SaveSetupWritesGlobals()
+        Dim old As String = GlbInterfaceSetup.iSetup.defaultPipe
+        GlbInterfaceSetup.iSetup.defaultPipe = "pipe" & Guid.NewGuid.ToString("N")
+        frm.SaveSetupToolStripMenuItem.PerformClick()
+        Assert.Contains(GlbInterfaceSetup.iSetup.defaultPipe, IO.File.ReadAllText(GetDocumentsPath() & "Globals.xml"))
+        GlbInterfaceSetup.iSetup.defaultPipe = old
+        frm.SaveSetupToolStripMenuItem.PerformClick()
+    End Sub
+
+    ''' <summary>J22: Library Locations stores a new models folder and points the model dialogs at it.</summary>
+    <Fact>
+    Public Sub LibraryLocationsSetsModelsFolder()
+        Dim models As String = Directory.CreateDirectory(dir & "/models").FullName
+        Using lib_ As New frmLibraryLocations
+            lib_.Show()
+            lib_.txtModelsLocation.Text = models
+            lib_.btnApply.PerformClick()
+        End Using
+        Assert.Equal(models, GlbApplication.appInfo.modelsLocation)
+        Assert.Equal(models & "\", frm.OpenFileDialogModel.InitialDirectory)
+        Assert.Contains(models, IO.File.ReadAllText(GetDocumentsPath() & "appInfo.xml"))
+    End Sub
+End Class
