@@ -35,14 +35,18 @@ Public Class JobsFileTests
         End Using
     End Function
 
-    ''' <summary>Answers the next window that shows: types the text (a dialog's file name), then Return.</summary>
+    Private Shared Function VisibleWindows() As String()
+        Return Xdo("search --onlyvisible --name .").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+    End Function
+
+    ''' <summary>Answers the next window that opens: types the text (a dialog's file name), then Return.</summary>
     Private Sub AnswerNextWindow(Optional ByVal text As String = Nothing)
+        Dim before As String() = VisibleWindows()
         Dim t As New Threading.Thread(
             Sub()
                 For i = 1 To 100
                     Threading.Thread.Sleep(200)
-                    For Each w As String In Xdo("search --onlyvisible --name .").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-                        If Xdo("getwindowname " & w) = host.Text Then Continue For
+                    For Each w As String In VisibleWindows().Except(before)
                         Xdo("windowfocus " & w)
                         If text IsNot Nothing Then Xdo("type --delay 10 '" & text & "'")
                         Xdo("key Return")
