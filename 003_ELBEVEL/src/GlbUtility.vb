@@ -670,7 +670,7 @@ Public Module GlbUtility
             Else
                 fileBFolderPath = fileBpath.TrimEnd("/\")
             End If
-            If filePath.StartsWith(fileBFolderPath) Then
+            If filePath.Replace("/", "\").StartsWith(fileBFolderPath.Replace("/", "\")) Then
                 relFilePath = filePath.Remove(0, fileBFolderPath.Length + 1)
             Else
                 relFilePath = filePath

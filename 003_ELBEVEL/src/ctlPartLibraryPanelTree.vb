@@ -291,7 +291,7 @@ Public Class ctlPartLibraryPanelTree
             For Each pt_ As DynaComponentTypeProtoType In iSetup.partTypes
                 ' The match is a prefix test on the full file path, so a folder node also lists
                 ' the parts in its subfolders.
-                If (Not pt_.FileName Is Nothing) AndAlso pt_.FileName.StartsWith(fp) Then
+                If (Not pt_.FileName Is Nothing) AndAlso pt_.FileName.Replace("/", "\").StartsWith(fp.Replace("/", "\")) Then
                     ListView1.Items.Add(pt_.lviewItem)
                 End If
             Next
