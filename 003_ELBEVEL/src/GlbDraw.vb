@@ -1322,11 +1322,12 @@ Public Module GlbDraw
             g = Nothing
         End Sub
         Public Sub ClearDrawingWindow()
-            ' The picture box is bound and its two bitmaps are made only on the first call.
-            ' They take the box's size at that moment.
-            If DrawWindowPicBox Is Nothing Then
+            ' The picture box is bound and its two bitmaps are made on the first call, and again
+            ' when the bound box has lost its image (Mono drops it when the box is closed). They
+            ' take the box's size at that moment.
+            If DrawWindowPicBox Is Nothing OrElse DrawWindowPicBox.Image Is Nothing Then
                 DrawWindowPicBox = DrawWindow.picbox
-                If DrawWindowPicBox.BackgroundImage Is Nothing Then
+                If DrawWindowPicBox.BackgroundImage Is Nothing OrElse DrawWindowPicBox.Image Is Nothing Then
                     DrawWindowPicBox.Image = New Bitmap(DrawWindowPicBox.Width, DrawWindowPicBox.Height)
                     DrawWindowPicBox.BackgroundImage = New Bitmap(DrawWindowPicBox.Width, DrawWindowPicBox.Height)
                 End If

@@ -1,0 +1,131 @@
+Imports System.Windows.Forms
+Imports ELBEVEL
+Imports ELBEVEL.GlbUtility
+Imports ELBEVEL.GlbParts
+Imports Creator = ELBEVEL.PartTypes.BaseTypeCreator
+
+''' <summary>The parts library, part type creation, complex parts from ElectroFlo data and the part wizard.</summary>
+Public Class JobsLibraryTests
+    Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "jlib" & Guid.NewGuid.ToString("N"))
+    Private ReadOnly frm As formSystemDisplay = StartProgram()
+
+    Public Sub New()
+        Directory.CreateDirectory(dir)
+        GlbUndo.undo.savedSinceLastCmd = True
+    End Sub
+
+    ''' <summary>Presses Return on the program's message boxes ("Complex Part created") while the test runs.</summary>
+    Private Function AnswerBoxes() As Threading.CancellationTokenSource
+        Dim stopIt As New Threading.CancellationTokenSource
+        Dim t As New Threading.Thread(Sub()
+                                          Do Until stopIt.IsCancellationRequested
+                                              Threading.Thread.Sleep(300)
+                                              Dim p = Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name ^ELBEVEL$") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                                              If p.StandardOutput.ReadToEnd().Trim() <> "" Then Process.Start("xdotool", "key Return").WaitForExit()
+                                          Loop
+                                      End Sub) With {.IsBackground = True}
+        t.Start()
+        Return stopIt
+    End Function
+
+    ''' <summary>A model of one ElectroFlo flow bar from an inlet, round a corner, to an outlet.</summary>
+    Private Function Bar() As BCFlowBar.DBFlowbar
+        Dim pts As New List(Of BCFlowBar.DBFlowbar.DBFBPoint)
+        For Each xy In {({0, 0}), ({10, 0}), ({10, 5})}
+            pts.Add(New BCFlowBar.DBFlowbar.DBFBPoint With {.id = pts.Count, .x = xy(0), .y = xy(1), .blnInOut = pts.Count <> 1, .ptName = "p" & pts.Count})
+        Next
+        Return New BCFlowBar.DBFlowbar With {.name = "bar1", .points = pts, .segments = New List(Of BCFlowBar.DBFlowbar.DBFBSeg) From {
+            New BCFlowBar.DBFlowbar.DBFBSeg With {.segID = 0, .pt1ID = 0, .pt2ID = 1, .width = 1, .height = 1},
+            New BCFlowBar.DBFlowbar.DBFBSeg With {.segID = 1, .pt1ID = 1, .pt2ID = 2, .width = 1, .height = 1}}}
+    End Function
+
+    Private Sub WriteXml(Of T)(ByVal file As String, ByVal obj As T)
+        Using w As New StreamWriter(file)
+            Call New Xml.Serialization.XmlSerializer(GetType(T)).Serialize(w, obj)
+        End Using
+    End Sub
+
+    ''' <summary>J44, J45, J54: the library lists the default parts, a folder node lists its parts by relative path.</summary>
+    <Fact>
+    Public Sub LibraryListsDefaultPartsByFolderAndReloads()
+        frm.CreateDefaultPartsToolStripMenuItem.PerformClick()
+        frm.ReloadPartsTreeToolStripMenuItem.PerformClick()
+        Dim pnl = frm.pnlPartReps
+        Dim defaultNode As TreeNode = pnl.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "default")
+        pnl.SelectTreeNode(defaultNode)
+        Dim paths = pnl.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text.Replace("/", "\")).ToList()
+        Assert.Equal(6, paths.Count)
+        Assert.Contains("default\flowbar.adpt", paths)
+        pnl.FilterItemsByString("PORT")
+        Assert.Equal(2, pnl.ListView1.Items.Count)
+    End Sub
+
+    ''' <summary>J52, J53: a created part type file opens for editing in the Full Model dock.</summary>
+    <Fact>
+    Public Sub CreatedPartTypesOpenForEditing()
+        For Each create As Func(Of String, DynaPartType) In New Func(Of String, DynaPartType)() {AddressOf Creator.Create_Resistance, AddressOf Creator.Create_HeatExchanger}
+            Dim file As String = Path.Combine(dir, Guid.NewGuid.ToString("N") & ".adpt")
+            Dim dpt As DynaPartType = create(file)
+            GlbUndo.undo.savedSinceLastCmd = True
+            frm.OpenPartType(file)
+            Assert.Equal(dpt.id, CType(GlbMain.CurrDCT, DynaPartType).id)
+            Assert.NotNull(drawWindows.GetRegPrt("0"))
+        Next
+    End Sub
+
+    ''' <summary>J61 with J91's call: ElectroFlo exports the model, the complex part holds its bars and the model, and
+    ''' the run's input for that model is taken out of the part.</summary>
+    <Fact>
+    Public Sub ComplexPartFromElectroFloModel()
+        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\ElectroFlo", "EFlodir", PthGUI.TrimEnd("\"c, "/"c) & "/")
+        Dim eflo As String = Path.Combine(dir, "pipes.eflo"), aef As String = Path.Combine(dir, "pipes.aef"), cmp As String = Path.Combine(dir, "cmp.adpt")
+        WriteXml(eflo, New BCFlowBar.EFloModel4ADFlo With {.EFlowBars = New List(Of BCFlowBar.DBFlowbar) From {Bar()}})
+        ' The ribbon's CreateEFlowbarsXMLFile (WPF) starts the export this way.
+        Shell(Util.GetElectroFloFolder() & "ElectroFlo.exe " & Chr(34) & eflo & Chr(34) & " adflo " & Chr(34) & aef & Chr(34), AppWinStyle.NormalFocus, True)
+        Using boxes = AnswerBoxes()
+            frm.CloseCurrent(False)
+            Util.CreateComplexFromElectroFloModel(aef, cmp)
+            boxes.Cancel()
+        End Using
+        Assert.Equal(1, GlbMain.CMod.modelVariables.IsComponent)
+        Assert.Equal(eflo, GlbMain.CMod.complexDefinition.electrofloInfo.electrofloFileName)
+        Assert.NotEmpty(GlbMain.CMod.parts)
+        Dim inp As String = Path.Combine(dir, "run.inp")
+        Util.OpenEFloModelInpFileFromADZip(cmp, "model.eflo", inp)
+        Assert.Equal(File.ReadAllText(eflo), File.ReadAllText(inp))
+    End Sub
+
+    ''' <summary>J60 after a complex part was closed: the bars of an EFlowBars file go into the new complex part.</summary>
+    <Fact>
+    Public Sub EFlowBarsIntoNewComplexPartAfterClosingOne()
+        Dim xml As String = Path.Combine(dir, "bars.xml")
+        WriteXml(xml, New BCFlowBar.EFlowBarInfo With {.EFlowBars = New List(Of BCFlowBar.DBFlowbar) From {Bar()}})
+        Using boxes = AnswerBoxes()
+            frm.CreateComplexModelSaveAndInitialize(Path.Combine(dir, "a.adpt"))
+            GlbUndo.undo.savedSinceLastCmd = True
+            frm.CloseCurrent(False)
+            frm.CreateComplexModelSaveAndInitialize(Path.Combine(dir, "b.adpt"))
+            Util.CreateComplexFromEFlowBars(xml)
+            boxes.Cancel()
+        End Using
+        Assert.Equal(4, GlbMain.CMod.parts.Count)
+    End Sub
+
+    ''' <summary>J119: the part wizard steps from the new component to Finish (icon page on the way); each Next saves it.</summary>
+    <Fact>
+    Public Sub PartWizardStepsToFinishAndSaves()
+        Dim file As String = Path.Combine(dir, "wiz.adpt")
+        Dim wiz = Global.ELBEVEL.My.MyProject.Forms.formWizardPart
+        wiz.dpt = Creator.Create_FlowBar(file, True)
+        wiz.Show()
+        Dim seen As New List(Of String)
+        IO.File.Delete(file)
+        Do Until wiz.currentWizStep.Name = "Finish" OrElse seen.Count > 30
+            wiz.NextButton.PerformClick()
+            seen.Add(wiz.currentWizStep.ctrl.GetType.Name)
+        Loop
+        wiz.Close()
+        Assert.Contains("wizPicture", seen)
+        Assert.Equal(wiz.dpt.id, Util.LoadDPTFromFile(file).id)
+    End Sub
+End Class
