@@ -10,7 +10,7 @@ Public Module GlbModel
         Inherits GlbParts.DynaComponentType
 
         Public modelVariables As New ModelVariables
-        Public fileName As String
+        Public fileName As String = ""
         ''' <summary>
         ''' The program version the model was made or last saved with; older files are upgraded
         ''' by the version checks in GlbParts.

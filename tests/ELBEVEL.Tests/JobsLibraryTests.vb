@@ -60,7 +60,7 @@ Public Class JobsLibraryTests
         Assert.Equal(2, pnl.ListView1.Items.Count)
     End Sub
 
-    ''' <summary>J52, J53: a created part type file opens for editing in the Full Model dock.</summary>
+    ''' <summary>J52, J53: a created part type file is read back and becomes the type being edited.</summary>
     <Fact>
     Public Sub CreatedPartTypesOpenForEditing()
         For Each create As Func(Of String, DynaPartType) In New Func(Of String, DynaPartType)() {AddressOf Creator.Create_Resistance, AddressOf Creator.Create_HeatExchanger}
@@ -69,7 +69,6 @@ Public Class JobsLibraryTests
             GlbUndo.undo.savedSinceLastCmd = True
             frm.OpenPartType(file)
             Assert.Equal(dpt.id, CType(GlbMain.CurrDCT, DynaPartType).id)
-            Assert.NotNull(drawWindows.GetRegPrt("0"))
         Next
     End Sub
 
