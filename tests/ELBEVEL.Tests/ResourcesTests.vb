@@ -35,11 +35,10 @@ Public Class ResourcesTests
         Dim frm As New formSystemDisplay
         frm.SetPartsLocation()
         Assert.Equal(6, Directory.GetFiles(PART_PATH & "\default", "*.adpt").Length)
-        ' The library panel as LoadParts fills it (LoadParts itself also fills the WPF ribbon).
-        If Not Util.ObjectExistsInList(GlbLoadSave.CONNECTION_NODE_NAME, GlbInterfaceSetup.iSetup.partTypes) Then GlbInterfaceSetup.iSetup.addPartType(GlbLoadSave.getConnectionNodeDPTProto())
-        Dim pnl As New ctlPartLibraryPanelTree
-        pnl.LoadLibraryParts()
-        Dim names = pnl.ListView1.Items.Cast(Of System.Windows.Forms.ListViewItem).Select(Function(i) i.Text).ToList()
+        ' The library panel as the program loads it.
+        GlbLoadSave.ClearParts()
+        GlbLoadSave.LoadParts()
+        Dim names = StartProgram().pnlPartReps.ListView1.Items.Cast(Of System.Windows.Forms.ListViewItem).Select(Function(i) i.Text).ToList()
         Assert.Contains("resistance", names)
         Assert.Contains("flowbar", names)
     End Sub
