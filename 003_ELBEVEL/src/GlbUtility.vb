@@ -235,10 +235,11 @@ Public Module GlbUtility
             End If
 
 
-            'if theres not enough rows, add more. The number is subtracted form the available rows because
-            'it is 0 based.
-            If dgv.Rows.Count < row + rowsInClipboard.Length Then
-                dgv.Rows.Add(row + rowsInClipboard.Length - dgv.Rows.Count)
+            'if theres not enough rows, add more. The blank new row of a grid that lets the user add rows
+            'holds no values, so it is not counted.
+            Dim newRow As Integer = If(dgv.AllowUserToAddRows, 1, 0)
+            If dgv.Rows.Count - newRow < row + rowsInClipboard.Length Then
+                dgv.Rows.Add(row + rowsInClipboard.Length - dgv.Rows.Count + newRow)
             End If
 
 

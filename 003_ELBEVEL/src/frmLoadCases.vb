@@ -21,8 +21,9 @@ Public Class frmLoadCases
         cbc.Value = ExpressionInfo.ExpressionType.GetName(GetType(ExpressionInfo.ExpressionType), expType)
     End Sub
 
+    ''' <summary>A cell never filled in reads as "", the empty value AddExpression gives.</summary>
     Public Function getCellVal(ByVal col As Integer, ByVal row As Integer) As String
-        Return dgvLoadCases.Item(col, row).Value
+        Return If(dgvLoadCases.Item(col, row).Value, "")
     End Function
 
     ''' <summary>
