@@ -309,11 +309,72 @@ Public Class JobsPropsTests
         Assert.Equal(-40.0F, Util.Get_Value_From_SI(-40.0F, f), 3)
     End Sub
 
-    ' Buttons click only while shown: the dock panel is lent to a shown form.
+    ' J68: a name that differs only in case is refused; a table pasted from the clipboard reaches the
+    ' model whole; charting a value that does not parse reports it.
+    <Fact>
+    Public Sub J68_PastedTableDuplicateNameAndUnparsedValue()
+        frm.ShowModelTables()
+        Dim ctl As ctlTable = All(Docked("Tables")).OfType(Of ctlTable).Single()
+        Shown(Sub()
+                  ctl.NameTextBox.Text = "tab1"
+                  ctl.txtIVExpression.Text = "Ambient"
+                  ctl.setCell(1, 0, "0") : ctl.setCell(2, 0, "1")
+                  ctl.ApplyButton.PerformClick()
+                  ctl.dgvIVProps.Rows.Clear()
+                  Clipboard.SetText("0" & vbTab & "5" & vbCrLf & "10" & vbTab & "7" & vbCrLf & "20" & vbTab & "2*(")
+                  ctl.dgvIVProps.CurrentCell = ctl.dgvIVProps.Item(1, 0)
+                  ctl.btnPaste.PerformClick()
+                  ctl.NameTextBox.Text = "TAB1"
+                  ctl.ApplyButton.PerformClick()
+                  ctl.NameTextBox.Text = "tab2"
+                  ctl.ApplyButton.PerformClick()
+                  ctl.rdbModify.Checked = True
+                  ctl.cbotable.SelectedItem = GlbMain.CMod.tables(1)
+                  ctl.btnChart.PerformClick()
+              End Sub)
+        Assert.Equal({"tab1", "tab2"}, GlbMain.CMod.tables.Select(Function(t) t.name))
+        Assert.Equal({"0:5", "10:7", "20:2*("}, GlbMain.CMod.tables(1).tableProps.Select(Function(p) p.iv1 & ":" & p.value))
+        Assert.Null(Docked("tab2 Graph"))
+        Assert.Equal({"Name already exists", "Missing close parenthesis in '2*('"}, msgs.Select(Function(m) m.Split(vbCr(0), vbLf(0))(0)))
+    End Sub
+
+    ' J69: a variable left empty in a load case is saved as an empty value, which the run's expansion
+    ' of parametric values into load cases reads.
+    <Fact>
+    Public Sub J69_EmptyValueInTwoLoadCasesReachesTheRun()
+        frm.LoadCasesToolStripMenuItem.PerformClick()
+        Dim f As frmLoadCases = Global.ELBEVEL.My.MyProject.Forms.frmLoadCases
+        For Each v In {"q1", "q2"}
+            f.txtAddVariable.Text = v
+            f.btnAddVariable.PerformClick()
+        Next
+        f.setCell(1, 1, "$PARA#1#2#0")
+        f.chkCopyFromDefaultLC.Checked = False
+        f.txtNewLoadCase.Text = "Run2"
+        f.btnAddLoadCase.PerformClick()
+        f.btnSaveValues.PerformClick()
+        f.Close()
+        Using run As New frmRun
+            Dim lcs As List(Of GlbVariation.LoadCase) = run.getEndLoadCases(GlbMain.CMod.loadCases, GlbMain.CMod.expressionInfos)
+            Assert.Equal({"", "", ""}, lcs.Select(Function(l) l.values(0)))
+            Assert.Equal({"1", "2", ""}, lcs.Select(Function(l) l.values(1)))
+        End Using
+    End Sub
+
+    ' Buttons click only while shown: the dock panel is lent to a shown form. Message boxes are
+    ' answered by a timer that runs inside their modal loop, and their text kept.
+    Private ReadOnly msgs As New List(Of String)
     Private Sub Shown(ByVal act As Action)
-        Using host As New Form
+        Using host As New Form, tmr As New Timer With {.Interval = 100}
+            AddHandler tmr.Tick, Sub()
+                                     For Each b As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible AndAlso x.GetType().Name = "MessageBoxForm").ToList()
+                                         msgs.Add(b.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(b))
+                                         b.DialogResult = DialogResult.OK
+                                     Next
+                                 End Sub
             host.Controls.Add(frm.DockPanel1)
             host.Show()
+            tmr.Start()
             Try
                 act()
             Finally
