@@ -139,9 +139,9 @@ Public Class ctlObjRep
     Private Sub ModifyPartToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModifyPartToolStripMenuItem.Click
         Try
             Dim part As DynaComponentTypeProtoType = iSetup.getPartTypeProto(objType)
-            ' Path and file name are each quoted so spaces survive. PthGUI is joined directly, so
-            ' it must end with a separator.
-            Dim cmd As String = """" & PthGUI & "ELBEVEL.exe"" """ + part.FileName + """"
+            ' Path and file name are each quoted so spaces survive. The program folder is joined
+            ' with the system's separator, which Mono needs to find the program's assemblies.
+            Dim cmd As String = """" & System.IO.Path.Combine(My.Application.Info.DirectoryPath, "ELBEVEL.exe") & """ """ + part.FileName + """"
             Shell(cmd, AppWinStyle.MaximizedFocus)
         Catch ex As Exception
             Util.PrintErr(ex, False, "")

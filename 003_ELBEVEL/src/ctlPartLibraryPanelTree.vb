@@ -329,7 +329,7 @@ Public Class ctlPartLibraryPanelTree
 
                 ' Both the program path and the part path are quoted so that paths with spaces
                 ' reach ELBEVEL.exe as single arguments.
-                Dim launchStr As String = """" & PthGUI & "ELBEVEL.exe"" """ & ptp.FileName & """"
+                Dim launchStr As String = """" & Path.Combine(My.Application.Info.DirectoryPath, "ELBEVEL.exe") & """ """ & ptp.FileName & """"
                 Shell(launchStr, AppWinStyle.MaximizedFocus)
             End If
 

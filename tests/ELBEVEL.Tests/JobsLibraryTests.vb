@@ -127,4 +127,55 @@ Public Class JobsLibraryTests
         Assert.Contains("wizPicture", seen)
         Assert.Equal(wiz.dpt.id, Util.LoadDPTFromFile(file).id)
     End Sub
+    Private Shared Function Xdo(ByVal args As String) As String
+        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Return p.StandardOutput.ReadToEnd().Trim()
+        End Using
+    End Function
+
+    ''' <summary>Answers the windows that open next, in turn: types the text (a file dialog's name) if any, then Return.</summary>
+    Private Sub Answer(ParamArray texts As String())
+        Dim seen As New HashSet(Of String)(Xdo("search --onlyvisible --name .").Split(CChar(vbLf)))
+        Dim t As New Threading.Thread(Sub()
+                                          For Each text As String In texts
+                                              Dim w As String = Nothing
+                                              For i = 1 To 100
+                                                  Threading.Thread.Sleep(300)
+                                                  w = Xdo("search --onlyvisible --name .").Split(CChar(vbLf)).FirstOrDefault(Function(x) seen.Add(x))
+                                                  If w IsNot Nothing Then Exit For
+                                              Next
+                                              Xdo("windowfocus " & w)
+                                              If text <> "" Then Xdo("type --delay 10 '" & text & "'")
+                                              Xdo("key Return")
+                                          Next
+                                      End Sub) With {.IsBackground = True}
+        t.Start()
+    End Sub
+
+    ''' <summary>The library lists the default parts; selects the named one in the list.</summary>
+    Private Function Library(ByVal name As String) As ctlPartLibraryPanelTree
+        If Not GlbInterfaceSetup.iSetup.partTypes.Any(Function(t) t.Name = "flowbar") Then frm.CreateDefaultPartsToolStripMenuItem.PerformClick()
+        frm.ReloadPartsTreeToolStripMenuItem.PerformClick()
+        Dim pnl As ctlPartLibraryPanelTree = frm.pnlPartReps
+        pnl.SelectTreeNode(pnl.TreeView1.Nodes(0))
+        Dim h As IntPtr = pnl.ListView1.Handle
+        For Each i As ListViewItem In pnl.ListView1.Items
+            i.Selected = (i.Text = name)
+        Next
+        Return pnl
+    End Function
+
+    ''' <summary>J46: Modify Part starts the program on the part file (this second instance then meets the licence check).</summary>
+    <Fact>
+    Public Sub J46ModifyPartStartsProgramOnPartFile()
+        Dim pnl = Library("endpoint")
+        Dim file As String = GlbInterfaceSetup.iSetup.getPartTypeProto(pnl.ListView1.SelectedItems(0).Name).FileName
+        Dim before = Process.GetProcesses().Select(Function(p) p.Id).ToList()
+        pnl.ModifyPartToolStripMenuItem.PerformClick()
+        Threading.Thread.Sleep(3000)
+        Dim child = Process.GetProcesses().Single(Function(p) Not before.Contains(p.Id) AndAlso IO.File.ReadAllText("/proc/" & p.Id & "/stat").Split(")"c)(1).Split(" "c)(2) = Process.GetCurrentProcess.Id.ToString)
+        Dim args As String() = IO.File.ReadAllText("/proc/" & child.Id & "/cmdline").Split(ChrW(0))
+        child.Kill()
+        Assert.Equal({Path.Combine(Path.GetDirectoryName(GetType(formSystemDisplay).Assembly.Location), "ELBEVEL.exe"), file}, args.Skip(1).Take(2))
+    End Sub
 End Class
