@@ -178,4 +178,51 @@ Public Class JobsLibraryTests
         child.Kill()
         Assert.Equal({Path.Combine(Path.GetDirectoryName(GetType(formSystemDisplay).Assembly.Location), "ELBEVEL.exe"), file}, args.Skip(1).Take(2))
     End Sub
+
+    ''' <summary>J47, J48: Copy writes the type under a new id to the chosen file; Delete of that copy removes it; with
+    ''' nothing selected both do nothing.</summary>
+    <Fact>
+    Public Sub J47J48CopyThenDeletePartType()
+        Dim pnl = Library("resistance")
+        Dim src As DynaComponentTypeProtoType = GlbInterfaceSetup.iSetup.getPartTypeProto(pnl.ListView1.SelectedItems(0).Name)
+        Dim copy As String = Path.Combine(PART_PATH, "copy1.adpt")
+        Answer(copy)
+        pnl.CopyToolStripMenuItem.PerformClick()
+        Dim dpt As DynaPartType = Util.LoadDPTFromFile(copy)
+        Assert.NotEqual(src.id, dpt.id)
+        Assert.Equal(src.Name, dpt.name)
+        Library("")
+        pnl.CopyToolStripMenuItem.PerformClick()
+        pnl.DeleteToolStripMenuItem.PerformClick()
+        Assert.True(GlbInterfaceSetup.iSetup.partTypes.Any(Function(t) t.id = dpt.id))
+        Dim n As Integer = pnl.ListView1.Items.Count
+        For Each i As ListViewItem In pnl.ListView1.Items
+            i.Selected = (i.Name = dpt.id)
+        Next
+        Answer("")
+        pnl.DeleteToolStripMenuItem.PerformClick()
+        Assert.False(File.Exists(copy))
+        Assert.False(GlbInterfaceSetup.iSetup.partTypes.Any(Function(t) t.id = dpt.id))
+        Assert.Equal(n - 1, pnl.ListView1.Items.Count)
+    End Sub
+
+    ''' <summary>J49: Update Parts in Model makes new parts of the chosen type only, from the library's type.</summary>
+    <Fact>
+    Public Sub J49UpdatePartsInModelReplacesPartsOfThatType()
+        Dim pnl = Library("endpoint")
+        Dim key As String = pnl.ListView1.SelectedItems(0).Name
+        GlbMain.NewModel()
+        GlbDraw.currDraw.ClearDrawingWindow()
+        frm.ShowFullModelWindow()
+        For Each t In {"endpoint", "flowbar", "endpoint"}
+            Part.CreateNewPart(100 + 150 * GlbMain.CMod.parts.Count, 100, GlbInterfaceSetup.iSetup.partTypes.First(Function(p) p.Name = t).id)
+        Next
+        Dim old As List(Of Part) = GlbMain.CMod.getDeepParts(True)
+        Answer("", "")
+        pnl.UpdatePartsInModelToolStripMenuItem.PerformClick()
+        Dim now As List(Of Part) = GlbMain.CMod.getDeepParts(True)
+        Assert.Equal(3, now.Count)
+        Assert.Equal({True, False, True}, old.Select(Function(p) Not now.Contains(p)))
+        Assert.Equal(old.Select(Function(p) p.Key).OrderBy(Function(k) k), now.Select(Function(p) p.Key).OrderBy(Function(k) k))
+    End Sub
 End Class
