@@ -225,4 +225,28 @@ Public Class JobsLibraryTests
         Assert.Equal({True, False, True}, old.Select(Function(p) Not now.Contains(p)))
         Assert.Equal(old.Select(Function(p) p.Key).OrderBy(Function(k) k), now.Select(Function(p) p.Key).OrderBy(Function(k) k))
     End Sub
+
+    ''' <summary>J55: a type made from the selected part, as is and with user props folded into solver props.</summary>
+    <Fact>
+    Public Sub J55PartTypeFromSelectedPart()
+        Library("")
+        GlbMain.NewModel()
+        GlbDraw.currDraw.ClearDrawingWindow()
+        frm.ShowFullModelWindow()
+        Part.CreateNewPart(100, 100, GlbInterfaceSetup.iSetup.partTypes.First(Function(p) p.Name = "resistance").id)
+        Dim prt As Part = GlbMain.CMod.parts.Single()
+        Dim asIs As String = Path.Combine(dir, "asis.adpt"), folded As String = Path.Combine(dir, "folded.adpt")
+        Answer("")
+        frm.LeaveAsIsToolStripMenuItem.PerformClick()
+        GlbDraw.currDraw.partSelected = prt
+        prt.DP_Type.userProps.Single(Function(u) u.name = "Resistance").value = "5"
+        Answer(asIs, "", folded, "")
+        frm.LeaveAsIsToolStripMenuItem.PerformClick()
+        frm.UserPropsToSolverPropsToolStripMenuItem.PerformClick()
+        Dim a As DynaPartType = Util.LoadDPTFromFile(asIs), f As DynaPartType = Util.LoadDPTFromFile(folded)
+        Assert.Equal({"resistance-copy", "Resistance"}, {a.name, a.solverProps(1).expression})
+        Assert.NotEqual(prt.DP_Type.id, a.id)
+        Assert.Equal({"resistance-copy", "5"}, {f.name, f.solverProps(1).expression})
+        Assert.DoesNotContain(f.userProps, Function(u) u.name = "Resistance")
+    End Sub
 End Class
