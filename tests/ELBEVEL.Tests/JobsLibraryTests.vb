@@ -9,8 +9,16 @@ Public Class JobsLibraryTests
     Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "jlib" & Guid.NewGuid.ToString("N"))
     Private ReadOnly frm As formSystemDisplay = StartProgram()
 
+    Private Shared host As Form
+
     Public Sub New()
         Directory.CreateDirectory(dir)
+        ' The dock panel shows in a form of the test, so that the docked panels' buttons click.
+        If host Is Nothing Then
+            host = New Form With {.Size = New Drawing.Size(1000, 800)}
+            host.Controls.Add(frm.DockPanel1)
+            host.Show()
+        End If
         GlbUndo.undo.savedSinceLastCmd = True
     End Sub
 
@@ -248,5 +256,25 @@ Public Class JobsLibraryTests
         Assert.NotEqual(prt.DP_Type.id, a.id)
         Assert.Equal({"resistance-copy", "5"}, {f.name, f.solverProps(1).expression})
         Assert.DoesNotContain(f.userProps, Function(u) u.name = "Resistance")
+    End Sub
+
+    ''' <summary>J56: the General tab's Modify takes name and line ends into the type (a non-number is refused), Save writes it.</summary>
+    <Fact>
+    Public Sub J56EditRegularTypeAndSave()
+        Dim file As String = Path.Combine(dir, "res.adpt")
+        Creator.Create_Resistance(file)
+        GlbUndo.undo.savedSinceLastCmd = True
+        frm.OpenPartType(file)
+        Dim gen As ctlPartGeneral = GlbDocks.drawWindows.regPartCtls("0").CtlPartGeneral1
+        gen.txtName.Text = "R2"
+        gen.txtXmax.Text = "x"
+        Answer("")
+        gen.btnModifyGeneral.PerformClick()
+        gen.txtXmax.Text = "60"
+        gen.btnModifyGeneral.PerformClick()
+        frm.SaveToolStripMenuItem.PerformClick()
+        Dim dpt As DynaPartType = Util.LoadDPTFromFile(file)
+        Assert.Equal("R2", dpt.name)
+        Assert.Equal(60, CType(dpt.graphicRep, Part.GraphicalLine).x2Loc)
     End Sub
 End Class
