@@ -277,4 +277,32 @@ Public Class JobsLibraryTests
         Assert.Equal("R2", dpt.name)
         Assert.Equal(60, CType(dpt.graphicRep, Part.GraphicalLine).x2Loc)
     End Sub
+
+    ''' <summary>J57, J58: in a new complex part two flow ports become the type's ports; the port's panel renames one
+    ''' (its general tab names the type), and saving writes both.</summary>
+    <Fact>
+    Public Sub J57J58ComplexPartWithFlowPortsSaved()
+        Creator.Create_FlowPort(Path.Combine(PART_PATH, "fport.adpt"))
+        Library("")
+        Dim file As String = Path.Combine(dir, "cmp.adpt")
+        GlbUndo.undo.savedSinceLastCmd = True
+        frm.CloseCurrent(False)
+        frm.CreateComplexModelSaveAndInitialize(file)
+        Dim cmp As ctlComplexPart = GlbDocks.drawWindows.cmplxPartCtls("0")
+        For Each x In {100, 300}
+            Part.CreateNewPart(x, 100, GlbInterfaceSetup.iSetup.partTypes.First(Function(p) p.Name = "fport").id)
+        Next
+        GlbMain.CMod.parts(1).ShowForm()
+        Dim fp As ctlFlowPort = GlbDocks.DockManager.UserPropsDockCont.Controls.OfType(Of ctlFlowPort).Single()
+        fp.txtName.Text = "out2"
+        fp.btnApply.PerformClick()
+        cmp.TabControl1.SelectedTab = cmp.tabGeneral
+        cmp.CtlPartGeneral1.txtName.Text = "Cmp2"
+        cmp.CtlPartGeneral1.btnModifyGeneral.PerformClick()
+        frm.SaveToolStripMenuItem.PerformClick()
+        Dim saved As DynaPartType = Util.LoadDPTFromFile(file)
+        Assert.Equal("Cmp2", saved.name)
+        Assert.Equal(2, saved.lstPorts.Count)
+        Assert.Equal("out2", saved.lstPorts(1).displayName)
+    End Sub
 End Class
