@@ -258,7 +258,8 @@ Public Class JobsLibraryTests
         Assert.DoesNotContain(f.userProps, Function(u) u.name = "Resistance")
     End Sub
 
-    ''' <summary>J56: the General tab's Modify takes name and line ends into the type (a non-number is refused), Save writes it.</summary>
+    ''' <summary>J56: the General tab's Modify takes name and line ends into the type (a non-number is refused), a number for a
+    ''' solver prop drops its user prop, Save writes it.</summary>
     <Fact>
     Public Sub J56EditRegularTypeAndSave()
         Dim file As String = Path.Combine(dir, "res.adpt")
@@ -272,37 +273,52 @@ Public Class JobsLibraryTests
         gen.btnModifyGeneral.PerformClick()
         gen.txtXmax.Text = "60"
         gen.btnModifyGeneral.PerformClick()
+        Dim rp As ctlRegularPart = GlbDocks.drawWindows.regPartCtls("0")
+        rp.TabControl1.SelectedTab = rp.tabSolverProps
+        With rp.CtlSolverProps1
+            .lboxSolverProps.SelectedIndex = 1
+            .txtSolverProp.Text = "5"
+            Answer("")
+            .btnModifySprop.PerformClick()
+        End With
         frm.SaveToolStripMenuItem.PerformClick()
         Dim dpt As DynaPartType = Util.LoadDPTFromFile(file)
         Assert.Equal("R2", dpt.name)
         Assert.Equal(60, CType(dpt.graphicRep, Part.GraphicalLine).x2Loc)
+        Assert.Equal("5", dpt.solverProps(1).expression)
+        Assert.DoesNotContain(dpt.userProps, Function(u) u.name = "Resistance")
     End Sub
 
-    ''' <summary>J57, J58: in a new complex part two flow ports become the type's ports; the port's panel renames one
+    ''' <summary>J57, J58: in a new complex part two flow ports and a thermal port become the type's ports; their panels rename them
     ''' (its general tab names the type), and saving writes both.</summary>
     <Fact>
     Public Sub J57J58ComplexPartWithFlowPortsSaved()
         Creator.Create_FlowPort(Path.Combine(PART_PATH, "fport.adpt"))
+        Creator.Create_ThermalPort(Path.Combine(PART_PATH, "tport.adpt"))
         Library("")
         Dim file As String = Path.Combine(dir, "cmp.adpt")
         GlbUndo.undo.savedSinceLastCmd = True
         frm.CloseCurrent(False)
         frm.CreateComplexModelSaveAndInitialize(file)
         Dim cmp As ctlComplexPart = GlbDocks.drawWindows.cmplxPartCtls("0")
-        For Each x In {100, 300}
-            Part.CreateNewPart(x, 100, GlbInterfaceSetup.iSetup.partTypes.First(Function(p) p.Name = "fport").id)
+        For Each t In {"fport", "fport", "tport"}
+            Part.CreateNewPart(100 + 150 * GlbMain.CMod.parts.Count, 100, GlbInterfaceSetup.iSetup.partTypes.First(Function(p) p.Name = t).id)
         Next
         GlbMain.CMod.parts(1).ShowForm()
         Dim fp As ctlFlowPort = GlbDocks.DockManager.UserPropsDockCont.Controls.OfType(Of ctlFlowPort).Single()
         fp.txtName.Text = "out2"
         fp.btnApply.PerformClick()
+        GlbMain.CMod.parts(2).ShowForm()
+        Dim tp As ctlThermalPort = GlbDocks.DockManager.UserPropsDockCont.Controls.OfType(Of ctlThermalPort).Single()
+        tp.txtName.Text = "wall"
+        tp.btnApply.PerformClick()
         cmp.TabControl1.SelectedTab = cmp.tabGeneral
         cmp.CtlPartGeneral1.txtName.Text = "Cmp2"
         cmp.CtlPartGeneral1.btnModifyGeneral.PerformClick()
         frm.SaveToolStripMenuItem.PerformClick()
         Dim saved As DynaPartType = Util.LoadDPTFromFile(file)
         Assert.Equal("Cmp2", saved.name)
-        Assert.Equal(2, saved.lstPorts.Count)
-        Assert.Equal("out2", saved.lstPorts(1).displayName)
+        Assert.Equal({"out2", "wall"}, saved.lstPorts.Skip(1).Select(Function(p) p.displayName))
+        Assert.Equal({False, False, True}, saved.lstPorts.Select(Function(p) p.isThermal))
     End Sub
 End Class
