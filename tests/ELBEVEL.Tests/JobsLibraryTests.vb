@@ -135,6 +135,7 @@ Public Class JobsLibraryTests
         Assert.Contains("wizPicture", seen)
         Assert.Equal(wiz.dpt.id, Util.LoadDPTFromFile(file).id)
     End Sub
+
     Private Shared Function Xdo(ByVal args As String) As String
         Using p As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
             Return p.StandardOutput.ReadToEnd().Trim()
@@ -166,7 +167,7 @@ Public Class JobsLibraryTests
         frm.ReloadPartsTreeToolStripMenuItem.PerformClick()
         Dim pnl As ctlPartLibraryPanelTree = frm.pnlPartReps
         pnl.SelectTreeNode(pnl.TreeView1.Nodes(0))
-        Dim h As IntPtr = pnl.ListView1.Handle
+        Dim h As IntPtr = pnl.ListView1.Handle ' the list keeps a selection only once it has its window
         For Each i As ListViewItem In pnl.ListView1.Items
             i.Selected = (i.Text = name)
         Next
@@ -321,4 +322,5 @@ Public Class JobsLibraryTests
         Assert.Equal({"out2", "wall"}, saved.lstPorts.Skip(1).Select(Function(p) p.displayName))
         Assert.Equal({False, False, True}, saved.lstPorts.Select(Function(p) p.isThermal))
     End Sub
+
 End Class
