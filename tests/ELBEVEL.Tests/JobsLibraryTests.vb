@@ -9,8 +9,16 @@ Public Class JobsLibraryTests
     Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "jlib" & Guid.NewGuid.ToString("N"))
     Private ReadOnly frm As formSystemDisplay = StartProgram()
 
+    Private Shared host As Form
+
     Public Sub New()
         Directory.CreateDirectory(dir)
+        ' The dock panel shows in a form of the test, so that the docked panels' buttons click.
+        If host Is Nothing Then
+            host = New Form With {.Size = New Drawing.Size(1000, 800)}
+            host.Controls.Add(frm.DockPanel1)
+            host.Show()
+        End If
         GlbUndo.undo.savedSinceLastCmd = True
     End Sub
 
@@ -127,4 +135,192 @@ Public Class JobsLibraryTests
         Assert.Contains("wizPicture", seen)
         Assert.Equal(wiz.dpt.id, Util.LoadDPTFromFile(file).id)
     End Sub
+
+    Private Shared Function Xdo(ByVal args As String) As String
+        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Return p.StandardOutput.ReadToEnd().Trim()
+        End Using
+    End Function
+
+    ''' <summary>Answers the windows that open next, in turn: types the text (a file dialog's name) if any, then Return.</summary>
+    Private Sub Answer(ParamArray texts As String())
+        Dim seen As New HashSet(Of String)(Xdo("search --onlyvisible --name .").Split(CChar(vbLf)))
+        Dim t As New Threading.Thread(Sub()
+                                          For Each text As String In texts
+                                              Dim w As String = Nothing
+                                              For i = 1 To 100
+                                                  Threading.Thread.Sleep(300)
+                                                  w = Xdo("search --onlyvisible --name .").Split(CChar(vbLf)).FirstOrDefault(Function(x) seen.Add(x))
+                                                  If w IsNot Nothing Then Exit For
+                                              Next
+                                              Xdo("windowfocus " & w)
+                                              If text <> "" Then Xdo("type --delay 10 '" & text & "'")
+                                              Xdo("key Return")
+                                          Next
+                                      End Sub) With {.IsBackground = True}
+        t.Start()
+    End Sub
+
+    ''' <summary>The library lists the default parts; selects the named one in the list.</summary>
+    Private Function Library(ByVal name As String) As ctlPartLibraryPanelTree
+        If Not GlbInterfaceSetup.iSetup.partTypes.Any(Function(t) t.Name = "flowbar") Then frm.CreateDefaultPartsToolStripMenuItem.PerformClick()
+        frm.ReloadPartsTreeToolStripMenuItem.PerformClick()
+        Dim pnl As ctlPartLibraryPanelTree = frm.pnlPartReps
+        pnl.SelectTreeNode(pnl.TreeView1.Nodes(0))
+        Dim h As IntPtr = pnl.ListView1.Handle ' the list keeps a selection only once it has its window
+        For Each i As ListViewItem In pnl.ListView1.Items
+            i.Selected = (i.Text = name)
+        Next
+        Return pnl
+    End Function
+
+    ''' <summary>J46: Modify Part starts the program on the part file (this second instance then meets the licence check).</summary>
+    <Fact>
+    Public Sub J46ModifyPartStartsProgramOnPartFile()
+        Dim pnl = Library("endpoint")
+        Dim file As String = GlbInterfaceSetup.iSetup.getPartTypeProto(pnl.ListView1.SelectedItems(0).Name).FileName
+        Dim before = Process.GetProcesses().Select(Function(p) p.Id).ToList()
+        pnl.ModifyPartToolStripMenuItem.PerformClick()
+        Threading.Thread.Sleep(3000)
+        Dim child = Process.GetProcesses().Single(Function(p) Not before.Contains(p.Id) AndAlso IO.File.ReadAllText("/proc/" & p.Id & "/stat").Split(")"c)(1).Split(" "c)(2) = Process.GetCurrentProcess.Id.ToString)
+        Dim args As String() = IO.File.ReadAllText("/proc/" & child.Id & "/cmdline").Split(ChrW(0))
+        child.Kill()
+        Assert.Equal({Path.Combine(Path.GetDirectoryName(GetType(formSystemDisplay).Assembly.Location), "ELBEVEL.exe"), file}, args.Skip(1).Take(2))
+    End Sub
+
+    ''' <summary>J47, J48: Copy writes the type under a new id to the chosen file; Delete of that copy removes it; with
+    ''' nothing selected both do nothing.</summary>
+    <Fact>
+    Public Sub J47J48CopyThenDeletePartType()
+        Dim pnl = Library("resistance")
+        Dim src As DynaComponentTypeProtoType = GlbInterfaceSetup.iSetup.getPartTypeProto(pnl.ListView1.SelectedItems(0).Name)
+        Dim copy As String = Path.Combine(PART_PATH, "copy1.adpt")
+        Answer(copy)
+        pnl.CopyToolStripMenuItem.PerformClick()
+        Dim dpt As DynaPartType = Util.LoadDPTFromFile(copy)
+        Assert.NotEqual(src.id, dpt.id)
+        Assert.Equal(src.Name, dpt.name)
+        Library("")
+        pnl.CopyToolStripMenuItem.PerformClick()
+        pnl.DeleteToolStripMenuItem.PerformClick()
+        Assert.True(GlbInterfaceSetup.iSetup.partTypes.Any(Function(t) t.id = dpt.id))
+        Dim n As Integer = pnl.ListView1.Items.Count
+        For Each i As ListViewItem In pnl.ListView1.Items
+            i.Selected = (i.Name = dpt.id)
+        Next
+        Answer("")
+        pnl.DeleteToolStripMenuItem.PerformClick()
+        Assert.False(File.Exists(copy))
+        Assert.False(GlbInterfaceSetup.iSetup.partTypes.Any(Function(t) t.id = dpt.id))
+        Assert.Equal(n - 1, pnl.ListView1.Items.Count)
+    End Sub
+
+    ''' <summary>J49: Update Parts in Model makes new parts of the chosen type only, from the library's type.</summary>
+    <Fact>
+    Public Sub J49UpdatePartsInModelReplacesPartsOfThatType()
+        Dim pnl = Library("endpoint")
+        Dim key As String = pnl.ListView1.SelectedItems(0).Name
+        GlbMain.NewModel()
+        GlbDraw.currDraw.ClearDrawingWindow()
+        frm.ShowFullModelWindow()
+        For Each t In {"endpoint", "flowbar", "endpoint"}
+            Part.CreateNewPart(100 + 150 * GlbMain.CMod.parts.Count, 100, GlbInterfaceSetup.iSetup.partTypes.First(Function(p) p.Name = t).id)
+        Next
+        Dim old As List(Of Part) = GlbMain.CMod.getDeepParts(True)
+        Answer("", "")
+        pnl.UpdatePartsInModelToolStripMenuItem.PerformClick()
+        Dim now As List(Of Part) = GlbMain.CMod.getDeepParts(True)
+        Assert.Equal(3, now.Count)
+        Assert.Equal({True, False, True}, old.Select(Function(p) Not now.Contains(p)))
+        Assert.Equal(old.Select(Function(p) p.Key).OrderBy(Function(k) k), now.Select(Function(p) p.Key).OrderBy(Function(k) k))
+    End Sub
+
+    ''' <summary>J55: a type made from the selected part, as is and with user props folded into solver props.</summary>
+    <Fact>
+    Public Sub J55PartTypeFromSelectedPart()
+        Library("")
+        GlbMain.NewModel()
+        GlbDraw.currDraw.ClearDrawingWindow()
+        frm.ShowFullModelWindow()
+        Part.CreateNewPart(100, 100, GlbInterfaceSetup.iSetup.partTypes.First(Function(p) p.Name = "resistance").id)
+        Dim prt As Part = GlbMain.CMod.parts.Single()
+        Dim asIs As String = Path.Combine(dir, "asis.adpt"), folded As String = Path.Combine(dir, "folded.adpt")
+        Answer("")
+        frm.LeaveAsIsToolStripMenuItem.PerformClick()
+        GlbDraw.currDraw.partSelected = prt
+        prt.DP_Type.userProps.Single(Function(u) u.name = "Resistance").value = "5"
+        Answer(asIs, "", folded, "")
+        frm.LeaveAsIsToolStripMenuItem.PerformClick()
+        frm.UserPropsToSolverPropsToolStripMenuItem.PerformClick()
+        Dim a As DynaPartType = Util.LoadDPTFromFile(asIs), f As DynaPartType = Util.LoadDPTFromFile(folded)
+        Assert.Equal({"resistance-copy", "Resistance"}, {a.name, a.solverProps(1).expression})
+        Assert.NotEqual(prt.DP_Type.id, a.id)
+        Assert.Equal({"resistance-copy", "5"}, {f.name, f.solverProps(1).expression})
+        Assert.DoesNotContain(f.userProps, Function(u) u.name = "Resistance")
+    End Sub
+
+    ''' <summary>J56: the General tab's Modify takes name and line ends into the type (a non-number is refused), a number for a
+    ''' solver prop drops its user prop, Save writes it.</summary>
+    <Fact>
+    Public Sub J56EditRegularTypeAndSave()
+        Dim file As String = Path.Combine(dir, "res.adpt")
+        Creator.Create_Resistance(file)
+        GlbUndo.undo.savedSinceLastCmd = True
+        frm.OpenPartType(file)
+        Dim gen As ctlPartGeneral = GlbDocks.drawWindows.regPartCtls("0").CtlPartGeneral1
+        gen.txtName.Text = "R2"
+        gen.txtXmax.Text = "x"
+        Answer("")
+        gen.btnModifyGeneral.PerformClick()
+        gen.txtXmax.Text = "60"
+        gen.btnModifyGeneral.PerformClick()
+        Dim rp As ctlRegularPart = GlbDocks.drawWindows.regPartCtls("0")
+        rp.TabControl1.SelectedTab = rp.tabSolverProps
+        With rp.CtlSolverProps1
+            .lboxSolverProps.SelectedIndex = 1
+            .txtSolverProp.Text = "5"
+            Answer("")
+            .btnModifySprop.PerformClick()
+        End With
+        frm.SaveToolStripMenuItem.PerformClick()
+        Dim dpt As DynaPartType = Util.LoadDPTFromFile(file)
+        Assert.Equal("R2", dpt.name)
+        Assert.Equal(60, CType(dpt.graphicRep, Part.GraphicalLine).x2Loc)
+        Assert.Equal("5", dpt.solverProps(1).expression)
+        Assert.DoesNotContain(dpt.userProps, Function(u) u.name = "Resistance")
+    End Sub
+
+    ''' <summary>J57, J58: in a new complex part two flow ports and a thermal port become the type's ports; their panels rename them
+    ''' (its general tab names the type), and saving writes both.</summary>
+    <Fact>
+    Public Sub J57J58ComplexPartWithFlowPortsSaved()
+        Creator.Create_FlowPort(Path.Combine(PART_PATH, "fport.adpt"))
+        Creator.Create_ThermalPort(Path.Combine(PART_PATH, "tport.adpt"))
+        Library("")
+        Dim file As String = Path.Combine(dir, "cmp.adpt")
+        GlbUndo.undo.savedSinceLastCmd = True
+        frm.CloseCurrent(False)
+        frm.CreateComplexModelSaveAndInitialize(file)
+        Dim cmp As ctlComplexPart = GlbDocks.drawWindows.cmplxPartCtls("0")
+        For Each t In {"fport", "fport", "tport"}
+            Part.CreateNewPart(100 + 150 * GlbMain.CMod.parts.Count, 100, GlbInterfaceSetup.iSetup.partTypes.First(Function(p) p.Name = t).id)
+        Next
+        GlbMain.CMod.parts(1).ShowForm()
+        Dim fp As ctlFlowPort = GlbDocks.DockManager.UserPropsDockCont.Controls.OfType(Of ctlFlowPort).Single()
+        fp.txtName.Text = "out2"
+        fp.btnApply.PerformClick()
+        GlbMain.CMod.parts(2).ShowForm()
+        Dim tp As ctlThermalPort = GlbDocks.DockManager.UserPropsDockCont.Controls.OfType(Of ctlThermalPort).Single()
+        tp.txtName.Text = "wall"
+        tp.btnApply.PerformClick()
+        cmp.TabControl1.SelectedTab = cmp.tabGeneral
+        cmp.CtlPartGeneral1.txtName.Text = "Cmp2"
+        cmp.CtlPartGeneral1.btnModifyGeneral.PerformClick()
+        frm.SaveToolStripMenuItem.PerformClick()
+        Dim saved As DynaPartType = Util.LoadDPTFromFile(file)
+        Assert.Equal("Cmp2", saved.name)
+        Assert.Equal({"out2", "wall"}, saved.lstPorts.Skip(1).Select(Function(p) p.displayName))
+        Assert.Equal({False, False, True}, saved.lstPorts.Select(Function(p) p.isThermal))
+    End Sub
+
 End Class
