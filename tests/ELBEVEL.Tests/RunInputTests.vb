@@ -200,4 +200,62 @@ Public Class RunInputTests
         Assert.StartsWith("**m**", doc)
         Assert.True(doc.IndexOf("**Two bars**") > 0 AndAlso doc.IndexOf("2 Flow Bars") > doc.IndexOf("**Two bars**"))
     End Sub
+
+    ''' <summary>J91 with coupled parts: two parts of a library complex part made from an ElectroFlo model, between two
+    ''' end points (no model), each get their model's input through ElectroFlo, and the main input lists the two models.</summary>
+    <Fact>
+    Public Sub CoupledPartsWriteTheirElectroFloInputs()
+        Dim frm As formSystemDisplay = StartProgram()
+        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\ElectroFlo", "EFlodir", PthGUI.TrimEnd("\"c, "/"c) & "/")
+        Dim eflo As String = dir & "\pipes.eflo", aef As String = dir & "\pipes.aef", cmp As String = PART_PATH & "\efrun\pipes.adpt"
+        File.WriteAllText(eflo, "<EFloModel><EFlowBars><DBFlowbar><name>b</name><points>" &
+            "<DBFBPoint><id>0</id><x>0</x><y>0</y><blnInOut>true</blnInOut></DBFBPoint><DBFBPoint><id>1</id><x>10</x><y>0</y><blnInOut>true</blnInOut></DBFBPoint>" &
+            "</points><segments><DBFBSeg><segID>0</segID><pt1ID>0</pt1ID><pt2ID>1</pt2ID><width>1</width><height>1</height></DBFBSeg></segments></DBFlowbar></EFlowBars></EFloModel>")
+        Directory.CreateDirectory(PART_PATH & "\efrun")
+        ' The ribbon's "Create from ElectroFlo" (WPF) after its dialogs: export, complex part ("created" box answered), both files into it.
+        Shell(Util.GetElectroFloFolder() & "ElectroFlo.exe " & Chr(34) & eflo & Chr(34) & " adflo " & Chr(34) & aef & Chr(34), AppWinStyle.NormalFocus, True)
+        Dim done As Boolean = False
+        Dim t = Threading.Tasks.Task.Run(Sub()
+                                             Do Until done
+                                                 Threading.Thread.Sleep(700)
+                                                 If Not done Then Process.Start("xdotool", "key Return").WaitForExit()
+                                             Loop
+                                         End Sub)
+        Util.CreateComplexFromElectroFloModel(aef, cmp)
+        done = True
+        t.Wait()
+        Dim zip = ModZip.OpenZip(cmp)
+        ModZip.Add_ModFiletoZip(zip, eflo, ModZip.ZipPartEnum.ElectroFlo)
+        ModZip.Add_ModFiletoZip(zip, aef, ModZip.ZipPartEnum.EFloInfo)
+        ModZip.CloseZip(zip)
+        frm.CloseCurrent(False)
+        frm.ReloadPartsTreeToolStripMenuItem.PerformClick()
+        ' A new saved model; the library's part dropped twice on the canvas, joined between two end points.
+        GlbMain.NewModel()
+        GlbLoadSave.SaveModel(dir & "\m.adfl", GlbMain.CMod)
+        frm.ShowFullModelWindow()
+        Dim id As String = GlbInterfaceSetup.iSetup.partTypes.First(Function(pt) pt.Name = "pipes").id
+        Part.CreateNewPart(100, 100, id)
+        Part.CreateNewPart(300, 100, id)
+        Dim c As Part() = GlbMain.CMod.parts.ToArray()
+        Dim epT As DynaPartType = BaseTypeCreator.Create_Endpoint(dir & "\endpoint.adpt")
+        Dim ep1 As Part = Add(epT), ep2 As Part = Add(epT)
+        Join(ep1.lstFlowCnxPts(0), c(0).lstFlowCnxPts(0))
+        Join(c(0).lstFlowCnxPts(1), c(1).lstFlowCnxPts(0))
+        Join(c(1).lstFlowCnxPts(1), ep2.lstFlowCnxPts(0))
+        SetVals(ep1, "Pressure", "2", "Temperature", "40")
+        SetVals(ep2, "Pressure", "1")
+        Dim lines As String() = File.ReadAllLines(WriteInput(New GlbRun.clsInput))
+
+        Dim folders = c.Select(Function(p) dir & "\m_Run\" & p.GlobalKey.Replace(".", "_") & "\").ToArray()
+        For Each f As String In folders
+            Assert.Equal(File.ReadAllText(eflo), File.ReadAllText(f & "pipes.inp"))
+        Next
+        Dim at As Integer = Array.IndexOf(lines, "ElectroFlo Models")
+        Assert.Equal({"2", "", "ID " & vbTab & "Folder Path" & vbTab & "Model Name", "---" & vbTab & "-----------------" & vbTab & "-------------",
+                      "1" & vbTab & """" & folders(0) & """" & vbTab & """pipes""", "2" & vbTab & """" & folders(1) & """" & vbTab & """pipes"""}, lines.Skip(at + 4).Take(6))
+        ' Each part's bar names its part's model (column EFlo_Mdl_ID).
+        at = Array.IndexOf(lines, "Section 1: Flow Bar Input")
+        Assert.Equal({"1", "2"}, lines.Skip(at + 5).Take(2).Select(Function(l) l.Split(vbTab(0))(28)))
+    End Sub
 End Class
