@@ -19,6 +19,7 @@ Public Module ElectroFlo
             ElseIf args.Length >= 3 AndAlso args(0) = "openzip" Then
                 Using pkg As Package = Package.Open(Local(args(1)), FileMode.Open, FileAccess.Read)
                     Dim entry As PackagePart = pkg.GetPart(New Uri(args(2), UriKind.Relative))
+                    If entry Is Nothing Then Throw New FileNotFoundException(args(2) & " is not in " & args(1) & ".")
                     If args.Length >= 5 AndAlso args(3) = "input" Then
                         Using src As Stream = entry.GetStream(), dst As Stream = File.Create(Local(args(4)))
                             src.CopyTo(dst)
