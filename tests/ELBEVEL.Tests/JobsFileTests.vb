@@ -39,23 +39,30 @@ Public Class JobsFileTests
         Return Xdo("search --onlyvisible --name .").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 
-    ''' <summary>Answers the next window that opens: types the text (a dialog's file name), then Return.</summary>
-    Private Sub AnswerNextWindow(Optional ByVal text As String = Nothing)
+    ''' <summary>Answers the next window that opens: types the text (a dialog's file name), then the key.</summary>
+    Private Sub AnswerNextWindow(Optional ByVal text As String = Nothing, Optional ByVal key As String = "Return", Optional ByVal thenKey As String = Nothing)
+        For i = 1 To 5 : Application.DoEvents() : Threading.Thread.Sleep(50) : Next   ' a dialog shown again keeps its windows: let it unmap first
         Dim before As String() = VisibleWindows()
         Dim t As New Threading.Thread(
             Sub()
-                For i = 1 To 100
-                    Threading.Thread.Sleep(200)
-                    For Each w As String In VisibleWindows().Except(before)
+                For Each k As String In If(thenKey Is Nothing, {key}, {key, thenKey})
+                    For i = 1 To 100
+                        Threading.Thread.Sleep(200)
+                        Dim w As String = VisibleWindows().Except(before).FirstOrDefault()
+                        If w Is Nothing Then Continue For
                         Xdo("windowfocus " & w)
-                        If text IsNot Nothing Then Xdo("type --delay 10 '" & text & "'")
-                        Xdo("key Return")
-                        Return
+                        If text IsNot Nothing Then Xdo("type --delay 10 '" & text & "'") : text = Nothing
+                        answered = Xdo("getwindowname " & w)
+                        Xdo("key " & k)
+                        before = VisibleWindows()
+                        Exit For
                     Next
                 Next
             End Sub) With {.IsBackground = True}
         t.Start()
     End Sub
+
+    Private answered As String
 
     Private Function DockTitles() As String()
         Return frm.DockPanel1.Contents.Select(Function(c) CType(c, DockContent).Text).ToArray()
@@ -197,5 +204,67 @@ Public Class JobsFileTests
         Assert.Equal(models, GlbApplication.appInfo.modelsLocation)
         Assert.Equal(models & "\", frm.OpenFileDialogModel.InitialDirectory)
         Assert.Contains(models, IO.File.ReadAllText(GetDocumentsPath() & "appInfo.xml"))
+    End Sub
+
+    Private Shared Sub Raise(ByVal target As Object, ByVal onEvent As String, ByVal args As EventArgs)
+        target.GetType().GetMethod(onEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {args})
+    End Sub
+
+    ''' <summary>J8, J17: with unsaved work Close, Exit and closing the window ask; Cancel keeps the model, Yes saves it.</summary>
+    <Fact>
+    Public Sub ExitAndCloseAskToSaveUnsavedWork()
+        Dim file As String = NewModelFromMenu("exit.adfl")
+        Util.AddPart(New Part("SetTemperature"))
+        Util.DoCmd("add")
+        AnswerNextWindow(key:="Escape")
+        frm.CloseToolStripMenuItem.PerformClick()
+        AnswerNextWindow(key:="Escape")
+        frm.ExitToolStripMenuItem.PerformClick()
+        Assert.Equal(file, GlbMain.CMod.fileName)
+        Assert.Contains("Full Model", DockTitles())
+
+        Dim e As New FormClosingEventArgs(CloseReason.UserClosing, False)
+        AnswerNextWindow(key:="Escape")
+        Raise(frm, "OnFormClosing", e)
+        Assert.True(e.Cancel)
+        AnswerNextWindow()
+        Raise(frm, "OnFormClosing", New FormClosingEventArgs(CloseReason.UserClosing, False))
+        Assert.Single(GlbLoadSave.DeserializeModel(file).parts)
+        Assert.True(GlbUndo.undo.savedSinceLastCmd)
+        Assert.Empty(GlbUndo.undo.UndoStack)
+    End Sub
+
+    ''' <summary>J9, J14: the Start Page lists the recent models and opens one; Create Part makes a type file and opens it, a cancelled dialog makes none.</summary>
+    <Fact>
+    Public Sub StartPageOpensRecentAndCreatesPart()
+        Dim files As String() = {NewModelFromMenu("sp1.adfl"), dir & "/sp2.adfl"}
+        frm.SaveToolStripMenuItem.PerformClick()
+        CloseSaved()
+        IO.File.Copy(files(0), files(1))
+        GlbApplication.appInfo.AddOpenedModel(files(1))
+        frm.ShowStartPageToolStripMenuItem.PerformClick()
+        Dim page As ctlStartPage = frm.DockPanel1.Contents.Cast(Of DockContent).Last(Function(d) d.Text = "Start Page").Controls(0)
+        Assert.Equal("sp2 - (" & files(1) & ")", page.lstRecentFiles.Items(0).Text)
+        page.lstRecentFiles.Items(1).Selected = True
+        Raise(page.lstRecentFiles, "OnItemActivate", EventArgs.Empty)
+        Assert.Equal(files(0), GlbMain.CMod.fileName)
+
+        page.cboCreatePartType.SelectedIndex = 2
+        Dim link As New LinkLabelLinkClickedEventArgs(page.lblCreatePart.Links(0))
+        AnswerNextWindow(key:="Escape")
+        Raise(page.lblCreatePart, "OnLinkClicked", link)
+        Assert.Equal(files(0), GlbMain.CMod.fileName)
+        AnswerNextWindow(dir & "/res.adpt", thenKey:="Return")   ' writing the type file counts as a change: Yes saves the model   ' the opened model counts as changed: Yes saves it
+        Raise(page.lblCreatePart, "OnLinkClicked", link)
+        Assert.Equal(PartTypeEnum.Resistance, CType(GlbMain.CurrDCT, DynaPartType).prtType)
+        Assert.Equal(dir & "/res.adpt", GlbApplication.appInfo.openedModels(0))
+    End Sub
+
+    ''' <summary>J20: Print answers with its own box.</summary>
+    <Fact>
+    Public Sub PrintShowsItsBox()
+        AnswerNextWindow()
+        frm.PrintToolStripMenuItem.PerformClick()
+        Assert.Equal("ELBEVEL", answered)
     End Sub
 End Class
