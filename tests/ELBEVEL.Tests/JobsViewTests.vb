@@ -205,4 +205,51 @@ Public Class JobsViewTests
         Assert.True(dlg.IsDisposed)
         Assert.False(File.Exists(GlbLicense.GetLicenseFileLocation()))
     End Sub
+
+    ''' <summary>J114: a middle click on a part's tab header in the complex part editor closes that tab and unregisters its
+    ''' editor; one past the last tab closes none.</summary>
+    <Fact>
+    Public Sub MiddleClickClosesSubPartTab()
+        WithDockPanelShown(Sub()
+                               frm.DockPanel1.FindForm().Width = 1200   ' every tab header in sight
+                               frm.CreateComplexModelSaveAndInitialize(Path.Combine(dir, "cpx.adpt"))
+                               Dim parts As Part() = {New Part("SetTemperature"), New Part("SetTemperature")}
+                               For Each prt As Part In parts
+                                   GlbUtility.Util.AddPart(prt)
+                                   GlbUtility.Util.OpenRegularDefinition(prt, ctlRegularPart.TabOfControl.General, "")
+                               Next
+                               Dim tc As TabControl = GlbDocks.drawWindows.GetCmplxPrt("0").TabControl1
+                               Dim n As Integer = tc.TabPages.Count
+                               Dim rect As Drawing.Rectangle = tc.GetTabRect(n - 1)
+                               Dim onEvent = GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                               onEvent.Invoke(tc, {New MouseEventArgs(MouseButtons.Middle, 1, rect.Right + 40, rect.Y + 2, 0)})
+                               Assert.Equal(n, tc.TabPages.Count)
+                               onEvent.Invoke(tc, {New MouseEventArgs(MouseButtons.Middle, 1, rect.X + rect.Width \ 2, rect.Y + 2, 0)})
+                               Assert.Equal(n - 1, tc.TabPages.Count)
+                               Assert.Null(GlbDocks.drawWindows.GetRegPrt(parts(1).GlobalKey))
+                               Assert.NotNull(GlbDocks.drawWindows.GetRegPrt(parts(0).GlobalKey))
+                               GlbUndo.undo.savedSinceLastCmd = True
+                               frm.CloseCurrent(False)
+                               GlbUtility.Util.SwitchComponentMode(False)
+                           End Sub)
+    End Sub
+
+    ''' <summary>J116, J117: each command snapshots the model; Undo steps back a command at a time until no snapshot is
+    ''' left, Redo steps forward until nothing is left to redo.</summary>
+    <Fact>
+    Public Sub UndoAndRedoStepThroughCommands()
+        NewModel()
+        GlbUndo.undo.Reset()
+        GlbUtility.Util.DoCmd("two parts")
+        For Each cmd In {"three", "four"}
+            GlbUtility.Util.AddPart(New Part("SetTemperature"))
+            GlbUtility.Util.DoCmd(cmd)
+        Next
+        Dim counts As New List(Of Integer)
+        For i = 1 To 3 : GlbUndo.undo.UndoWithSerial(1) : counts.Add(GlbMain.CMod.parts.Count) : Next
+        Assert.Empty(GlbUndo.undo.UndoStack)
+        For i = 1 To 3 : GlbUndo.undo.RedoWithSerial() : counts.Add(GlbMain.CMod.parts.Count) : Next
+        Assert.Equal({3, 2, 2, 3, 4, 4}, counts.ToArray())
+        Assert.Equal("No commands to redo", frm.ToolStripStatusLabel1.Text)
+    End Sub
 End Class
