@@ -122,7 +122,7 @@ Public Class ctlComplexPart
                     Dim i As Int32
                     For i = 0 To .TabPages.Count - 1
                         ' Only the X coordinate is compared. If it lies past every tab, i ends at
-                        ' TabPages.Count and no tab is closed.
+                        ' TabPages.Count and the lookup below throws, which the Catch reports.
                         If e.X >= .GetTabRect(i).X Then
                             If e.X <= .GetTabRect(i).Width + .GetTabRect(i).X Then
                                 Exit For
@@ -130,12 +130,10 @@ Public Class ctlComplexPart
                         End If
                     Next
 
-                    If i < .TabPages.Count Then
                     Dim page As TabPage = .TabPages(i)
                     ' Sub-models on the page are closed before the page itself is removed.
                     GlbDocks.DockManager.TryCloseSubModels(page)
                     .Controls.Remove(page)
-                    End If
                 End If
             End With
         Catch ex As Exception

@@ -105,11 +105,9 @@ Public Class ctlRegularPart
                         Exit For
                     End If
                 Next
-                If i < tc.TabPages.Count Then
                 Dim aCloseTab As TabPage = tc.TabPages(i)
                 GlbDocks.DockManager.TryCloseSubModels(aCloseTab)
                 tc.Controls.Remove(aCloseTab)
-                End If
             End If
         Catch ex As Exception
             GlbUtility.Util.PrintErr(ex, False, "")
