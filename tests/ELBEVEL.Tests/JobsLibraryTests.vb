@@ -323,4 +323,70 @@ Public Class JobsLibraryTests
         Assert.Equal({False, False, True}, saved.lstPorts.Select(Function(p) p.isThermal))
     End Sub
 
+    ''' <summary>J56 User Props and Form Layout, J62: a text box with a unit and a list box with two items are added (a name with
+    ''' a space and a frame without a name are refused), the text box goes into a frame hidden while the list gives 0; the saved
+    ''' type comes back so, and its part's properties form hides that frame until the list gives 1.</summary>
+    <Fact>
+    Public Sub J56UserPropsAndFormLayoutToPartForm()
+        Dim file As String = Path.Combine(PART_PATH, "resup.adpt")
+        Creator.Create_Resistance(file)
+        GlbUndo.undo.savedSinceLastCmd = True
+        frm.OpenPartType(file)
+        Dim rp As ctlRegularPart = GlbDocks.drawWindows.regPartCtls("0")
+        rp.TabControl1.SelectedTab = rp.tabProps
+        With rp.CtlUserProps1
+            .btnCtlAdd.PerformClick()
+            .lboxPartControls.SelectedIndex = 2
+            .txtFormControlName.Text = "Len"
+            .txtFormItemLabel.Text = "Length"
+            .cboUnitType.SelectedItem = "Length"
+            .txtFormTxtValue.Text = "2"
+            .btnModifyFormControlName.PerformClick()
+            .btnCtlAdd.PerformClick()
+            .lboxPartControls.SelectedIndex = 3
+            .rdbListBox.PerformClick()
+            .btnAddLboxItem.PerformClick()
+            .btnAddLboxItem.PerformClick()
+            For i = 0 To 1
+                .lboxFormControlItems.SelectedIndex = i
+                .txtFormItemText.Text = {"Off", "On"}(i)
+                .txtFormItemValue.Text = CStr(i)
+                If i = 1 Then Answer("")
+                .txtFormControlName.Text = {"Mode", "Mo de"}(i)
+                .btnModifyFormControlName.PerformClick()
+            Next
+        End With
+        rp.TabControl1.SelectedTab = rp.tabLayout
+        With rp.CtlFormLayout1
+            .btnSetFormLayout.PerformClick()
+            .getNd("Len").Checked = True
+            Answer("")
+            .btnAddToFrame.PerformClick()
+            .txtFrameName.Text = "Geo"
+            .btnAddToFrame.PerformClick()
+            .lboxFrames.SelectedIndex = 0
+            .txtDependent.Text = "Mode"
+            .btnModifyFrame.PerformClick()
+        End With
+        frm.SaveToolStripMenuItem.PerformClick()
+        Dim dpt As DynaPartType = Util.LoadDPTFromFile(file)
+        Dim lay As GlbForms.FormLayout = dpt.adsimForm.frmLayout
+        Assert.Equal("Length", Util.getUPropFromList("Len", dpt.userProps).unitType)
+        Assert.Equal({"Off", "On"}, dpt.adsimForm.GetPartControl("Mode").adDrop.items.Select(Function(c) c.text))
+        Assert.Equal("Geo Mode 0", String.Join(" ", lay.frames.Select(Function(g) g.name & " " & g.dependent & " " & g.dependentValue)))
+        Assert.Equal("Frame.Geo", lay.getSNd("Len").parent.str)
+        Library("")
+        GlbMain.NewModel()
+        GlbDraw.currDraw.ClearDrawingWindow()
+        frm.ShowFullModelWindow()
+        Part.CreateNewPart(100, 100, dpt.id)
+        GlbMain.CMod.parts.Single().ShowForm()
+        Dim geo As ctlCollapse = GlbDocks.DockManager.UserPropsDockCont.Controls.OfType(Of ctlCollapse).Single()
+        Dim form As GlbForms.ADSimFormProps = GlbMain.CMod.parts.Single().DP_Type.adsimForm
+        Assert.Same(geo, form.GetPartControl("Len").adText.txt.Parent)
+        Assert.False(geo.Visible)
+        form.GetPartControl("Mode").adDrop.getCbo.SelectedIndex = 1
+        Assert.True(geo.Visible)
+    End Sub
+
 End Class
