@@ -137,6 +137,23 @@ Public Class JobsFileTests
         Assert.Equal(file, GlbMain.CMod.fileName)
     End Sub
 
+    ''' <summary>J12 on a legacy model file: it is read, zipped beside it as .adfl, and renamed .old.</summary>
+    <Fact>
+    Public Sub LegacyModelFileIsZippedAndRenamed()
+        Dim file As String = NewModelFromMenu("leg.adfl")
+        Util.AddPart(New Part("SetTemperature"))
+        frm.SaveToolStripMenuItem.PerformClick()
+        CloseSaved()
+        Using z = IO.Packaging.Package.Open(file, FileMode.Open, FileAccess.Read), s = z.GetPart(New Uri("/model.aflo", UriKind.Relative)).GetStream(), d = IO.File.Create(dir & "/old.aflo")
+            s.CopyTo(d)
+        End Using
+        frm.OpenFile(dir & "/old.aflo", False)
+        Assert.Single(GlbMain.CMod.parts)
+        Assert.Equal(dir & "/old.adfl", GlbMain.CMod.fileName)
+        Assert.True(IO.File.Exists(dir & "/old.old"))
+        Assert.False(IO.File.Exists(dir & "/old.aflo"))
+    End Sub
+
     ''' <summary>J13, J2: a part file opens in the part editor (OpenFile as for a file named on the command line).</summary>
     <Fact>
     Public Sub OpenPartFile()
