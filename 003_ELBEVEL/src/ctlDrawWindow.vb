@@ -353,7 +353,7 @@ found:
 
                 ' A press on empty canvas starts a rubber-band selection from this point, and the
                 ' timer draws the band while the button is held.
-                If draw.cnxSelected Is Nothing AndAlso draw.partSelected Is Nothing Then
+                If draw.cnxSelected Is Nothing AndAlso (draw.partSelected Is Nothing OrElse (blnShift AndAlso getPart(e.X, e.Y) Is Nothing)) Then
                     draw.objClicked = False
                     draw.blnMultiSelect = True
                     draw.startPt.X = e.X

@@ -282,4 +282,70 @@ Public Class JobsCanvasTests
         Mouse("Down", 85, 90, MouseButtons.Right)
         Assert.True(dw.OpenElectroFloModelToolStripMenuItem.Available)
     End Sub
+
+    ''' <summary>Runs act with a key held down on the display, as the handlers read Control.ModifierKeys.</summary>
+    Private Shared Sub Holding(ByVal key As String, ByVal act As Action)
+        Process.Start("xdotool", "keydown " & key).WaitForExit() : Application.DoEvents()
+        Try
+            act()
+        Finally
+            Process.Start("xdotool", "keyup " & key).WaitForExit() : Application.DoEvents()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub J23DropOnPartReplacesItAndPortPartsAreRefused()
+        Dim ep As Part = Drop("endpoint", 100, 100), fb As Part = Drop("flowbar", 300, 100)
+        Dim ep2 As Part = Drop("endpoint", 400, 300)
+        Drag(100, 100, 250, 100) : Drag(400, 300, 350, 100)
+        GlbUtility.Util.getUPropFromList("Temperature", ep.userProps).value = "25[Celsius]"
+        Answering(Sub() Drop("endpoint", 85, 85))
+        Dim np As Part = GlbMain.CMod.getCurrWindowParts.Single(Function(p) p.Key = ep.Key)
+        Assert.NotSame(ep, np)
+        Assert.Equal(New Point(79, 79), Icon(np).getRect.Location)
+        Assert.Same(fb.lstFlowCnxPts(0), np.lstFlowCnxPts(0).cnxFlowPt)
+        Assert.Same(ep2.lstFlowCnxPts(0), fb.lstFlowCnxPts(1).cnxFlowPt)
+        Assert.Equal("25[Celsius]", GlbUtility.Util.getUPropFromList("Temperature", np.userProps).value)
+        ' A flow port part, dropped on free canvas or over a part, is refused in a regular model.
+        Answering(Sub() Drop("flowport", 85, 285))
+        Answering(Sub() Drop("flowport", 385, 285))
+        Assert.Equal({fb, ep2, np}, GlbMain.CMod.getCurrWindowParts)
+    End Sub
+
+    <Fact>
+    Public Sub J25J26ShiftTogglesSelectionAndCtrlDragCopies()
+        Dim ep As Part = Drop("endpoint", 100, 100), fb As Part = Drop("flowbar", 300, 100)
+        Dim ep2 As Part = Drop("endpoint", 100, 300)
+        Mouse("Down", 85, 90) : Mouse("Up", 85, 90)
+        Holding("shift", Sub()
+                             Mouse("Down", 85, 290) : Mouse("Up", 85, 290)
+                             Mouse("Down", 270, 100) : Mouse("Up", 270, 100)
+                             Assert.Equal({ep, ep2, fb}, dw.draw.lstPartsSelected)
+                             Mouse("Down", 85, 90) : Mouse("Up", 85, 90)
+                             Assert.Equal({ep2, fb}, dw.draw.lstPartsSelected)
+                             ' A band from free canvas toggles what it holds and moves nothing.
+                             Drag(60, 60, 400, 150)
+                         End Sub)
+        Assert.Equal({ep2, ep}, dw.draw.lstPartsSelected)
+        Holding("ctrl", Sub() Drag(85, 290, 185, 340))
+        Dim parts As List(Of Part) = GlbMain.CMod.getCurrWindowParts
+        Assert.Equal(5, parts.Count)
+        Assert.Equal({New Point(79, 279), New Point(79, 79)}, {Icon(ep2).getRect.Location, Icon(ep).getRect.Location})
+        Assert.Equal({New Point(179, 329), New Point(179, 129)}, parts.Skip(3).Select(Function(p) Icon(p).getRect.Location))
+    End Sub
+
+    <Fact>
+    Public Sub J27DuplicateThermalLinkIsRefused()
+        Dim c1 As Part = Drop("capacitance", 100, 400), c2 As Part = Drop("capacitance", 300, 400)
+        Dim c3 As Part = Drop("capacitance", 300, 500)
+        ' The library's resistance type is the default resistance; a second link between the
+        ' same two points, either way round, is refused.
+        Drag(100, 400, 300, 400)
+        Drag(100, 400, 300, 400) : Drag(300, 400, 100, 400)
+        Drag(100, 400, 300, 500)
+        Dim res As Part() = GlbMain.CMod.getCurrWindowParts.Skip(3).ToArray
+        Assert.Equal(2, res.Length)
+        Assert.Equal({c1, c2}, res(0).lstThermResPts.Select(Function(r) r.thermCnxPartPt.part))
+        Assert.Equal({c1, c3}, res(1).lstThermResPts.Select(Function(r) r.thermCnxPartPt.part))
+    End Sub
 End Class
