@@ -357,4 +357,100 @@ Public Class JobsRunTests
                   Assert.Empty(Files("*.doc"))
               End Sub)
     End Sub
+    ' J88, J92, J94 from the Run menu: two fixed load cases run as one batch; with none chosen nothing runs.
+    <Fact>
+    Public Sub RunMenuRunsTwoLoadCasesAsBatchAndRefusesNone()
+        Shown(Sub()
+                  Dim p As Part() = TwoBars()
+                  GlbMain.CMod.expressionInfos.Add(New GlbVariation.ExpressionInfo("Pin", GlbVariation.ExpressionInfo.ExpressionType.Basic))
+                  GlbMain.CMod.loadCases.Add(New GlbVariation.LoadCase With {.name = "a", .values = New List(Of String) From {"2"}})
+                  GlbMain.CMod.loadCases.Add(New GlbVariation.LoadCase With {.name = "b", .values = New List(Of String) From {"4"}})
+                  SetVals(p(0), "Pressure", "Pin")
+                  frm.RunToolStripMenuItem.PerformClick()
+                  Dim run As frmRun = Global.ELBEVEL.My.MyProject.Forms.frmRun
+                  run.chklstLoadCase.SetItemChecked(1, True)
+                  run.btnRun.PerformClick()
+                  Assert.True(WaitFor(Function() GlbMain.CMod.results IsNot Nothing, 30000))
+                  Assert.Equal(405300.0F, GlbMain.CMod.results.endpointResults(0).pressure)
+                  Assert.Equal({"m_a.OUT", "m_b.OUT"}, Files("*.OUT"))
+                  Assert.Equal({"Load Case Name" & vbTab & "s1 (Celsius)" & vbTab, "a" & vbTab & "40" & vbTab, "b" & vbTab & "40" & vbTab},
+                               File.ReadAllLines(dir & "\m_1.sens.xls"))
+                  msgs.Clear()
+                  frm.RunToolStripMenuItem.PerformClick()
+                  run.chklstLoadCase.SetItemChecked(0, False)
+                  run.chklstLoadCase.SetItemChecked(1, False)
+                  run.btnRun.PerformClick()
+                  Assert.StartsWith("Please select at least one load case", msgs.Single())
+                  run.Close()
+              End Sub)
+    End Sub
+
+    ' J91, J93, J92: a bad expression is listed and "still run?" No stops; Yes runs from the chosen restart file,
+    ' and the Solver Manager's buttons signal the solver.
+    <Fact>
+    Public Sub RestartRunAfterErrorsAndSolverManagerSignals()
+        reply = DialogResult.No
+        Shown(Sub()
+                  Dim p As Part() = TwoBars()
+                  Solve()
+                  File.Copy(dir.Replace("\", "/") & "/m.OUT", dir.Replace("\", "/") & "/prev.out")
+                  SetVals(p(2), "Temperature_Fluid", "Tnone*2")
+                  Using run As New frmRun
+                      run.Show()
+                      run.chkRestartFile.Checked = True
+                      run.txtRestartFileName.Text = dir & "\prev.out"
+                      run.btnRun.PerformClick()
+                      Assert.Contains(GlbMain.ErrWarnWindow.ListView1.Items.Cast(Of ListViewItem), Function(i) i.SubItems(1).Text.StartsWith("Variable < Tnone > not found"))
+                      Assert.StartsWith("There were errors encountered", msgs.Single())
+                      Assert.DoesNotContain(NewDocks(), Function(d) d.Text = "Solver Manager")
+                      reply = DialogResult.Yes
+                      run.Show()
+                      run.btnRun.PerformClick()
+                      Dim mgr As ctlSolverManager = LastPanel(Of ctlSolverManager)()
+                      Assert.Equal(File.ReadAllText(dir & "\prev.out"), File.ReadAllText(dir & "\m.RST"))
+                      mgr.btnQuit.PerformClick()
+                      Assert.Equal("1", File.ReadAllText(GlbUtility.GetAppDataPath() & "DUMPRES.DAT"))
+                      mgr.btnWriteResults.PerformClick()
+                      Assert.Equal("0", File.ReadAllText(GlbUtility.GetAppDataPath() & "DUMPRES.DAT"))
+                      Assert.True(WaitFor(Function() msgs.Count = 3, 20000))
+                  End Using
+                  Assert.StartsWith("The solver has finished", msgs(2))
+              End Sub)
+    End Sub
+
+    ' J96, J102, J105, J106 without results, then J98/J101 in another unit: each says so or goes on without them.
+    <Fact>
+    Public Sub ResultJobsWithoutResultsAndColourKeyInFahrenheit()
+        Shown(Sub()
+                  Dim p As Part() = TwoBars()
+                  File.WriteAllText(dir & "\x.out", "not a result" & vbCrLf)
+                  fileDlg = frm.OpenFileDialogResult
+                  dlgFile = (dir & "\x.out").Replace("\", "/")
+                  frm.ShowResultsToolStripMenuItem.PerformClick()
+                  Assert.Null(GlbMain.CMod.results)
+                  frm.ShowSensorGraphsToolStripMenuItem.PerformClick()
+                  GlbDraw.currDraw.partSelected = p(1)
+                  GlbMain.DrawWindow.ResultToolStripMenuItem.PerformClick()
+                  frm.CreateReportToolStripMenuItem.PerformClick()
+                  Assert.Equal({"m.html", "m_mdl.jpg"}, Files("m*").Where(Function(f) f <> "m.adfl").ToArray())
+                  Assert.Equal(3, msgs.Count)
+                  Assert.StartsWith("Index was outside", msgs(0))
+                  Assert.Equal({"Please read results."}, {msgs(1)})
+                  Assert.StartsWith("Results have not been read yet.", msgs(2))
+                  msgs.Clear()
+
+                  Solve()
+                  GlbApplication.appInfo.resTempUnit = GlbInterfaceSetup.iSetup.units.temperatureUnits.First(Function(u) u.name = "Fahrenheit")
+                  GlbResults.Result.ResultMode = GlbResults.EnumResultMode.Temperature
+                  frm.ShowSpectrumToolStripMenuItem.PerformClick()
+                  Dim key As ctlColorKey = GlbMain.GetColorKey()
+                  key.btnApply.PerformClick()
+                  GlbApplication.appInfo.resTempUnit = GlbInterfaceSetup.iSetup.units.temperatureUnits(0)
+                  Assert.Equal({68.0F, 104.0F}, {key.MinFringe, key.MaxFringe})   ' 20 to 40 Celsius
+                  key.rdbUser.Checked = True
+                  key.txtMin.Text = "low"
+                  key.btnApply.PerformClick()
+                  Assert.Equal({"Please set a value for the minimum spectrum value."}, msgs)
+              End Sub)
+    End Sub
 End Class
