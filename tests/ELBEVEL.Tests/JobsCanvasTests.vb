@@ -60,19 +60,6 @@ Public Class JobsCanvasTests
         Fire("ctlDrawWindow_DragDrop", e)
         Return GlbMain.CMod.getCurrWindowParts.LastOrDefault
     End Function
-    ''' <summary>Answers the program's Yes/No question with its default button while act runs.</summary>
-    Private Shared Sub Answering(ByVal act As Action)
-        Dim done As Boolean = False
-        Dim t As Task = Task.Run(Sub()
-                                     Do Until done
-                                         Threading.Thread.Sleep(700)
-                                         If Not done Then Process.Start("xdotool", "key Return").WaitForExit()
-                                     Loop
-                                 End Sub)
-        act()
-        done = True
-        t.Wait()
-    End Sub
 
     Private Shared Function Icon(ByVal prt As Part) As Part.GraphicalIcon
         Return CType(prt.graphicRep, Part.GraphicalIcon)

@@ -27,14 +27,6 @@ Public Class JobsFileTests
         host.Dispose()
     End Sub
 
-    Private Shared Function Xdo(ByVal args As String) As String
-        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Dim out As String = p.StandardOutput.ReadToEnd().Trim()
-            p.WaitForExit()
-            Return out
-        End Using
-    End Function
-
     Private Shared Function VisibleWindows() As String()
         Return Xdo("search --onlyvisible --name .").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
     End Function

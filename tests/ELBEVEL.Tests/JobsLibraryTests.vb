@@ -136,12 +136,6 @@ Public Class JobsLibraryTests
         Assert.Equal(wiz.dpt.id, Util.LoadDPTFromFile(file).id)
     End Sub
 
-    Private Shared Function Xdo(ByVal args As String) As String
-        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Return p.StandardOutput.ReadToEnd().Trim()
-        End Using
-    End Function
-
     ''' <summary>Answers the windows that open next, in turn: types the text (a file dialog's name) if any, then Return.</summary>
     Private Sub Answer(ParamArray texts As String())
         Dim seen As New HashSet(Of String)(Xdo("search --onlyvisible --name .").Split(CChar(vbLf)))

@@ -214,16 +214,7 @@ Public Class RunInputTests
         Directory.CreateDirectory(PART_PATH & "\efrun")
         ' The ribbon's "Create from ElectroFlo" (WPF) after its dialogs: export, complex part ("created" box answered), both files into it.
         Shell(Util.GetElectroFloFolder() & "ElectroFlo.exe " & Chr(34) & eflo & Chr(34) & " adflo " & Chr(34) & aef & Chr(34), AppWinStyle.NormalFocus, True)
-        Dim done As Boolean = False
-        Dim t = Threading.Tasks.Task.Run(Sub()
-                                             Do Until done
-                                                 Threading.Thread.Sleep(700)
-                                                 If Not done Then Process.Start("xdotool", "key Return").WaitForExit()
-                                             Loop
-                                         End Sub)
-        Util.CreateComplexFromElectroFloModel(aef, cmp)
-        done = True
-        t.Wait()
+        Answering(Sub() Util.CreateComplexFromElectroFloModel(aef, cmp))
         Dim zip = ModZip.OpenZip(cmp)
         ModZip.Add_ModFiletoZip(zip, eflo, ModZip.ZipPartEnum.ElectroFlo)
         ModZip.Add_ModFiletoZip(zip, aef, ModZip.ZipPartEnum.EFloInfo)

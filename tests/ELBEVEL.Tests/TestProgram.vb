@@ -39,4 +39,27 @@ Public Module TestProgram
         res.ReadResults(outFile)
         Return res
     End Function
+
+    ''' <summary>Runs xdotool (keys and window search on the test display) and gives what it printed.</summary>
+    Public Function Xdo(ByVal args As String) As String
+        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim out As String = p.StandardOutput.ReadToEnd().Trim()
+            p.WaitForExit()
+            Return out
+        End Using
+    End Function
+
+    ''' <summary>Answers the program's Yes/No question or message box with its default button while act runs.</summary>
+    Public Sub Answering(ByVal act As Action)
+        Dim done As Boolean = False
+        Dim t As Threading.Tasks.Task = Threading.Tasks.Task.Run(Sub()
+                                                                     Do Until done
+                                                                         Threading.Thread.Sleep(700)
+                                                                         If Not done Then Xdo("key Return")
+                                                                     Loop
+                                                                 End Sub)
+        act()
+        done = True
+        t.Wait()
+    End Sub
 End Module
