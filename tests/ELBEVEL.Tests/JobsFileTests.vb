@@ -263,7 +263,7 @@ Public Class JobsFileTests
         AnswerNextWindow(key:="Escape")
         Raise(page.lblCreatePart, "OnLinkClicked", link)
         Assert.Equal(files(0), GlbMain.CMod.fileName)
-        AnswerNextWindow(dir & "/res.adpt", thenKey:="Return")   ' writing the type file counts as a change: Yes saves the model   ' the opened model counts as changed: Yes saves it
+        AnswerNextWindow(dir & "/res.adpt", thenKey:="Return")   ' writing the type file counts as a change: Yes saves the model
         Raise(page.lblCreatePart, "OnLinkClicked", link)
         Assert.Equal(PartTypeEnum.Resistance, CType(GlbMain.CurrDCT, DynaPartType).prtType)
         Assert.Equal(dir & "/res.adpt", GlbApplication.appInfo.openedModels(0))

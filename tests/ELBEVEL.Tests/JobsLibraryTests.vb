@@ -28,8 +28,7 @@ Public Class JobsLibraryTests
         Dim t As New Threading.Thread(Sub()
                                           Do Until stopIt.IsCancellationRequested
                                               Threading.Thread.Sleep(300)
-                                              Dim p = Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name ^ELBEVEL$") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-                                              If p.StandardOutput.ReadToEnd().Trim() <> "" Then Process.Start("xdotool", "key Return").WaitForExit()
+                                              If Xdo("search --onlyvisible --name ^ELBEVEL$") <> "" Then Xdo("key Return")
                                           Loop
                                       End Sub) With {.IsBackground = True}
         t.Start()

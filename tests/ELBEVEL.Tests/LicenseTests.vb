@@ -24,10 +24,7 @@ Public Class LicenseTests
         Using p As Process = Process.Start(psi)
             For i = 1 To 60
                 If p.WaitForExit(500) Then Exit For
-                Dim found As Process = Process.Start(New ProcessStartInfo("xdotool", "search --name ^ELBEVEL$") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-                Dim win As String = found.StandardOutput.ReadToEnd().Trim()
-                found.WaitForExit()
-                If win <> "" Then Process.Start("xdotool", "key Return").WaitForExit()
+                If Xdo("search --name ^ELBEVEL$") <> "" Then Xdo("key Return")
             Next
             Assert.True(p.WaitForExit(5000))
             Assert.Equal(2, p.ExitCode)

@@ -42,11 +42,16 @@ Public Module TestProgram
 
     ''' <summary>Runs xdotool (keys and window search on the test display) and gives what it printed.</summary>
     Public Function Xdo(ByVal args As String) As String
-        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Dim out As String = p.StandardOutput.ReadToEnd().Trim()
-            p.WaitForExit()
-            Return out
-        End Using
+        Do
+            Using p As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+                Dim errs As Threading.Tasks.Task(Of String) = p.StandardError.ReadToEndAsync()
+                Dim out As String = p.StandardOutput.ReadToEnd().Trim()
+                p.WaitForExit()
+                ' A window that closes while a search walks the window tree fails the whole search
+                ' (BadWindow) with a partial list: the search is made again.
+                If Not (args.StartsWith("search") AndAlso errs.Result.Contains("BadWindow")) Then Return out
+            End Using
+        Loop
     End Function
 
     ''' <summary>Answers the program's Yes/No question or message box with its default button while act runs.</summary>
