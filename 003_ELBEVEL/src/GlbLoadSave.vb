@@ -799,7 +799,7 @@ Public Module GlbLoadSave
         If filename.EndsWith(".aprt") Then
             strZip = strZip + ".adpt"
             PartType = ZipPartEnum.Part
-        ElseIf filename.EndsWith(".aflo") Then
+        ElseIf filename.EndsWith(".aflo") OrElse filename.EndsWith(".xml") Then
             strZip = strZip + ".adfl"
             PartType = ZipPartEnum.Model
         End If

@@ -477,10 +477,11 @@ Public Module GlbModel
             Dim res As New GlbResults.Result
             res.ReadResults(outFile)
             results = res
-            If GlbResults.Result.ResultMode = GlbResults.EnumResultMode.None Then
+            If GlbResults.Result.ResultMode = GlbResults.EnumResultMode.None AndAlso formSystemDisplay.CtlRibbon1.AdFloTestRibbon1 IsNot Nothing Then
                 formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.radioTemp.IsChecked = True
                 formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.setResultMode(GlbResults.EnumResultMode.Temperature)
             Else
+                If GlbResults.Result.ResultMode = GlbResults.EnumResultMode.None Then GlbResults.Result.ResultMode = GlbResults.EnumResultMode.Temperature 'no ribbon to set it
                 If GlbApplication.appInfo.isDrawContour Then GlbResults.SetSpectrum()
                 GlbDraw.currDraw.draw_objects()
             End If

@@ -669,7 +669,7 @@ Public Module GlbUtility
             If isFileBaFile Then
                 fileBFolderPath = getFilePathFromFileName(fileBpath)
             Else
-                fileBFolderPath = fileBpath.TrimEnd("/\")
+                fileBFolderPath = fileBpath.TrimEnd("/\".ToCharArray())
             End If
             If filePath.Replace("/", "\").StartsWith(fileBFolderPath.Replace("/", "\")) Then
                 relFilePath = filePath.Remove(0, fileBFolderPath.Length + 1)

@@ -95,6 +95,20 @@ Public Class JobsFileTests
         Assert.Equal(MsgBoxResult.No, frm.PromptSaveCmod())   ' J8: no model
     End Sub
 
+    ''' <summary>J15 over the model's own file: a model saved, made smaller and saved again reopens with the parts it kept.</summary>
+    <Fact>
+    Public Sub SaveAfterDeletingPartsReopens()
+        Dim file As String = NewModelFromMenu("shrink.adfl")
+        For i = 1 To 12 : Util.AddPart(New Part("SetTemperature")) : Next
+        frm.SaveToolStripMenuItem.PerformClick()
+        GlbDraw.currDraw.lstPartsSelected.AddRange(GlbMain.CMod.parts.Skip(2))
+        Answering(Sub() frm.DeleteSelectedToolStripMenuItem.PerformClick())
+        frm.SaveToolStripMenuItem.PerformClick()
+        CloseSaved()
+        Answering(Sub() frm.OpenFile(file, False))   ' a file it cannot read gives a box
+        Assert.Equal(2, GlbMain.CMod?.parts.Count)
+    End Sub
+
     ''' <summary>J11: a new complex part is a component model in an .adpt; the model-only menus hide.</summary>
     <Fact>
     Public Sub NewComplexPart()
@@ -129,21 +143,23 @@ Public Class JobsFileTests
         Assert.Equal(file, GlbMain.CMod.fileName)
     End Sub
 
-    ''' <summary>J12 on a legacy model file: it is read, zipped beside it as .adfl, and renamed .old.</summary>
-    <Fact>
-    Public Sub LegacyModelFileIsZippedAndRenamed()
+    ''' <summary>J12 on a legacy model file (.aflo, or .xml as the dialog offers): it is read, zipped beside it as .adfl, and renamed .old.</summary>
+    <Theory>
+    <InlineData("aflo")>
+    <InlineData("xml")>
+    Public Sub LegacyModelFileIsZippedAndRenamed(ByVal ext As String)
         Dim file As String = NewModelFromMenu("leg.adfl")
         Util.AddPart(New Part("SetTemperature"))
         frm.SaveToolStripMenuItem.PerformClick()
         CloseSaved()
-        Using z = IO.Packaging.Package.Open(file, FileMode.Open, FileAccess.Read), s = z.GetPart(New Uri("/model.aflo", UriKind.Relative)).GetStream(), d = IO.File.Create(dir & "/old.aflo")
+        Using z = IO.Packaging.Package.Open(file, FileMode.Open, FileAccess.Read), s = z.GetPart(New Uri("/model.aflo", UriKind.Relative)).GetStream(), d = IO.File.Create(dir & "/old." & ext)
             s.CopyTo(d)
         End Using
-        frm.OpenFile(dir & "/old.aflo", False)
+        frm.OpenFile(dir & "/old." & ext, False)
         Assert.Single(GlbMain.CMod.parts)
         Assert.Equal(dir & "/old.adfl", GlbMain.CMod.fileName)
         Assert.True(IO.File.Exists(dir & "/old.old"))
-        Assert.False(IO.File.Exists(dir & "/old.aflo"))
+        Assert.False(IO.File.Exists(dir & "/old." & ext))
     End Sub
 
     ''' <summary>J13, J2: a part file opens in the part editor (OpenFile as for a file named on the command line).</summary>

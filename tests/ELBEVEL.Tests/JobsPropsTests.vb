@@ -69,6 +69,21 @@ Public Class JobsPropsTests
     End Sub
 
     <Fact>
+    Public Sub J64_FluidPartTakesUserFluidFile()
+        Dim prt As Part = AddPart("Fluid")
+        prt.ShowForm()
+        Dim sel As ctlFluidSelect = All(Docked("Set Fluid")).OfType(Of ctlFluidSelect).Single()
+        Shown(Sub()
+                  sel.rdbUserFluids.Checked = True
+                  sel.lboxUserFluids.SelectedItem = sel.lboxUserFluids.Items.Cast(Of Object).First(Function(f) f.ToString() = "air")
+                  sel.btnSelectUserFluid.PerformClick()
+              End Sub)
+        Dim fileName As String = prt.getUserProp("File_Name").value.Trim(""""c)
+        Assert.Equal("user\air.prp", fileName.Replace("/", "\"))
+        Assert.True(File.Exists(GetFluidsPath() & fileName))
+    End Sub
+
+    <Fact>
     Public Sub J71_ModelParametersApply()
         frm.ModelPropertiesToolStripMenuItem.PerformClick()
         Dim ctl As ctlModelProps = GlbMain.GetModelPropsControl()
