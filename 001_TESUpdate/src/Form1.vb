@@ -6,7 +6,7 @@ Public Class Form1
     Public installedVersion As String = ""
 
     Public Function GetTESLocation() ' parametrized path
-        Return My.Application.Info.DirectoryPath & "\" ' parametrized path
+        Return My.Application.Info.DirectoryPath & IO.Path.DirectorySeparatorChar ' parametrized path
     End Function
 
     Public Function GetAppDataPath() As String

@@ -1,5 +1,8 @@
+Imports System.Windows.Forms
 Imports ELBEVEL
 Imports ELBEVEL.GlbUtility
+
+<Assembly: BoxesEndInTime>
 
 ''' <summary>What tests of the run need of the program behind the licence check.</summary>
 Public Module TestProgram
@@ -68,3 +71,31 @@ Public Module TestProgram
         t.Wait()
     End Sub
 End Module
+
+''' <summary>
+''' A box that no helper answered would hold its test for ever: from two minutes into a test, each box
+''' its thread shows is closed (the program reads Cancel) and the test fails instead.
+''' </summary>
+Public Class BoxesEndInTime
+    Inherits Xunit.Sdk.BeforeAfterTestAttribute
+    Private ui As Control
+    Private closer As Threading.Timer
+    Private closed As Boolean
+
+    Public Overrides Sub Before(ByVal methodUnderTest As Reflection.MethodInfo)
+        ui = New Control
+        Dim h As IntPtr = ui.Handle   ' made on the test's thread, whose boxes its Invoke reaches
+        closed = False
+        closer = New Threading.Timer(Sub() ui.BeginInvoke(Sub()
+                                                               For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
+                                                                   closed = True
+                                                                   f.Close()
+                                                               Next
+                                                           End Sub), Nothing, 120000, 2000)
+    End Sub
+
+    Public Overrides Sub After(ByVal methodUnderTest As Reflection.MethodInfo)
+        closer.Dispose()
+        Assert.False(closed, "A box was left unanswered: closed after two minutes.")
+    End Sub
+End Class

@@ -40,6 +40,14 @@ Public Class UpdateTests
         Assert.False(File.Exists(Path.Combine(progDir, "old.dll")))
     End Sub
 
+    ''' <summary>J122: after updating, the updater starts the ELBEVEL.exe of its program folder by a path joined with the system's separator (Mono finds the program's assemblies by it).</summary>
+    <Fact>
+    Public Sub UpdaterRestartsTheProgramFromItsProgramFolder()
+        Dim target As String = New TES_Update.Form1().GetTESLocation() & "ELBEVEL.exe"
+        Assert.Equal(Path.Combine(Path.GetDirectoryName(GetType(formSystemDisplay).Assembly.Location), "ELBEVEL.exe"), target)
+        Assert.True(File.Exists(target))
+    End Sub
+
     <Theory>
     <InlineData("2.0.10 release", True)>
     <InlineData("2.1.0", False)>
