@@ -324,15 +324,32 @@ Public Module Solver
             Return rows
         End Function
 
-        ''' <summary>Header, then one row per time: the sensors in input order (1 temperature, 2 flow rate, 3 pressure).</summary>
+        ''' <summary>Header, then one row per time: the sensors in input order (1 temperature, 2 flow rate, 3 pressure),
+        ''' the sensor functions (not evaluated: NA), then the fluid's Tmax and Tmin and per loop (flow bars' Loop_ID)
+        ''' Tmax, Tmin, Pmax, Pmin, FRmax, FRmin.</summary>
         Public Function SensorLines() As List(Of String)
-            Dim lines As New List(Of String) From {"Time" & ControlChars.Tab & String.Join(ControlChars.Tab, sensorNames)}
-            Dim vals As String = String.Join("", sensors.Select(Function(s) ControlChars.Tab & SensorValue(s)))
+            Dim fns As String() = L.Where(Function(x) Text.RegularExpressions.Regex.IsMatch(x, "^\d+,S_\d+=")).Select(Function(x) x.Split(","c, "="c)(1)).ToArray()
+            Dim loops = bars.GroupBy(Function(f) CInt(Num(f(29)))).OrderBy(Function(g) g.Key).ToList()
+            Dim tAll As List(Of Double) = Temps(bars).Concat(eps.Select(Function(e) Num(e(3)))).Concat(tcEps.Values.Where(Function(p) p.ContainsKey(2)).Select(Function(p) p(2))).ToList()
+            Dim lines As New List(Of String) From {"Time" & ControlChars.Tab & String.Join(ControlChars.Tab, sensorNames.Concat(fns).Concat({"Tmax", "Tmin"}).Concat(loops.SelectMany(Function(g) {"Tmax", "Tmin", "Pmax", "Pmin", "FRmax", "FRmin"}.Select(Function(n) n & "_" & g.Key))))}
+            Dim vals As String = String.Join("", sensors.Select(Function(s) ControlChars.Tab & SensorValue(s)).Concat(fns.Select(Function(n) ControlChars.Tab & "NA")))
+            If tAll.Count > 0 Then vals &= String.Join("", {tAll.Max(), tAll.Min()}.Concat(loops.SelectMany(Function(g) LoopValues(g.ToList()))).Select(Function(x) ControlChars.Tab & Fmt(x)))
             Dim steps As Integer = If(transient AndAlso dTime > 0, CInt(Math.Min(1000, Math.Ceiling(tEnd / dTime))), 1)
             For i As Integer = 1 To steps
                 lines.Add(Fmt(tEnd * i / steps) & vals)
             Next
             Return lines
+        End Function
+
+        ''' <summary>Fluid temperatures of flow bars and of their end points.</summary>
+        Function Temps(ByVal fs As IEnumerable(Of String())) As IEnumerable(Of Double)
+            Return fs.SelectMany(Function(f) {Num(f(16)), Num(epById(f(2))(3)), Num(epById(f(3))(3))})
+        End Function
+
+        ''' <summary>Tmax, Tmin, Pmax, Pmin, FRmax, FRmin of a loop's flow bars (pressures are linear, so the ends bound them).</summary>
+        Function LoopValues(ByVal fs As List(Of String())) As Double()
+            Dim p As Double() = fs.SelectMany(Function(f) {Pressure(f, 0), Pressure(f, Nodes(f) - 1)}).ToArray(), q As Double() = fs.Select(Function(f) Num(f(24))).ToArray()
+            Return {Temps(fs).Max(), Temps(fs).Min(), p.Max(), p.Min(), q.Max(), q.Min()}
         End Function
 
         Function SensorValue(ByVal s As String()) As String
