@@ -29,6 +29,13 @@ Public Class wizReplacePart
         settingValue = True
         lstParts.Items.Clear()
         Dim prt As GlbParts.Part = mdl.getPartWGlobalKey(prtKey)
+        ' A missing part throws, and the Enter handler reports it through PrintErr.
+        If prt Is Nothing Then
+            settingValue = False
+            Throw New Exception("Part not found")
+        End If
+        ' The parts library otherwise loads only with the Library Components dock.
+        If GlbInterfaceSetup.iSetup.partTypes.Count = 0 Then LoadParts()
         Dim folder As String = "\" & category.ToLower & "\"
         For Each proto As GlbParts.DynaComponentTypeProtoType In GlbInterfaceSetup.iSetup.partTypes
             If proto.FileName IsNot Nothing AndAlso proto.FileName.Replace("/", "\").ToLower.Contains(folder) Then

@@ -193,6 +193,37 @@ Public Class JobsViewTests
         Assert.True(File.Exists(Path.Combine(dir, "m.adfl")))
     End Sub
 
+    ''' <summary>
+    ''' The model wizard on a saved model holding parts 35 and 37, the parts library not loaded and its
+    ''' dock never shown: Next to the pump page lists the part types of the library's pumps folder, and a
+    ''' choice replaces part 37.
+    ''' </summary>
+    <Fact>
+    Public Sub ModelWizardPumpPageListsLibraryWithoutItsDock()
+        Dim mdl = NewModel()
+        mdl.addPart(New Part("SetTemperature", 35))
+        mdl.addPart(New Part("SetTemperature", 37))
+        GlbLoadSave.SaveModel(mdl.fileName, mdl)
+        Dim pumps As String = Directory.CreateDirectory(Path.Combine(GlbUtility.PART_PATH, "pumps")).FullName
+        PartTypes.BaseTypeCreator.Create_FlowBar(Path.Combine(pumps, "pump_A.adpt"), False)
+        Dim pumpB = PartTypes.BaseTypeCreator.Create_FlowBar(Path.Combine(pumps, "pump_B.adpt"), False)
+        ' No library loaded, as at the program's start.
+        GlbLoadSave.ClearParts()
+
+        Dim wiz As formWizardModel = ELBEVEL.My.MyProject.Forms.formWizardModel
+        wiz.wizSteps.Clear()
+        wiz.Show()
+        ' What the wizard's Open runs after its file dialog.
+        wiz.mdl = GlbLoadSave.OpenModel(mdl.fileName)
+        wiz.NextButton.PerformClick()
+        wiz.NextButton.PerformClick()
+        Dim page As wizReplacePart = wiz.currentWizStep.ctrl
+        Assert.Equal({"pump_A", "pump_B"}, page.lstParts.Items.Cast(Of DynaComponentTypeProtoType).Select(Function(p) p.Name).OrderBy(Function(n) n))
+        page.lstParts.SelectedItem = page.lstParts.Items.Cast(Of DynaComponentTypeProtoType).First(Function(p) p.Name = "pump_B")
+        Assert.Equal(pumpB.id, wiz.mdl.getPartWGlobalKey("37").DP_Type.id)
+        wiz.Close()
+    End Sub
+
     ''' <summary>The licence dialog's "I have a license" shows the find panel; "Free Version" closes it.</summary>
     <Fact>
     Public Sub LicenceDialogShowsFindPanelAndFreeVersionCloses()
