@@ -33,7 +33,11 @@ Public Class JobsFileTests
 
     ''' <summary>Answers the next window that opens: types the text (a dialog's file name), then the key.</summary>
     Private Sub AnswerNextWindow(Optional ByVal text As String = Nothing, Optional ByVal key As String = "Return", Optional ByVal thenKey As String = Nothing)
-        For i = 1 To 5 : Application.DoEvents() : Threading.Thread.Sleep(50) : Next   ' a dialog shown again keeps its windows: let it unmap first
+        ' A dialog shown again keeps its windows: the windows answered before must unmap first.
+        Dim sw As Stopwatch = Stopwatch.StartNew()
+        Do
+            Application.DoEvents() : Threading.Thread.Sleep(50)
+        Loop While VisibleWindows().Intersect(answeredWindows).Any() AndAlso sw.ElapsedMilliseconds < 10000
         Dim before As String() = VisibleWindows()
         Dim t As New Threading.Thread(
             Sub()
@@ -45,8 +49,9 @@ Public Class JobsFileTests
                         Xdo("windowfocus " & w)
                         If text IsNot Nothing Then Xdo("type --delay 10 '" & text & "'") : text = Nothing
                         answered = Xdo("getwindowname " & w)
+                        answeredWindows.Add(w)
+                        before = VisibleWindows()   ' taken before the key: a box the key brings up is new
                         Xdo("key " & k)
-                        before = VisibleWindows()
                         Exit For
                     Next
                 Next
@@ -55,6 +60,7 @@ Public Class JobsFileTests
     End Sub
 
     Private answered As String
+    Private ReadOnly answeredWindows As New Concurrent.ConcurrentBag(Of String)
 
     Private Function DockTitles() As String()
         Return frm.DockPanel1.Contents.Select(Function(c) CType(c, DockContent).Text).ToArray()
