@@ -66,9 +66,12 @@ Public Module TestProgram
                                                                          If Not done Then Xdo("key Return")
                                                                      Loop
                                                                  End Sub)
-        act()
-        done = True
-        t.Wait()
+        Try
+            act()
+        Finally
+            done = True
+            t.Wait()
+        End Try
     End Sub
 End Module
 
