@@ -348,8 +348,8 @@ Public Module Solver
 
         ''' <summary>Tmax, Tmin, Pmax, Pmin, FRmax, FRmin of a loop's flow bars (pressures are linear, so the ends bound them).</summary>
         Function LoopValues(ByVal fs As List(Of String())) As Double()
-            Dim p As Double() = fs.SelectMany(Function(f) {Pressure(f, 0), Pressure(f, Nodes(f) - 1)}).ToArray(), q As Double() = fs.Select(Function(f) Num(f(24))).ToArray()
-            Return {Temps(fs).Max(), Temps(fs).Min(), p.Max(), p.Min(), q.Max(), q.Min()}
+            Dim t As Double() = Temps(fs).ToArray(), p As Double() = fs.SelectMany(Function(f) {Pressure(f, 0), Pressure(f, Nodes(f) - 1)}).ToArray(), q As Double() = fs.Select(Function(f) Num(f(24))).ToArray()
+            Return {t.Max(), t.Min(), p.Max(), p.Min(), q.Max(), q.Min()}
         End Function
 
         Function SensorValue(ByVal s As String()) As String
