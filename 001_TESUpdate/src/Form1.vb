@@ -86,12 +86,14 @@ Public Class Form1
         While i < strLines.Length AndAlso needsChecked <> False
             Dim strline As String = strLines(i)
             Dim splitted() As String = strline.Split(New Char() {" "c}, System.StringSplitOptions.RemoveEmptyEntries)
+            If splitted.Length = 0 Then i += 1 : Continue While
             Dim versonCheckStr As String = splitted(0)
             If versonCheckStr.ToUpper.StartsWith("INSTALL") Then Exit While
             needsChecked = isReadInGreaterThanVersion(versonCheckStr, installedVersion)
             If needsChecked Then
                 For fileIndex As Integer = 1 To splitted.Length - 1
                     Dim fileToAdd As String = splitted(fileIndex)
+                    If System.IO.Path.IsPathRooted(fileToAdd) OrElse Array.IndexOf(fileToAdd.Split("\"c, "/"c), "..") >= 0 Then Continue For
                     If Not neededFiles.Contains(fileToAdd) Then neededFiles.Add(fileToAdd)
                 Next
             End If
