@@ -43,7 +43,9 @@ Public Module ModZip
         Dim contentType As String = Net.Mime.MediaTypeNames.Application.Zip
         ' create the Part to store the object
         Dim packagePart As PackagePart = zip.CreatePart(Uri, contentType, CompressionOption.Normal)
-        CopyStream(PrtStream, packagePart.GetStream)
+        Using partStream As IO.Stream = packagePart.GetStream
+            CopyStream(PrtStream, partStream)
+        End Using
         Return packagePart.GetStream
     End Function
 
@@ -76,7 +78,9 @@ Public Module ModZip
         Dim packagePart As PackagePart = zip.CreatePart(Uri, contentType, CompressionOption.Normal)
 
         Dim bites As Byte() = System.IO.File.ReadAllBytes(fileToAdd)
-        packagePart.GetStream().Write(bites, 0, bites.Length)
+        Using partStream As IO.Stream = packagePart.GetStream()
+            partStream.Write(bites, 0, bites.Length)
+        End Using
 
 
     End Sub
