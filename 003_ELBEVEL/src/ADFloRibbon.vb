@@ -20,10 +20,11 @@ Public Class MyCustomCommand
     Public Shared ReadOnly OpenRecentCommand As New System.Windows.Input.RoutedUICommand("Open Recent", "OpenRecent", GetType(MyCustomCommand))
 
     ''' <summary>
-    ''' Marks the CanExecute query handled so it stops routing up the tree. No other property of the
-    ''' event args is set here.
+    ''' Marks the CanExecute query handled so it stops routing up the tree. The command is also
+    ''' reported as able to execute.
     ''' </summary>
     Public Sub CanExecuteOpenRecent(ByVal sender As Object, ByVal e As System.Windows.Input.CanExecuteRoutedEventArgs)
+        e.CanExecute = True
         e.Handled = True
     End Sub
     ''' <summary>
