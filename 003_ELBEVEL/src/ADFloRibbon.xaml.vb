@@ -11,11 +11,13 @@ Public Class ADFloRibbon
     Public Shared isTESMinimize As Boolean = False
 
     Private m_IsMinimized As Boolean = False
+    Private Shared s_MetadataOverridden As Boolean = False
     Public Overrides Sub OnApplyTemplate()
         MyBase.OnApplyTemplate()
         ' WPF accepts only one metadata override per property and type. A second override for
         ' ADFloRibbon throws, so this must run at most once.
-        If IsMinimizable = False Then
+        If IsMinimizable = False AndAlso Not s_MetadataOverridden Then
+            s_MetadataOverridden = True
             IsMinimizedProperty.OverrideMetadata(GetType(ADFloRibbon), _
                 New System.Windows.FrameworkPropertyMetadata(False, AddressOf propChanged, AddressOf coercChanged))
         End If
