@@ -212,6 +212,7 @@ Partial Public Class formSystemDisplay
         ' ShowDialog blocks until the properties window is closed. AutoSize lets the form grow to
         ' fit the control.
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     Private Sub RunToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RunToolStripMenuItem.Click
