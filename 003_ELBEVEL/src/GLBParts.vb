@@ -135,6 +135,7 @@ Public Module GlbParts
             ' package.
             xmlStream = GlbLoadSave.getStreamFromFile_ZipUnclosed(filePath, zip)
 
+            Try
             Select Case serialType
                 Case GlbLoadSave.EnumSerialFileType.Complex
                     Using reader As XmlReader = XmlReader.Create(xmlStream, settings)
@@ -322,9 +323,11 @@ Public Module GlbParts
                         Loop
                     End Using
             End Select
-            xmlStream.Close()
+            Finally
+                xmlStream.Close()
 
-            ModZip.CloseZip(zip)
+                ModZip.CloseZip(zip)
+            End Try
 
             ' A missing id or name is only reported; the prototype is still built with
             ' Nothing.
@@ -592,7 +595,7 @@ Public Module GlbParts
 
         Public Function getNewID() As String
             keyNum = keyNum + 1
-            Return Now.ToString("yy-MM-Dd-HH-mm-ss") & "-" & keyNum & "-" & My.Computer.Name
+            Return Now.ToString("yy-MM-dd-HH-mm-ss") & "-" & keyNum & "-" & My.Computer.Name
         End Function
 
 #End Region
@@ -611,17 +614,21 @@ Public Module GlbParts
         Public Function Copy() As DynaPartType
             Dim serializer As New Xml.Serialization.XmlSerializer(GetType(DynaPartType))
             Dim tempFile As String = My.Computer.FileSystem.GetTempFileName
-            Dim writer As New StreamWriter(tempFile)
-            serializer.Serialize(writer, Me)
-            writer.Close()
+            Try
+                Using writer As New StreamWriter(tempFile)
+                    serializer.Serialize(writer, Me)
+                End Using
 
-            Dim reader As New StreamReader(tempFile)
-            Dim Deserializer As New Xml.Serialization.XmlSerializer(GetType(DynaPartType))
-            Dim retDPT As DynaPartType = CType(Deserializer.Deserialize(reader),  _
-                                DynaPartType)
-            retDPT.PostLoad(Nothing)
-            reader.Close()
-            Return retDPT
+                Using reader As New StreamReader(tempFile)
+                    Dim Deserializer As New Xml.Serialization.XmlSerializer(GetType(DynaPartType))
+                    Dim retDPT As DynaPartType = CType(Deserializer.Deserialize(reader),  _
+                                        DynaPartType)
+                    retDPT.PostLoad(Nothing)
+                    Return retDPT
+                End Using
+            Finally
+                System.IO.File.Delete(tempFile)
+            End Try
         End Function
 
         Public Sub New(ByVal Name_ As String, ByVal Image_location_ As String, ByVal frmName_ As String, ByVal prtTypeName_ As PartTypeEnum)
@@ -1274,9 +1281,9 @@ Public Module GlbParts
 
             Try
                 Dim serializer As New System.Xml.Serialization.XmlSerializer(GetType(DynaPartType))
-                Dim fs As New System.IO.StreamWriter(path)
-                serializer.Serialize(fs, Me)
-                fs.Close()
+                Using fs As New System.IO.StreamWriter(path)
+                    serializer.Serialize(fs, Me)
+                End Using
                 saved = True
             Catch ex As Exception
                 saved = False
@@ -1559,7 +1566,12 @@ Public Module GlbParts
                     Case Else
                         ' A type loaded from a file is upgraded against this part, so the
                         ' part's own props are brought up to date as well.
-                        partTypeLink = DeserializeDynaComponentType(prtTypeProto.FileName, blnComplex)
+                        _postLoadPart = Me
+                        Try
+                            partTypeLink = DeserializeDynaComponentType(prtTypeProto.FileName, blnComplex)
+                        Finally
+                            _postLoadPart = Nothing
+                        End Try
                         Dim uniqueDpt As DynaPartType = partTypeLink.GetDPT
                         uniqueDpt.PostLoad(Me)
                 End Select
@@ -1743,6 +1755,10 @@ Public Module GlbParts
         ''' Not serialized; it is set at the end of LoadComplex.
         ''' </summary>
         <NonSerialized()> <XmlIgnore()> Private isPartLoadedFromSerial As Boolean = False
+        ''' <summary>
+        ''' The part a component file is being loaded for, passed to PostLoad on load.
+        ''' </summary>
+        Private Shared _postLoadPart As Part
 
 #End Region
 
@@ -1903,24 +1919,29 @@ Public Module GlbParts
             ' the parent, the cached image and the key dictionaries.
             Dim serializer As New XmlSerializer(GetType(Part))
             Dim tempFile As String = My.Computer.FileSystem.GetTempFileName
-            Dim writer As New StreamWriter(tempFile)
-            serializer.Serialize(writer, Me)
-            writer.Close()
-            If pType = PartTypeEnum.Complex Then
-                With CType(partTypeLink, GlbModel.Model)
-                    .PostSave()
-                End With
-            End If
+            Dim retPart As Part
+            Try
+                Using writer As New StreamWriter(tempFile)
+                    serializer.Serialize(writer, Me)
+                End Using
+                If pType = PartTypeEnum.Complex Then
+                    With CType(partTypeLink, GlbModel.Model)
+                        .PostSave()
+                    End With
+                End If
 
-            ' GlbMain.ModifyingPart is captured before deserializing and restored afterwards.
-            ' The new key below is therefore drawn from the same owner that was active before
-            ' the copy started.
-            Dim origModifyingPart As Part = GlbMain.ModifyingPart
-            Dim reader As New StreamReader(tempFile)
-            Dim deserializer As New XmlSerializer(GetType(Part))
-            Dim retPart As Part = CType(deserializer.Deserialize(reader), Part)
-            reader.Close()
-            Util.SetModifyingObject(origModifyingPart)
+                ' GlbMain.ModifyingPart is captured before deserializing and restored afterwards.
+                ' The new key below is therefore drawn from the same owner that was active before
+                ' the copy started.
+                Dim origModifyingPart As Part = GlbMain.ModifyingPart
+                Using reader As New StreamReader(tempFile)
+                    Dim deserializer As New XmlSerializer(GetType(Part))
+                    retPart = CType(deserializer.Deserialize(reader), Part)
+                End Using
+                Util.SetModifyingObject(origModifyingPart)
+            Finally
+                System.IO.File.Delete(tempFile)
+            End Try
 
             ' With prtKey -1 the copy draws a fresh key from the current owner. An explicit
             ' prtKey is used as given, with no check against keys already in use.
@@ -3006,7 +3027,8 @@ Public Module GlbParts
         ''' <summary>
         ''' "CMod" as filePath returns the current model itself, creating a blank
         ''' complexDefinition if needed. Complex files move their part types to the current
-        ''' model. Component files are upgraded with PostLoad(Nothing). For files, dateModified
+        ''' model. Component files are upgraded with PostLoad, against the part being linked if
+        ''' any. For files, dateModified
         ''' is always taken from the write time.
         ''' </summary>
         Public Shared Function DeserializeDynaComponentType(ByVal filePath As String, ByVal blnComplexPart As Boolean) As DynaComponentType
@@ -3037,14 +3059,17 @@ Public Module GlbParts
                 zipDPT = Nothing
                 Dim fs As Stream = GlbLoadSave.getStreamFromFile_ZipUnclosed(filePath, zipDPT)
                 Dim reader As New System.IO.StreamReader(fs)
-                Dim Deserializer As New Xml.Serialization.XmlSerializer(GetType(DynaPartType))
-                dct = CType(Deserializer.Deserialize(reader), DynaPartType)
-                With CType(dct, DynaPartType)
-                    .PostLoad(Nothing)
-                    .filePath = filePath
-                End With
-                reader.Close()
-                ModZip.CloseZip(zipDPT)
+                Try
+                    Dim Deserializer As New Xml.Serialization.XmlSerializer(GetType(DynaPartType))
+                    dct = CType(Deserializer.Deserialize(reader), DynaPartType)
+                    With CType(dct, DynaPartType)
+                        .PostLoad(_postLoadPart)
+                        .filePath = filePath
+                    End With
+                Finally
+                    reader.Close()
+                    ModZip.CloseZip(zipDPT)
+                End Try
             End If
 
             Dim finfo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(filePath)
@@ -3538,6 +3563,8 @@ Public Module GlbParts
                     Dim modd As Part = GlbMain.ModifyingPart
                     If modd Is Nothing Then
                         If GlbMain.ModifyingModel.modelVariables.IsComponent = 0 Then
+                            newPart.RemoveHigherLevelPort()
+                            newPart.DP_Type.parts.Remove(newPart)
                             MsgBox("Flow port and Thermal Port parts are for complex parts, not regular models.")
                             Exit Sub
                         End If
@@ -3640,10 +3667,12 @@ Public Module GlbParts
 
                     Dim partFilePath As String = partFileName
                     Dim partZipFile As System.IO.Packaging.Package = ModZip.OpenZip(partFilePath)
+                    Dim modelZipFile As System.IO.Packaging.Package = Nothing
+                    Try
                     Dim partName As String = GlbUtility.Util.GetSafeFileName(prtDPT.id)
                     Dim efloName As String = partName & ".eflo"
                     Dim efloAdName As String = partName & ".xml"
-                    Dim modelZipFile As System.IO.Packaging.Package = ModZip.OpenZip(CMod.fileName)
+                    modelZipFile = ModZip.OpenZip(CMod.fileName)
 
                     ' Entries already present in the model are never overwritten.
                     If ModZip.IsPartInZip(modelZipFile, efloName) = False Then
@@ -3662,8 +3691,12 @@ Public Module GlbParts
                         efloADStream.Close()
                     End If
 
-                    ModZip.CloseZip(partZipFile)
-                    ModZip.CloseZip(modelZipFile)
+                    Finally
+                        ModZip.CloseZip(partZipFile)
+                        If modelZipFile IsNot Nothing Then
+                            ModZip.CloseZip(modelZipFile)
+                        End If
+                    End Try
                 End If
 
                 For Each subprt As Part In prt.subParts
@@ -3715,7 +3748,7 @@ Public Module GlbParts
                 Dim myInletOutlet As GlbConnections.Port.PortInletOutlet = getEvaluatedSPropVal("Inlet_Outlet", "0", False, False)
                 Dim myColor As String = getEvaluatedSPropVal("Color", "0", False, False)
                 ' Reading NextPortKey uses up one port key on the enclosing type.
-                Dim myPort As New GlbConnections.Port(xLocRel, yLocRel, prtDPT.NextPortKey, False, solverid, GlbConnections.Port.PortInletOutlet.InletOutlet, myPortShape, myColor, False) 'this should really be a flow port, but the scheme will work none the less
+                Dim myPort As New GlbConnections.Port(xLocRel, yLocRel, prtDPT.NextPortKey, False, solverid, myInletOutlet, myPortShape, myColor, False) 'this should really be a flow port, but the scheme will work none the less
                 prtDPT.lstPorts.Add(myPort)
                 'for the special case where a flowport part may be a thermal and cnx pt type need to addd this...
                 If parentPart IsNot Nothing Then
@@ -4098,7 +4131,7 @@ Public Module GlbParts
             Get
                 If prtProp Is Nothing Then
                     setProp()
-                    Return Util.ConvertStringToSingle(value)
+                    If prtProp Is Nothing Then Return Util.ConvertStringToSingle(value)
                 End If
 
                 Return Util.Get_SI_Value(prtProp)
