@@ -230,6 +230,8 @@ Public Module GlbConnections
                                     If fCnxPt.cnxFlowNode IsNot Nothing Then
                                         fCnxPt.cnxFlowNode.x += xMove
                                         fCnxPt.cnxFlowNode.y += yMove
+                                        Util.snapVal(fCnxPt.cnxFlowNode.x)
+                                        Util.snapVal(fCnxPt.cnxFlowNode.y)
                                     End If
                                 Else
                                     If fCnxPt.cnxFlowPt IsNot Nothing Then
@@ -416,7 +418,7 @@ Public Module GlbConnections
                 ElseIf Me.portKey = Me.part.lstFlowCnxPts(1).portKey Then
                     Me._xReal = gRepLine.x2Loc
                 Else
-                    Me._xReal = CInt(((gRepLine.x1Loc + gRepLine.x2Loc) * Me.port.xLocRel) / 100)
+                    Me._xReal = CInt(gRepLine.x1Loc + (gRepLine.x2Loc - gRepLine.x1Loc) * Me.port.xLocRel / 100)
                 End If
             End If
             ' The result is snapped, so a point lands on the same grid as the lines it joins.
@@ -451,7 +453,7 @@ Public Module GlbConnections
                 ElseIf Me.portKey = Me.part.lstFlowCnxPts(1).portKey Then
                     Me._yReal = gRepLine.y2Loc
                 Else
-                    Me._yReal = CInt(((gRepLine.y1Loc + gRepLine.y2Loc) * Me.port.xLocRel) / 100)
+                    Me._yReal = CInt(gRepLine.y1Loc + (gRepLine.y2Loc - gRepLine.y1Loc) * Me.port.xLocRel / 100)
                 End If
             End If
             Util.snapVal(Me._yReal)
@@ -1430,7 +1432,7 @@ Public Module GlbConnections
                     If TypeOf Me.part.graphicRep Is GraphicalFlow Then
                         Dim gFlow As GraphicalFlow = DirectCast(Me.part.graphicRep, GraphicalFlow)
                         If Me.part.lstThermPipePts.Count < 2 Then
-                            val = CInt(gFlow.y1Loc + (gFlow.y2Loc - gFlow.y1Loc) * Me.port.yLocRel / 100)
+                            val = CInt(gFlow.y1Loc + (gFlow.y2Loc - gFlow.y1Loc) * Me.port.xLocRel / 100)
                         Else
                             Dim ind As Integer = Me.part.lstThermPipePts.IndexOf(Me)
                             'look for the last prior prt that was user added
