@@ -328,7 +328,7 @@ Public Module GlbDocks
                     ErrsWarnsLocation = dckState
                 Case DockContentType.UserProperties, DockContentType.SolverProperties
                     PropertiesLocation = dckState
-                Case DockContentType.Graph
+                Case DockContentType.Graph, DockContentType.ModelListview
                     GraphLocation = dckState
                 Case DockContentType.LibComps
                     LibCompsLocation = dckState
@@ -373,6 +373,7 @@ Public Module GlbDocks
             ' StateChanged.
             AddHandler dckCont.DockStateChanged, AddressOf StateChanged
             AddHandler dckCont.FormClosing, AddressOf preDockCloseEvents
+            AddHandler dckCont.FormClosed, Sub(s As Object, e As FormClosedEventArgs) _dockConts.Remove(dckCont)
         End Sub
 
         Public Shared Sub CloseDockOfCtl(ByVal ctl As Control)
