@@ -174,6 +174,7 @@ Public Module GlbDraw
             ' without smoothing.
             g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
             g.DrawLine(pen, x1, y1, x2, y2)
+            g.Dispose()
             g = Nothing
         End Sub
         ''' <summary>
@@ -665,22 +666,34 @@ Public Module GlbDraw
             ' the port colour.
             If cnx_.port.shape = Port.PortShape.Rectangular Then
                 Dim rect As New Rectangle(cnx_.XReal - rad, cnx_.YReal - rad, rad * 2, rad * 2)
-                If blnFill Then FillRectangle(img, New SolidBrush(col), rect)
+                If blnFill Then
+                    Using br As New SolidBrush(col)
+                        FillRectangle(img, br, rect)
+                    End Using
+                End If
                 If blnOutline Then
                     If blnFill Then
                         DrawRectangle(img, Pens.Black, rect)
                     Else
-                        DrawRectangle(img, New Pen(col), rect)
+                        Using pn As New Pen(col)
+                            DrawRectangle(img, pn, rect)
+                        End Using
                     End If
                 End If
             ElseIf cnx_.port.shape = Port.PortShape.Circular Then
                 Dim rect As New Rectangle(cnx_.XReal - rad, cnx_.YReal - rad, rad * 2, rad * 2)
-                If blnFill Then FillEllipse(img, New SolidBrush(col), rect)
+                If blnFill Then
+                    Using br As New SolidBrush(col)
+                        FillEllipse(img, br, rect)
+                    End Using
+                End If
                 If blnOutline Then
                     If blnFill Then
                         DrawEllipse(img, Pens.Black, rect)
                     Else
-                        DrawEllipse(img, New Pen(col), rect)
+                        Using pn As New Pen(col)
+                            DrawEllipse(img, pn, rect)
+                        End Using
                     End If
                 End If
             End If
@@ -819,6 +832,7 @@ Public Module GlbDraw
                     tmpImg = thisPart.img
                     PaintPartIconWithResultColor(thisPart, tmpImg)
                     DrawImage(imgBackground, tmpImg, graphIcon.getRect())
+                    If tmpImg IsNot thisPart.img Then tmpImg.Dispose()
 
                     Dim partName = GlbUtility.Util.getPartDisplayName(thisPart)
 
