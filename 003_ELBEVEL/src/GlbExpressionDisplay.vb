@@ -98,13 +98,13 @@ Module GlbExpressionDisplay
             For i = divideLoc - 1 To 0 Step -1
                 ch = strLoc(i)
                 Select Case ch
-                    Case "("
+                    Case "(", "{"
                         parenc -= 1
                         If parenc < 0 Then
                             'found end of formula
                             Exit For
                         End If
-                    Case ")"
+                    Case ")", "}"
                         parenc += 1
                     ' A backslash or caret never ends the numerator, so a backslash command or a
                     ' power left of the slash stays inside it.
@@ -400,7 +400,7 @@ Module GlbExpressionDisplay
 
     ''' <summary>
     ''' Wraps the run of letters and digits after "_" in braces: "T_in+1" becomes "T_{in}+1". Any
-    ''' other character, including a backslash, ends the subscript.
+    ''' other character ends the subscript, except a backslash at its start: "x_\alpha" becomes "x_{\alpha}".
     ''' </summary>
     Private Function ReplaceUnderscores(ByVal expression As String) As String
         Dim strLoc As String = expression
@@ -410,7 +410,7 @@ Module GlbExpressionDisplay
         While i < strLoc.Length
             If foundUnderscore Then
                 Dim ch As Char = strLoc(i)
-                If Not Char.IsLetterOrDigit(ch) Then
+                If Not (Char.IsLetterOrDigit(ch) OrElse (ch = "\"c AndAlso strLoc(i - 1) = "{"c)) Then
                     'found end of formula
                     foundUnderscore = False
                     strLoc = strLoc.Insert(i, "}")
