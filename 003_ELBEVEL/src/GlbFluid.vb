@@ -417,7 +417,7 @@ Public Module GlbFluid
         Public Sub delete_fluid(ByVal Name As String)
             'Remove the fluids
             For cnt = 0 To GlbInterfaceSetup.iSetup.fluids.Count - 1
-                If Me.name.ToLower = GlbInterfaceSetup.iSetup.fluids(cnt).name.ToLower Then
+                If Name.Replace(" ", "_").ToLower = GlbInterfaceSetup.iSetup.fluids(cnt).name.ToLower Then
                     GlbInterfaceSetup.iSetup.fluids.RemoveAt(cnt)
                     Exit For
                 ElseIf cnt = GlbInterfaceSetup.iSetup.fluids.Count - 1 Then
@@ -553,7 +553,7 @@ Public Module GlbFluid
             folderNode = New Windows.Forms.TreeNode(folderName, 1, 1)
             parentNode.Nodes.Add(folderNode)
 
-            LoadFluidGroups(folderPath, folderNode, tre)
+            LoadFluidGroups(subFolder, folderNode, tre)
             LoadPartsFromDir(subFolder, folderNode, tre)
         Next subFolder
 
