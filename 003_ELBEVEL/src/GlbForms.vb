@@ -1247,6 +1247,9 @@ Public Module GlbForms
                 pnlTemp.Visible = blnVisible
 
                 ref.Controls.Add(pnlTemp)
+                If Not container Is Nothing Then
+                    container.Controls.Add(pnlTemp)
+                End If
                 containerPl = pnlTemp
 
                 ref.Controls.Add(pctl.adDrop.chk)
