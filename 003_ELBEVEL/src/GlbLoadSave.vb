@@ -688,13 +688,13 @@ Public Module GlbLoadSave
     Public Function getStreamFromFile_ZipUnclosed(ByVal filePath As String, ByRef zip As System.IO.Packaging.Package) As IO.Stream
         Dim fstream As IO.Stream = Nothing
         If filePath.EndsWith("adfl") Then
-            zip = OpenZip(filePath)
+            zip = System.IO.Packaging.Package.Open(filePath, System.IO.FileMode.Open, IO.FileAccess.Read)
             fstream = GetfromZip(zip, "model.aflo")
         ElseIf filePath.EndsWith("adpt") Then
-            zip = OpenZip(filePath)
+            zip = System.IO.Packaging.Package.Open(filePath, System.IO.FileMode.Open, IO.FileAccess.Read)
             fstream = GetfromZip(zip, "part.aprt")
         Else
-            fstream = New IO.FileStream(filePath, System.IO.FileMode.Open)
+            fstream = New IO.FileStream(filePath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
         End If
         Return fstream
     End Function
@@ -709,9 +709,12 @@ Public Module GlbLoadSave
         Dim fstream As IO.Stream
         Dim zip As System.IO.Packaging.Package = Nothing
         fstream = getStreamFromFile_ZipUnclosed(filePath, zip)
-        getSerialFileType = getSerialFileTypeFromStream(fstream)
-        fstream.Close()
-        CloseZip(zip)
+        Try
+            getSerialFileType = getSerialFileTypeFromStream(fstream)
+        Finally
+            fstream.Close()
+            CloseZip(zip)
+        End Try
     End Function
 
     Public Function getSerialFileTypeFromStream(ByVal fstream As IO.Stream) As EnumSerialFileType
@@ -765,8 +768,11 @@ Public Module GlbLoadSave
         Dim writer As New Xml.Serialization.XmlSerializer(GetType(Model))
 
         Dim file As New System.IO.StreamWriter(filename)
-        writer.Serialize(file, mdl)
-        file.Close()
+        Try
+            writer.Serialize(file, mdl)
+        Finally
+            file.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -786,8 +792,12 @@ Public Module GlbLoadSave
 
         Dim reader As New Xml.Serialization.XmlSerializer(GetType(Model))
         Dim file As New System.IO.StreamReader(filename)
-        Dim mdl As Model = DirectCast(reader.Deserialize(file), Model)
-        file.Close()
+        Dim mdl As Model = Nothing
+        Try
+            mdl = DirectCast(reader.Deserialize(file), Model)
+        Finally
+            file.Close()
+        End Try
 
         '' Store Backup file path
         Dim filenameBackup As String = Util.getFileNameWOextFromFileName(filename)
@@ -858,6 +868,7 @@ Public Module GlbLoadSave
                 reader.Close()
                 zip.Close()
             End Try
+            SetModifyingObject(modP)
             Return mdl
         End If
         zip.Close()
@@ -881,6 +892,7 @@ Public Module GlbLoadSave
         Dim modP As Part = GlbMain.ModifyingPart
         Dim mdl As Model = Nothing
         Dim fstream As IO.Stream = Nothing
+        Dim loadEx As Exception = Nothing
 
         '' Load Model
         Try
@@ -895,7 +907,7 @@ Public Module GlbLoadSave
                 reader.Close()
             End Try
         Catch ex As Exception
-
+            loadEx = ex
         End Try
 
         '' Finish
@@ -907,7 +919,7 @@ Public Module GlbLoadSave
 
         '' Throw Expection if Model is Nothing
         If mdl Is Nothing Then
-            Throw New Exception("Unable to open model")
+            Throw New Exception("Unable to open model", loadEx)
         End If
 
         '' Finally, Return Model
@@ -1105,8 +1117,12 @@ Public Module GlbLoadSave
         Dim filepath As String = fileName
         Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
         Dim cmodstream As New IO.FileStream(filepath, System.IO.FileMode.Open)
-        Dim mdl As Model = DirectCast(formatter.Deserialize(cmodstream), Model)
-        cmodstream.Close()
+        Dim mdl As Model = Nothing
+        Try
+            mdl = DirectCast(formatter.Deserialize(cmodstream), Model)
+        Finally
+            cmodstream.Close()
+        End Try
 
         '' Set loading draw
         LoadModel(mdl)
