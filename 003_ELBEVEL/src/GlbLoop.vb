@@ -59,6 +59,13 @@ Module GlbLoop
                     Dim fluidNet2 As GlbRun.clsInput.inpFluidNetwork = Nothing
                     If dicCnxFluidNetwork.ContainsKey(cnx1) Then
                         fluidNet = dicCnxFluidNetwork(cnx1)
+                        If Not dicCnxFluidNetwork.ContainsKey(cnx2) Then
+                            fluidNet.lstCnxs.Add(cnx2)
+                            dicCnxFluidNetwork.Add(cnx2, fluidNet)
+
+                            PushCnxFldNet(cnx2, fluidNet)
+                            CheckNeededCnxsForFluidNets()
+                        End If
                     ElseIf dicCnxFluidNetwork.ContainsKey(cnx2) Then
                         ' Only the second port is known. The first joins that network and is
                         ' pushed, so whatever lies beyond it joins too.
@@ -92,6 +99,13 @@ Module GlbLoop
 
                     If dicCnxFluidNetwork.ContainsKey(cnx3) Then
                         fluidNet2 = dicCnxFluidNetwork(cnx3)
+                        If Not dicCnxFluidNetwork.ContainsKey(cnx4) Then
+                            fluidNet2.lstCnxs.Add(cnx4)
+                            dicCnxFluidNetwork.Add(cnx4, fluidNet2)
+
+                            PushCnxFldNet(cnx4, fluidNet2)
+                            CheckNeededCnxsForFluidNets()
+                        End If
                     ElseIf dicCnxFluidNetwork.ContainsKey(cnx4) Then
                         fluidNet2 = dicCnxFluidNetwork(cnx4)
 
@@ -229,6 +243,7 @@ Module GlbLoop
                             If Not fluidNet Is Nothing Then
                                 Dim cnx As GlbConnections.FlowCnxPt = subp.lstFlowCnxPts(0)
                                 If Not dicCnxFluidNetwork.ContainsKey(cnx) Then
+                                    fluidNet.lstCnxs.Add(cnx)
                                     dicCnxFluidNetwork.Add(cnx, fluidNet)
 
                                     PushCnxFldNet(cnx, fluidNet)
@@ -249,8 +264,10 @@ Module GlbLoop
                     Else
                         'we will keep one fluid net for all fluid non parent parts...
                         Dim fluidNet As GlbRun.clsInput.inpFluidNetwork = Nothing
-                        ' Same per-part rule as the top-level pass.
+                        ' Same per-part rule as the top-level pass, except that a heat exchanger
+                        ' starts a new network at its second side.
                         For Each cnx As GlbConnections.FlowCnxPt In subp.lstFlowCnxPts
+                            If subp.pType = GlbParts.PartTypeEnum.HeatExchanger AndAlso Object.ReferenceEquals(cnx, subp.lstFlowCnxPts(2)) Then fluidNet = Nothing
                             If Not dicCnxFluidNetwork.ContainsKey(cnx) Then
                                 If fluidNet Is Nothing Then
                                     fluidNet = New GlbRun.clsInput.inpFluidNetwork
