@@ -243,6 +243,7 @@ Public Module GlbMaterial
          Me.unitCp = untCp
          Me.unitK = untK
          Me.unitTemp = untTemp
+         Me.Comment = comment
 
          'save
          If Not DontAddToList Then
@@ -339,6 +340,7 @@ Public Module GlbMaterial
          Me.unitCp = untCp
          Me.unitK = untK
          Me.unitTemp = untTemp
+         Me.Comment = comment
 
          SaveToFile(MatName)
 
