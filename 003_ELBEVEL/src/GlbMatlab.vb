@@ -29,8 +29,8 @@ Module GlbMatlab
       ' Each chart takes six consecutive Stateflow ids: the chart, then state +1, junction +2,
       ' transition +3, data +4 and instance +5. For id = 1 that is 2 to 7, and for id = 2 it is 8
       ' to 13, so id 1 stays free for the machine. Changing the 6 or the -4 means changing every
-      ' offset in the chart functions.
-      chartID = -4 + id * 6
+      ' offset in the chart functions. From id = 3 on, ids 14 and 15 are skipped for the targets.
+      chartID = -4 + id * 6 + If(id >= 3, 2, 0)
     End Sub
   End Class
 
@@ -55,7 +55,7 @@ Module GlbMatlab
       fromID = fromid_
       id = id_
 
-      chartID = -4 + id * 6
+      chartID = -4 + id * 6 + If(id >= 3, 2, 0)
     End Sub
   End Class
 
