@@ -56,6 +56,7 @@ Module GlbProject
                     sensValues.Add(endLoad.name, values)
 
                     Dim strs() As String = File.ReadAllLines(eachFileName)
+                    If strs.Length = 0 Then Continue For
                     ' Only the last line is read; it holds the final readings. Column 0 is not a
                     ' sensor value; sensor values start at column 1.
                     Dim line As String = strs(strs.Length - 1)
