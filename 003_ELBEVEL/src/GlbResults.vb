@@ -430,6 +430,7 @@ Public Module GlbResults
             linePen = New Pen(getEltColor(val1))
             linePen.Width = 4
             GlbDraw.currDraw.DrawLine(currDraw.getImage(False), linePen, CInt(x1), CInt(y1), CInt(x2), CInt(y2), False)
+            linePen.Dispose()
             Exit Sub
         ElseIf (val1 > val2) Then
             t = val1
@@ -574,6 +575,8 @@ Public Module GlbResults
         ' Width 4 matches the pen used for single-color segments in the value overload.
         gradPen.Width = 4
         GlbDraw.currDraw.DrawLine(currDraw.getImage(False), gradPen, ix1_, iy1_, ix2_, iy2_, True)
+        gradPen.Dispose()
+        linGradBr.Dispose()
 
     End Sub
 
@@ -1648,10 +1651,10 @@ Public Module GlbResults
             If numCapNodes > 0 Then
 
                 currLine = currLine + 5
-                Dim k2 As Integer = Array.IndexOf(linesOfFile, "No of Capacitance Nodes") + 2
+                Dim k2 As Integer = Array.IndexOf(linesOfFile, "No of Capacitance Nodes")
 
                 If k2 <> -1 Then
-                    numCapNodes = CInt(linesOfFile(k2))
+                    numCapNodes = CInt(linesOfFile(k2 + 2))
                 End If
                 'For capacitance results parts we just read in the temperature result
                 For i = 0 To numCapNodes - 1
@@ -2368,6 +2371,7 @@ Public Module GlbResults
                 Dim sensorLine As String()
                 Dim nbrSensors As Integer, nbrSensFnsIncluded As Integer
 
+                Try
                 Do
                     s = sr.ReadLine
                     ' Comparing with vbNullString treats Nothing and an empty string alike, so a
@@ -2460,8 +2464,10 @@ Public Module GlbResults
                         End If
                     End If
                 Loop While s <> vbNullString
-                sr.Close()
-                fs.Close()
+                Finally
+                    sr.Close()
+                    fs.Close()
+                End Try
                 lastSensorLineRead_ = index
             End If
         End Sub
@@ -2530,7 +2536,7 @@ Public Module GlbResults
 
                             If sensorDataLine.Length > 1 Then
                                 'Loop thru the results that exist for a particular line
-                                For cnt = 1 To sensorDataLine.Length - 1
+                                For cnt = 1 To Math.Min(CMod.sensors.Count, sensorDataLine.Length - 1)
                                     sensor = CMod.sensors(cnt - 1)
                                     sensor.sensResult.Add(Util.ConvertStringToSingle(sensorDataLine(cnt)))
                                 Next
