@@ -14,6 +14,7 @@ Partial Public Module GlbRun
                 ' Regular term value.
                 If currentTermRef = ReferralType.RefersToME OrElse newRef = ReferralType.RefersToME Then
                     currentRef = ReferralType.RefersToME
+                    currentTermRef = ReferralType.RefersToME
                     inptbl.isMEReferred = True
                 ElseIf newRef = ReferralType.RefersToParent Then
                     inptbl.isParentReferred = True
@@ -377,7 +378,7 @@ Partial Public Module GlbRun
 
                             End If
 
-                        ElseIf prt.pType = GlbParts.PartTypeEnum.Complex AndAlso prt.IsUserPropInPart(uvarname) Then
+                        ElseIf prt IsNot Nothing AndAlso prt.pType = GlbParts.PartTypeEnum.Complex AndAlso prt.IsUserPropInPart(uvarname) Then
                             Dim ivar As InpVarUserProp
                             ivar = DirectCast(GlbUtility.Util.DicGet(userPropExpressions(prt.GlobalKey), uvarname), InpVarUserProp)
                             If ivar.uprop.unitType <> "" AndAlso ivar.uprop.unitType <> "[Unitless]" AndAlso unitname Is Nothing Then
