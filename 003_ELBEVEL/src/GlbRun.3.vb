@@ -126,7 +126,7 @@ Partial Public Module GlbRun
                         inpFB.Pressure_Change = inpVar.getSpropExpression(inpFB.prt, "Pressure_Change", False)
                         inpFB.Fixed_Pressure_Change = inpVar.getSpropExpression(inpFB.prt, "is_Pressure_Change_Fixed", False)
 
-                        If CInt(inpFB.Fixed_Flow_Rate) <> 0 Then
+                        If Not Util.IsNumber(inpFB.Fixed_Flow_Rate) OrElse CInt(inpFB.Fixed_Flow_Rate) <> 0 Then
                             ' A pressure change that is not a plain number, such as a variable, is
                             ' treated as given and triggers the warning.
                             If Not Util.IsNumber(inpFB.Pressure_Change) OrElse Util.ConvertStringToSingle(inpFB.Pressure_Change) <> 0 Then
@@ -145,7 +145,7 @@ Partial Public Module GlbRun
                         ' Roughness must be over zero only when wall friction is calculated.
                         ' Otherwise a nonzero numeric roughness only produces a warning, and an
                         ' expression is ignored.
-                        If CInt(inpFB.Calc_Wall_Friction) = 1 Then
+                        If Not Util.IsNumber(inpFB.Calc_Wall_Friction) OrElse CInt(inpFB.Calc_Wall_Friction) = 1 Then
                             checkOverZero(inpFB.Roughness, inpFB.prt, "Roughness")
                         ElseIf Util.IsNumber(inpFB.Roughness) AndAlso Util.ConvertStringToSingle(inpFB.Roughness) <> 0 Then
                             lstWarns.Add(New PartMsg("Roughness set, but wall friction is not set to be calculated.", inpFB.prt))
