@@ -109,6 +109,7 @@ nextP:
                     lstFlowCnx.Add(cnxFP)
 
                     For Each FP As GlbConnections.FlowCnxPt In lstFlowCnx
+                        If netw.lstFlowCnxPts.Contains(FP) Then Continue For
                         netw.lstFlowCnxPts.Add(FP)
                         ' A point can appear more than once in the collected list. The guard stops
                         ' Dictionary.Add from throwing on a duplicate key.
@@ -155,6 +156,7 @@ nextP:
                         lstFlowCnx.Add(cnxFP)
 
                         For Each FP As GlbConnections.FlowCnxPt In lstFlowCnx
+                            If netw.lstFlowCnxPts.Contains(FP) Then Continue For
                             netw.lstFlowCnxPts.Add(FP)
                             If Not dicCnxFlowNetwork.ContainsKey(FP) Then dicCnxFlowNetwork.Add(FP, netw)
 
@@ -162,7 +164,7 @@ nextP:
                                 Case GlbParts.PartTypeEnum.EndPoint, GlbParts.PartTypeEnum.InletOutletThermo
                                     netw.lstEPs.Add(getMdlPartFromDictionary(FP.part))
                                 Case GlbParts.PartTypeEnum.FlowBar, GlbParts.PartTypeEnum.Compressor, GlbParts.PartTypeEnum.Condenser, GlbParts.PartTypeEnum.Evaporator,
-                                     GlbParts.PartTypeEnum.Valve, GlbParts.PartTypeEnum.Turbine, GlbParts.PartTypeEnum.Pump, GlbParts.PartTypeEnum.Pipe, GlbParts.PartTypeEnum.Boiler, GlbParts.PartTypeEnum.MixingChamber, GlbParts.PartTypeEnum.Divider
+                                     GlbParts.PartTypeEnum.Valve, GlbParts.PartTypeEnum.Turbine, GlbParts.PartTypeEnum.Pump, GlbParts.PartTypeEnum.Pipe, GlbParts.PartTypeEnum.Boiler, GlbParts.PartTypeEnum.HeatExchanger, GlbParts.PartTypeEnum.MixingChamber, GlbParts.PartTypeEnum.Divider
                                     netw.lstFBs.Add(getMdlPartFromDictionary(FP.part))
                             End Select
                         Next
