@@ -350,7 +350,7 @@ Partial Public Module GlbRun
                             'check for the same name
 
                             For Each f As GlbFluid.Fluid In lstFluids
-                                If f.fluidType = type AndAlso f.name.ToLower = nm Then
+                                If f.fluidType = type AndAlso f.name.ToLower = nm.ToLower Then
                                     fluidNet.fluid = f
                                 End If
                             Next
