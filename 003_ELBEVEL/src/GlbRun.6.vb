@@ -113,10 +113,9 @@ Partial Public Module GlbRun
                         End If
                         mtti = Nothing
                         tstr = TBLPRE & typStr & "[" & r & "]"
-                        ' prt.GlobalKey is read directly here, so this branch needs a part even
-                        ' though the lookup above allows none. If no instance matches, nothing is
-                        ' put in place of the reference.
-                        mtti = GetFinalTableInst(tstr, prt.GlobalKey)
+                        ' The same key as the lookup above is used here, so no part is needed.
+                        ' If no instance matches, nothing is put in place of the reference.
+                        mtti = GetFinalTableInst(tstr, numPartGlbKey)
                         If mtti IsNot Nothing Then
                             solverName = mtti.SolverName
                             newexp += solverName
@@ -153,9 +152,9 @@ Partial Public Module GlbRun
                             itv = GlbUtility.Util.DicGet(inpVar.tablesModel, typStr)
                         End If
                         If itv IsNot Nothing Then
-                            ' it2 is r with IME replaced by the part's GlobalKey. It is tried only
-                            ' when r itself is not a key.
-                            Dim it2 As String = r.Replace(IME, prt.GlobalKey)
+                            ' it2 is r with IME replaced by the part's GlobalKey, or by the no-part
+                            ' key. It is tried only when r itself is not a key.
+                            Dim it2 As String = r.Replace(IME, numPartGlbKey)
                             If GlbUtility.Util.DicHas(itv.ivInsts, r) Then
                                 Dim itvi As InpVariation.InpVarTableInst = GlbUtility.Util.DicGet(itv.ivInsts, r)
                                 solverName = itvi.IVinstName
@@ -229,9 +228,9 @@ Partial Public Module GlbRun
 
                     mtti = Nothing
                     tstr = TBLPRE & typStr & "[" & r & "]"
-                    ' As above, this needs a part, and an unmatched instance leaves nothing in
-                    ' place of the reference.
-                    mtti = GetFinalTableInst(tstr, prt.GlobalKey)
+                    ' As above, an unmatched instance leaves nothing in place of the
+                    ' reference.
+                    mtti = GetFinalTableInst(tstr, numPartGlbKey)
                     If mtti IsNot Nothing Then
                         solverName = mtti.SolverName
                         newexp += solverName
@@ -463,16 +462,29 @@ Partial Public Module GlbRun
                 If TypeOf ivtn Is inpTableInst Then
                     newSt = (CType(ivtn, inpTableInst)).SolverName
                 End If
-                ' This is a plain substring match, so a var named "A" counts as referenced by any
-                ' expression containing "AB". Every match also adds vr to that var's
+                ' Only whole-name occurrences count, so a var named "A" is not referenced by an
+                ' expression containing only "AB". Every match also adds vr to that var's
                 ' lstVarsThatRefMe, which getLowestIndThatRefsMe reads later.
-                If strExpression.Contains(newSt) Then
+                If ContainsWholeName(strExpression, newSt) Then
                     Dim ind As Integer = lstOrderedVars.IndexOf(ivtn)
                     lastIndex = Math.Max(lastIndex, ind)
                     ivtn.lstVarsThatRefMe.Add(vr)
                 End If
             Next
             Return lastIndex
+        End Function
+
+        Private Function ContainsWholeName(strExpression As String, name As String) As Boolean
+            If name.Length = 0 Then Return strExpression.Contains(name)
+            Dim pos As Integer = strExpression.IndexOf(name, StringComparison.Ordinal)
+            While pos >= 0
+                Dim endP As Integer = pos + name.Length
+                Dim befOk As Boolean = pos = 0 OrElse Not (Char.IsLetterOrDigit(strExpression(pos - 1)) OrElse strExpression(pos - 1) = "_"c)
+                Dim aftOk As Boolean = endP >= strExpression.Length OrElse Not (Char.IsLetterOrDigit(strExpression(endP)) OrElse strExpression(endP) = "_"c)
+                If befOk AndAlso aftOk Then Return True
+                pos = strExpression.IndexOf(name, pos + 1, StringComparison.Ordinal)
+            End While
+            Return False
         End Function
 
         Public Sub checkPressureSetInLoops()
