@@ -49,7 +49,7 @@ Partial Public Module GlbRun
                 End If
 
                 '10/15/2014 -------
-                Dim oldKey = oldIVstr
+                Dim oldKey = _IVstr
                 oldTblInstNameForDic = inpTableInst.getTableInstNameForDict(tblInst, tblInst.IVstr)
                 tblInst.IVstr = _IVstr
                 If oldIVstr <> oldKey Then
@@ -306,6 +306,7 @@ Partial Public Module GlbRun
 
             Dim FS As New FileStream(fPath, IO.FileMode.Create)
             Dim SW As New StreamWriter(FS, System.Text.Encoding.ASCII)
+            Try
 
             Dim fileNameWOExt As String = Util.getNameFromFileName(inpFileName, False)
             Dim sensorFile As String = fileNameWOExt & ".sensor.xls"
@@ -338,8 +339,10 @@ Partial Public Module GlbRun
             SW.WriteLine("'" & EFloDir & "'")
 
             SW.Flush()
+            Finally
             SW.Close()
             FS.Close()
+            End Try
 
             ' The returned name is the output file that the solver will write, with the .OUT
             ' extension.
