@@ -459,7 +459,6 @@ Partial Public Module GlbRun
                 ep.lstInpParts.Add(Me)
                 If flowPath1.isThermo Then
                     flowPath1.inpTCFB.setInlet(ep, inp)
-                    ep.lstInpParts.Add(flowPath1.inpTCFB)
                 End If
             End Sub
             Public Sub setOutlet1(ByVal ep As inpEP_Base, ByVal inp As clsInput)
@@ -467,7 +466,6 @@ Partial Public Module GlbRun
                 ep.lstInpParts.Add(Me)
                 If flowPath1.isThermo Then
                     flowPath1.inpTCFB.setOutlet(ep, inp)
-                    ep.lstInpParts.Add(flowPath1.inpTCFB)
                 End If
             End Sub
             Public Sub setInlet2(ByVal ep As inpEP_Base, ByVal inp As clsInput)
@@ -475,7 +473,6 @@ Partial Public Module GlbRun
                 ep.lstInpParts.Add(Me)
                 If flowPath2.isThermo Then
                     flowPath2.inpTCFB.setInlet(ep, inp)
-                    ep.lstInpParts.Add(flowPath2.inpTCFB)
                 End If
             End Sub
             Public Sub setOutlet2(ByVal ep As inpEP_Base, ByVal inp As clsInput)
@@ -483,7 +480,6 @@ Partial Public Module GlbRun
                 ep.lstInpParts.Add(Me)
                 If flowPath2.isThermo Then
                     flowPath2.inpTCFB.setOutlet(ep, inp)
-                    ep.lstInpParts.Add(flowPath2.inpTCFB)
                 End If
             End Sub
 
