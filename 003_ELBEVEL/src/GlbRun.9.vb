@@ -336,7 +336,8 @@ Partial Public Module GlbRun
                             Dim parKey = prt.parentPart.GlobalKey
                             Util.ReplaceSlvVarKeywGlbKey(sFunc.expressionEvaluated, parKey, "")
                         End If
-                        Dim sEvaluated As String = sFunc.expressionEvaluated.Replace(IME, prt.GlobalKey)
+                        Dim sEvaluated As String = sFunc.expressionEvaluated
+                        If prt IsNot Nothing Then sEvaluated = sEvaluated.Replace(IME, prt.GlobalKey)
                         sFunc.expressionEvaluated = sEvaluated
                         Dim oldexpression = sFunc.sensFunc.expression
                         SetReferencesInString(oldexpression, prt, isMEreferred, isPart, New List(Of String))
