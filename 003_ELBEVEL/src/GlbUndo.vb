@@ -48,7 +48,7 @@ Module GlbUndo
             ' It is easier to save all five sets of files then trying to pick and choose which got changed.
             Dim strFileStub As String = GlbUtility.Util.getFileNameWOextFromFileName(GlbMain.CMod.fileName)
 
-            Dim fs As FileStream
+            Dim fs As FileStream = Nothing
             Dim bf As BinaryFormatter
 
 
@@ -91,6 +91,7 @@ Module GlbUndo
                 bf.Serialize(fs, CMod)
                 fs.Close()
             Catch ex As Exception
+                If fs IsNot Nothing Then fs.Close()
                 Call GlbUtility.Util.DoCmd("Unable to save undo file: " + ex.Message, False)
             End Try
 
@@ -145,8 +146,11 @@ Module GlbUndo
 
             formatterCMod = New BinaryFormatter
             cFileUndo = New FileStream(strFileStub + ".undo" + numUndos.ToString, FileMode.Open)
-            NewCmod = CType(formatterCMod.Deserialize(cFileUndo), GlbModel.Model)
-            cFileUndo.Close()
+            Try
+                NewCmod = CType(formatterCMod.Deserialize(cFileUndo), GlbModel.Model)
+            Finally
+                cFileUndo.Close()
+            End Try
 
             Dim theDockCont As DockContent
 
@@ -250,7 +254,7 @@ Module GlbUndo
 
 
             For i As Integer = numTotalUndo To 0 Step -1
-                If i - numEndUndos + numUndos <= 6 Then
+                If i + numUndos < lstFileNames.Count Then
                     File.Copy(lstFileNames(i), lstFileNames(i + numUndos), True)
                 End If
             Next
@@ -299,8 +303,11 @@ Module GlbUndo
 
             formatterCMod = New BinaryFormatter
             cFileUndo = New FileStream(strFileName, FileMode.Open)
-            NewCmod = DirectCast(formatterCMod.Deserialize(cFileUndo), GlbModel.Model)
-            cFileUndo.Close()
+            Try
+                NewCmod = DirectCast(formatterCMod.Deserialize(cFileUndo), GlbModel.Model)
+            Finally
+                cFileUndo.Close()
+            End Try
 
             loadmodel(NewCmod)
 
