@@ -324,6 +324,9 @@ Public Class DynaSensorFunction
                                     ' follows the current culture.
                                     currVal = y
                                     Return currVal
+                                Else
+                                    currVal = prevProp.value
+                                    Return currVal
                                 End If
                             End If
                         End If
