@@ -67,7 +67,7 @@ Public Module GlbInterfaceSetup
                     ' Records the file the material came from, overwriting any fileName stored
                     ' inside it.
                     matx.fileName = fname
-                    iSetup.materials.Add(matx)
+                    Me.materials.Add(matx)
 
                 Next
             End If
@@ -79,8 +79,12 @@ Public Module GlbInterfaceSetup
 
             Dim serializer As System.Xml.Serialization.XmlSerializer = New Xml.Serialization.XmlSerializer(GetType(Material))
             Dim objStreamReader As New System.IO.StreamReader(fpath)
-            Dim item As Material = serializer.Deserialize(objStreamReader)
-            objStreamReader.Close()
+            Dim item As Material
+            Try
+                item = serializer.Deserialize(objStreamReader)
+            Finally
+                objStreamReader.Close()
+            End Try
 
             Return item
 
