@@ -423,6 +423,7 @@ Public Module GlbUnit
         If GlbInterfaceSetup.iSetup.units.heatCapacityRateUnits.Count = 0 Then
             Dim J_C1 As New ELBEVEL.GlbUnit.Unit
             J_C1.create_unit("W_per_C", "heat_capacity_rate", 1.0, 0, "", "True", "W/C")
+            changed = True
         End If
 
         '************************************
