@@ -31,6 +31,12 @@ Partial Public Module GlbRun
                     ' set cnxs[0 and 1 for pipe] and [2 and 3 for shell] as part of fld networks based on whether they have already been added to a particular fld network
                     If dicCnxFluidNetwork.ContainsKey(hxCnx1) Then
                         fldNet = dicCnxFluidNetwork(hxCnx1)
+                        If Not dicCnxFluidNetwork.ContainsKey(hxCnx2) Then
+                            fldNet.lstCnxs.Add(hxCnx2)
+                            dicCnxFluidNetwork.Add(hxCnx2, fldNet)
+                            PushCnxFldNet(hxCnx2, fldNet)
+                            CheckNeededCnxsForFluidNets()
+                        End If
                     Else
                         If dicCnxFluidNetwork.ContainsKey(hxCnx2) Then
                             fldNet = dicCnxFluidNetwork(hxCnx2)
@@ -56,6 +62,12 @@ Partial Public Module GlbRun
 
                     If dicCnxFluidNetwork.ContainsKey(hxCnx3) Then
                         fldNet2 = dicCnxFluidNetwork(hxCnx3)
+                        If Not dicCnxFluidNetwork.ContainsKey(hxCnx4) Then
+                            fldNet2.lstCnxs.Add(hxCnx4)
+                            dicCnxFluidNetwork.Add(hxCnx4, fldNet2)
+                            PushCnxFldNet(hxCnx4, fldNet2)
+                            CheckNeededCnxsForFluidNets()
+                        End If
                     Else
                         If dicCnxFluidNetwork.ContainsKey(hxCnx4) Then
                             fldNet2 = dicCnxFluidNetwork(hxCnx4)
@@ -185,6 +197,7 @@ Partial Public Module GlbRun
                             If fldNet IsNot Nothing Then
                                 Dim subCnx As GlbConnections.FlowCnxPt = subPrt.lstFlowCnxPts(0)
                                 If Not dicCnxFluidNetwork.ContainsKey(subCnx) Then
+                                    fldNet.lstCnxs.Add(subCnx)
                                     dicCnxFluidNetwork.Add(subCnx, fldNet)
                                     PushCnxFldNet(subCnx, fldNet)
                                     CheckNeededCnxsForFluidNets()
