@@ -334,9 +334,8 @@ Partial Public Module GlbRun
             Dim IsThermo As Boolean = CMod.IsModelThermo
             Dim nUserMix As Integer = 0
             For Each objFluid As GlbFluid.Fluid In lstFluids
-                ' User mixtures are counted before the writing loop because that loop rewrites
-                ' fluidType "3" to "1". If this method runs again on the same list, the mixture
-                ' count comes out as zero.
+                ' User mixtures are counted before the writing loop, which writes them with model
+                ' "1" but leaves fluidType "3" on the fluid.
                 If objFluid.fluidType = "3" Then
                     nUserMix += 1
                 End If
@@ -383,7 +382,7 @@ Partial Public Module GlbRun
                     End If
                     If objFluid.fluidType = "3" Then
                         'Handle User Mixtures distinctly
-                        objFluid.fluidType = "1"
+                        Dim sMixType As String = "1"
                         ' Text between double quotes alternates percent and fluid name, and empty
                         ' pieces are dropped. Any text left between the quotes counts as a token
                         ' too.
@@ -392,7 +391,7 @@ Partial Public Module GlbRun
                         ' conversion rounds to even, so 3 tokens give nf = 2, and lst(3) then
                         ' raises IndexOutOfRangeException. With 4 tokens, nf = 2.
                         Dim nf As Integer = lst.Length * 0.5
-                        SW.WriteLine(cnt & "             " & objFluid.fluidType & "           MIXTURE")
+                        SW.WriteLine(cnt & "             " & sMixType & "           MIXTURE")
                         SW.WriteLine(nf & " = Number of Fluids")
                         For i As Integer = 0 To nf - 1
                             ' The percent string is converted implicitly, so "50" becomes 0.5.
