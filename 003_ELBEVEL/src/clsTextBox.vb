@@ -66,9 +66,9 @@
             sensorName = sens.name
             sensType = sens.sensType
         Else
-            ' Clearing the name leaves sensType at its previous value, and ShouldDraw still reads
-            ' that value.
+            ' Clearing the name also resets sensType, which ShouldDraw reads.
             sensorName = ""
+            sensType = Sensor.SensorType.NoSensor
         End If
     End Sub
 
@@ -242,6 +242,8 @@
         Dim sizeText = gr.MeasureString(txt, GetLabelFont(), 500, fmt)
         sizeText.Width += 10
         sizeText.Height += 4
+        gr.Dispose()
+        fmt.Dispose()
         Return sizeText
     End Function
 
