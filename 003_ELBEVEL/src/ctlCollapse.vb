@@ -99,7 +99,7 @@ Public Class ctlCollapse
 
 
         'Make sure not to forget to Dispose your objects so you don't create a memory leak
-        e.Dispose()
+        GradBrush.Dispose()
     End Sub
 
 End Class
