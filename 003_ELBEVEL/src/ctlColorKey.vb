@@ -155,7 +155,9 @@ Public Class ctlColorKey
             ' j = 0, the minimum, is drawn at the bottom with the last colour of the list.
             msg = (gap2 - 1 - j) * AdjBarWidth
             col = GlbResults.SpectrumColors(GlbResults.SpectrumColors.Count - 1 - (StepSize * (j)))
-            g.FillRectangle(New System.Drawing.SolidBrush(col), 0, msg, barwidth - 1, AdjBarWidth)
+            Using br As New System.Drawing.SolidBrush(col)
+                g.FillRectangle(br, 0, msg, barwidth - 1, AdjBarWidth)
+            End Using
 
 
             ' draw the numbers
@@ -186,6 +188,7 @@ Public Class ctlColorKey
 
         Me.Refresh()
 
+        g.Dispose()
         g = Nothing
 
     End Sub
