@@ -134,7 +134,7 @@ Public Class ctlDrawWindow
                             ' (96, 46) to (104, 54).
                             If draw.isPointInRect(e.X, e.Y, portL.XReal - portRadius, portL.YReal - portRadius, portL.XReal + portRadius, portL.YReal + portRadius, False) Then
                                 draw.cnxSelected = portL
-                                Exit For
+                                GoTo found
                             End If
                         End If
                     Next
@@ -377,6 +377,7 @@ found:
                 If e.Button = MouseButtons.Right Then
                     SetContextMenuItems()
                     Timer1.Stop()
+                    draw.blnMultiSelect = False
                     draw.objClicked = False ' Otherwise flags for moving the object are still set :-)
                     Return
                 End If
@@ -737,6 +738,7 @@ found:
             x2 = draw.endPt.X / draw.zoomScale
             y2 = draw.endPt.Y / draw.zoomScale
             draw.DrawRectangle(draw.getImage(True), pen, New Rectangle(Math.Min(x1, x2), Math.Min(y1, y2), Math.Abs(x2 - x1), Math.Abs(y2 - y1)))
+            pen.Dispose()
             Util.RefreshPic()
 
         End If
