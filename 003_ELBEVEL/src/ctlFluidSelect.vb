@@ -46,6 +46,8 @@ Public Class ctlFluidSelect
             ' Checked raises CheckedChanged, which shows the matching panel.
             If pUp.value = "1" Then
                 rdbLibraryFluids.Checked = True
+            ElseIf pUp.value = "3" Then
+                rdbMixture.Checked = True
             Else
                 rdbUserFluids.Checked = True
             End If
@@ -131,8 +133,11 @@ Public Class ctlFluidSelect
         lboxUserFluids.Items.Clear()
         Dim pdn As String = GlbUtility.GetFluidsPath() & "user"
         Dim files As String()
-        ' Unlike the library folder, the user folder is not created here, so it must already
-        ' exist. Subfolders are searched too.
+        ' Like the library folder, the user folder is created here when it does not exist yet.
+        ' Subfolders are searched too.
+        If Not Directory.Exists(pdn) Then
+            Directory.CreateDirectory(pdn)
+        End If
         files = Directory.GetFiles(pdn, "*.prp", SearchOption.AllDirectories)
         Dim fld As UserFluid
         Dim fluid As String
