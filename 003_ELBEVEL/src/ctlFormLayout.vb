@@ -298,7 +298,7 @@ Public Class ctlFormLayout
                 Dim frmnd As GlbForms.FormLayout.Tree = dpt.adsimForm.frmLayout.getSNd("Frame." & frm.name)
                 frmnd.parent.nodes.Remove(frmnd)
                 TParentNode.Nodes.Remove(real_frmnd)
-                lboxFrames.Items.Remove(frm)
+                lboxFrames.Items.Remove(lboxFrames.SelectedItem)
                 dpt.adsimForm.frmLayout.frames.Remove(frm)
             End If
         Catch ex As Exception
