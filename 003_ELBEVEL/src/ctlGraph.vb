@@ -57,14 +57,14 @@ Partial Public Class ctlGraph
             Try
                 Dim tp0 As TableProp = tbl.tableProps.Item(0)
                 Dim tp1 As TableProp = tbl.tableProps.Item(1)
-                ' Rows 0 and 1 are read directly from the table, not from the evaluated list. If
-                ' either read or conversion fails, the axis minimum is left unset.
+                ' The X positions of rows 0 and 1 are read directly from the table, not from the
+                ' evaluated list. If either read fails, the axis minimum is left unset.
                 Dim negXExtend As Single = tp0.iv1
                 Dim barWidth As Single = tp1.iv1 - negXExtend
                 ' With the rearward step, each value is drawn from the previous X up to its own X.
-                ' This far-left point carries the first row's value, so the first step reaches the
+                ' This far-left point carries the first plotted value, so the first step reaches the
                 ' left edge of the chart.
-                list.Insert(0, Double.MinValue, Util.ConvertStringToDouble(tp0.value))
+                list.Insert(0, Double.MinValue, list.Item(0).Y)
 
                 'So the point is drawn obvious on the left, adjust the axis minimum by 1 barWidth
                 myPane.XAxis.Scale.Min = negXExtend - barWidth
