@@ -108,7 +108,7 @@ Public Class ctlGraphSensor
             If sensType = Sensor.SensorType.FunctionSensor Then
                 lstSens = CMod.GetAllSensorFunctionsIncluded()
                 For i = 0 To lstSens.Count - 1
-                    If IsSensorDisplayed(i) Then
+                    If IsSensorDisplayed(i) AndAlso lstSens(i).sensResult IsNot Nothing AndAlso (lstSens(i).sensResult.Count > 0) Then
                         sensFunc = lstSens(i)
                         iCount = iCount + 1
                     End If
@@ -117,7 +117,7 @@ Public Class ctlGraphSensor
                 For i = 0 To CMod.sensors.Count - 1
                     sens = CMod.sensors(i)
                     If sens.sensType = sensType Then
-                        If IsSensorDisplayed(i) Then
+                        If IsSensorDisplayed(i) AndAlso sens.sensResult IsNot Nothing AndAlso (sens.sensResult.Count > 0) Then
                             iCount = iCount + 1
                         End If
                     End If
@@ -318,6 +318,7 @@ Public Class ctlGraphSensor
         myPane.XAxis.Title.Text = ""
 
         myPane.XAxis.Type = AxisType.Linear
+        myPane.YAxis.Type = AxisType.Linear
         myPane.XAxis.Scale.FontSpec.Angle = appInfo.graphPrefs.ivAxisTextAngle
         myPane.XAxis.Scale.FontSpec.Size = appInfo.graphPrefs.ivAxisTextSize
 
@@ -443,6 +444,7 @@ Public Class ctlGraphSensor
                         If sensFunc.sensResult IsNot Nothing AndAlso (sensFunc.sensResult.Count > 0) Then
                             ' Values are written at their own index, so a function result list
                             ' longer than resInter.timeSteps throws IndexOutOfRangeException.
+                            Array.Clear(listValues, 0, listValues.Length)
                             For j = 0 To sensFunc.sensResult.Count - 1
                                 Dim val As Single = sensFunc.sensResult(j)
                                 listValues(j) = val
@@ -463,6 +465,7 @@ Public Class ctlGraphSensor
                             If sens.sensResult IsNot Nothing AndAlso (sens.sensResult.Count > 0) Then
                                 ' Same rule as for functions: sensResult may not hold more entries
                                 ' than resInter.timeSteps.
+                                Array.Clear(listValues, 0, listValues.Length)
                                 For j = 0 To sens.sensResult.Count - 1
                                     Dim val As Single = sens.sensResult(j)
                                     'convert to display unit
