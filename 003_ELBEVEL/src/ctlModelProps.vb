@@ -59,6 +59,7 @@ Public Class ctlModelProps
 
         ' Units are matched by name, ignoring case. The first match is selected; with no match the
         ' combo keeps its previous selection.
+        If CMod.modelVariables.AmbientUnit Is Nothing Then Exit Sub
         For Each u As GlbUnit.Unit In cboAmbUnit.Items
             If u.name.ToLower = CMod.modelVariables.AmbientUnit.name.ToLower Then
                 cboAmbUnit.SelectedItem = u
