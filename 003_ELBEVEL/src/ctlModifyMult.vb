@@ -173,7 +173,7 @@ Public Class ctlModifyMult
                                 pctl.cboUnit.Items.Add(u.unitUsed)
                             End If
                             For Each un In lst
-                                If un.name <> u.unitUsed.name Then
+                                If u.unitUsed Is Nothing OrElse un.name <> u.unitUsed.name Then
                                     pctl.cboUnit.Items.Add(un)
                                 End If
                             Next
@@ -185,6 +185,7 @@ Public Class ctlModifyMult
                             pctl.cboUnit.BringToFront()
                         End If
                     Catch ex As Exception
+                        PrintErr(ex, False, "")
                     End Try
                 End If
 
