@@ -138,7 +138,7 @@ Public Class ctlPartGeneral
                 prt.setCnxPtReals()
             End If
         Catch ex As Exception
-
+            GlbUtility.Util.PrintErr(ex, False, "")
         End Try
     End Sub
     '******************************************************************************************************************
@@ -304,6 +304,8 @@ Public Class ctlPartGeneral
         Me.lblDateModified.Text = prt_.dateModified.ToString
         If Not prt_.electrofloInfo Is Nothing Then
             txtElectroFloModel.Text = prt_.electrofloInfo.electrofloFileName
+        Else
+            txtElectroFloModel.Text = ""
         End If
 
 
@@ -464,8 +466,13 @@ Public Class ctlPartGeneral
             pnlPortProperties.Enabled = True
 
             ' A fresh position control is built on each selection. Its handlers are attached only
-            ' to this instance, and the previous one is removed from the panel.
+            ' to this instance, and the previous one is removed from the panel and disposed.
+            Dim oldCtls(pnlPortPosition.Controls.Count - 1) As Control
+            pnlPortPosition.Controls.CopyTo(oldCtls, 0)
             pnlPortPosition.Controls.Clear()
+            For Each oldCtl As Control In oldCtls
+                oldCtl.Dispose()
+            Next
             Dim ctlPort As New ctlPortPosition
             Dim dpT As GlbParts.DynaPartType = GetDPT(False)
             ctlPort.SetDPTAndPart(dpT, CStr(selPort.solverID))
@@ -531,8 +538,9 @@ Public Class ctlPartGeneral
                 If CInt(selPort.inletOutlet) = cboInletOutlet.SelectedIndex Then
                     Exit Sub
                 End If
+                Dim newInletOutlet As Integer = cboInletOutlet.SelectedIndex
                 Dim tport As GlbConnections.Port = GetPortNewOrOld()
-                tport.inletOutlet = CType(cboInletOutlet.SelectedIndex, GlbConnections.Port.PortInletOutlet)
+                tport.inletOutlet = CType(newInletOutlet, GlbConnections.Port.PortInletOutlet)
                 selPort = tport
             End If
 
@@ -579,8 +587,9 @@ Public Class ctlPartGeneral
                 If CInt(selPort.shape) = cboPortShape.SelectedIndex Then
                     Exit Sub
                 End If
+                Dim newShape As Integer = cboPortShape.SelectedIndex
                 Dim tport As GlbConnections.Port = GetPortNewOrOld()
-                tport.shape = CType(cboPortShape.SelectedIndex, GlbConnections.Port.PortShape)
+                tport.shape = CType(newShape, GlbConnections.Port.PortShape)
                 selPort = tport
             End If
 
@@ -604,8 +613,9 @@ Public Class ctlPartGeneral
                 If selPort.displayName = txtPortName.Text Then
                     Exit Sub
                 End If
+                Dim newName As String = txtPortName.Text
                 Dim tport As GlbConnections.Port = GetPortNewOrOld()
-                tport.displayName = txtPortName.Text
+                tport.displayName = newName
                 selPort = tport
                 ' The list is reloaded so it shows the new display name. SetPortOnTab then sets
                 ' txtPortName to the same text, which the check above turns into an early exit.
