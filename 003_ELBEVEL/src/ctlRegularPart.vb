@@ -105,6 +105,7 @@ Public Class ctlRegularPart
                         Exit For
                     End If
                 Next
+                If i = tc.TabPages.Count Then Exit Sub
                 Dim aCloseTab As TabPage = tc.TabPages(i)
                 GlbDocks.DockManager.TryCloseSubModels(aCloseTab)
                 tc.Controls.Remove(aCloseTab)
