@@ -211,6 +211,7 @@ Public Class ctlReportPreferences
 
     Private Function searchList(ByVal victim As GlbParts.Part) As GlbParts.Part
         Dim index As Integer = 0
+        If victim Is Nothing OrElse rInfo.lstPartsWithInputs.Count = 0 Then Return Nothing
         Dim prt As GlbParts.Part = rInfo.lstPartsWithInputs(index)
 
         For Each prtMustBeRemoved As GlbParts.Part In rInfo.lstPartsWithInputs
@@ -230,6 +231,7 @@ Public Class ctlReportPreferences
 
     Private Function searchCompList(ByVal victim As GlbParts.Part) As GlbParts.Part
         Dim index As Integer = 0
+        If victim Is Nothing OrElse rInfo.listComplexPartReported.Count = 0 Then Return Nothing
         Dim prt As GlbParts.Part = rInfo.listComplexPartReported(index)
 
         For Each prtMustBeRemoved As GlbParts.Part In rInfo.listComplexPartReported
