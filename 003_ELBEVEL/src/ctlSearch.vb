@@ -86,7 +86,12 @@ Public Class ctlSearch
     Private Sub ListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox1.SelectedIndexChanged
         Try
             'Clear object representative if there
+            Dim oldCtls(pnlForObjRep.Controls.Count - 1) As System.Windows.Forms.Control
+            pnlForObjRep.Controls.CopyTo(oldCtls, 0)
             pnlForObjRep.Controls.Clear()
+            For Each oldCtl As System.Windows.Forms.Control In oldCtls
+                oldCtl.Dispose()
+            Next
             'If model parts radio button selected
             If rdbModelParts.Checked = True Then
                 Dim prt As GlbParts.Part = CType(ListBox1.SelectedItem, GlbParts.Part)
