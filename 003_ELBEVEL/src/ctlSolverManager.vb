@@ -154,6 +154,8 @@ Public Class ctlSolverManager
 
     Sub StartRun()
         GlbUtility.Util.DoCmd("Running", False)
+        lastSensorLineRead = 0
+        lastIterationTime = 0
         DeleteOldResults(inputFileName)
         ' This changes the current directory for the whole process, not just for the solver.
         Directory.SetCurrentDirectory(GlbUtility.GetAppDataPath())
