@@ -41,6 +41,9 @@ Public Class ctlSolverParameters
         Try
             ' With no model open, nothing is stored or logged, but the panel still closes.
             If (Not GlbMain.CMod Is Nothing) AndAlso GlbMain.CMod.IsModel() Then
+                ' CInt throws on empty or non-numeric text, so the count is read before anything
+                ' is stored.
+                Dim stopFlowIters As Integer = If(chkStopFlowAfter.Checked, CInt(txtStopFlowAfter.Text), 0)
                 'Apply solver properties
                 GlbMain.CMod.modelVariables.VelocityRef = GlbUtility.Util.ConvertStringToSingle(txtVelocity.Text)
                 GlbMain.CMod.modelVariables.PressureRef = GlbUtility.Util.ConvertStringToSingle(txtPressure.Text)
@@ -54,9 +57,8 @@ Public Class ctlSolverParameters
                 End If
                 If chkStopFlowAfter.Checked Then
                     GlbMain.CMod.modelVariables.IsStopFlow = 1
-                    ' CInt throws on empty or non-numeric text. The values assigned above stay
-                    ' stored, nothing is logged and the panel stays open.
-                    GlbMain.CMod.modelVariables.StopFlowIters = CInt(txtStopFlowAfter.Text)
+                    ' The count was read before any value was assigned.
+                    GlbMain.CMod.modelVariables.StopFlowIters = stopFlowIters
                 Else
                     ' Turning the limit off leaves StopFlowIters at its previous value.
                     GlbMain.CMod.modelVariables.IsStopFlow = 0
