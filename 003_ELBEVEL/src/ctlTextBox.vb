@@ -58,11 +58,10 @@ Public Class ctlTextBox
     ''' </summary>
     Public Sub ApplyText()
         myTxt.txt = TextBox1.Text
+        RemoveTextBoxIfNeeded()
         DrawWindow.picbox.Controls.Remove(Me)
         currDraw.draw_objects()
         RemoveHandler DrawWindow.picbox.MouseClick, AddressOf picbox_MouseClick
-
-        RemoveTextBoxIfNeeded()
 
     End Sub
 
@@ -116,6 +115,7 @@ Public Class ctlTextBox
     Private Sub DeletePictureBox_Click(sender As Object, e As EventArgs) Handles DeletePictureBox.Click
         Try
             CMod.textBoxes.Remove(myTxt)
+            RemoveHandler DrawWindow.picbox.MouseClick, AddressOf picbox_MouseClick
             DrawWindow.picbox.Controls.Remove(Me)
             currDraw.draw_objects()
         Catch ex As Exception
