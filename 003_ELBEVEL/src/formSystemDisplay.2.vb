@@ -104,7 +104,9 @@ Partial Public Class formSystemDisplay
         Try
             Try
                 ' find out if the registry values already exist
-                If My.Computer.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows NT\CurrentVersion\FontDPI") IsNot Nothing Then
+                Dim dpiKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows NT\CurrentVersion\FontDPI")
+                If dpiKey IsNot Nothing Then
+                    dpiKey.Close()
                     ' set the application settings based on the registry key values we find
                     Dim DPI As Object = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows NT\CurrentVersion\FontDPI", _
                     "LogPixels", _
@@ -358,9 +360,6 @@ Partial Public Class formSystemDisplay
         If OpenFileDialogModel.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' The save prompt was already shown above, so OpenFile is told not to ask again.
             OpenFile(OpenFileDialogModel.FileName, False)
-            ShowFullModelWindow()
-            Set_MDI_Caption()
-            appInfo.AddOpenedModel(OpenFileDialogModel.FileName)
         End If
     End Sub
     Sub OpenPartPrompt()
@@ -368,9 +367,6 @@ Partial Public Class formSystemDisplay
         If ret = MsgBoxResult.Cancel Then Return
         If OpenFileDialogPart.ShowDialog() = Windows.Forms.DialogResult.OK Then
             OpenFile(OpenFileDialogPart.FileName, False)
-            ShowFullModelWindow()
-            Set_MDI_Caption()
-            appInfo.AddOpenedModel(OpenFileDialogPart.FileName)
         End If
     End Sub
     ''' <summary>
