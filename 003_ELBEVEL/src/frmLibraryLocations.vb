@@ -3,7 +3,7 @@ Public Class frmLibraryLocations
 
     Private Sub frmPreferences_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            txtPartsLibLocation.Text = GetDocumentsPath() & "Parts"
+            txtPartsLibLocation.Text = PART_PATH
             txtModelsLocation.Text = appInfo.modelsLocation
             txtImagesLocation.Text = appInfo.imagesLocation
             txtMaterialLibLocation.Text = appInfo.materialsLocation
@@ -38,7 +38,7 @@ Public Class frmLibraryLocations
             End If
 
             If txtPartsLibLocation.Text <> PART_PATH Then
-                PART_PATH = GetDocumentsPath() + "parts"
+                PART_PATH = txtPartsLibLocation.Text
                 appInfo.partsLocation = PART_PATH
                 ClearParts()
                 LoadParts()
