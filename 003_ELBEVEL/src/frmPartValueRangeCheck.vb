@@ -5,6 +5,10 @@ Public Class frmPartValueRangeCheck
     ''' </summary>
     Private Sub frmPreferences_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
+            ' Header clicks must not reorder the rows, since ApplyRangeValues reads them by position.
+            For Each col As DataGridViewColumn In dgvRangeValues.Columns
+                col.SortMode = DataGridViewColumnSortMode.NotSortable
+            Next
             ' Starting from an empty grid keeps the first property at row 0, as the index-based
             ' reads expect.
             dgvRangeValues.Rows.Clear()
