@@ -122,7 +122,7 @@ Public Class wizOneSolverProp
                     ' a duplicate prop or part control.
                     If GlbUtility.Util.ObjectExistsInList(Name_, dpt.userProps) = False Then
 
-                        uProp = sProp.createUserPropforSprop(dpt.prtType, defaultValue)
+                        uProp = sProp.createUserPropforSprop(dpt.prtType, sProp.expression)
 
                         'Create part control for new user prop
                         'This is appended to PartControl
