@@ -52,7 +52,9 @@ Public Module ModZip
         End If
         mimeType = "application/zip"
         Dim packagePart As System.IO.Packaging.PackagePart = zip.CreatePart(packagePartURI, mimeType, CompressionOption.Normal)
-        CopyStream(PrtStream, packagePart.GetStream(IO.FileMode.Create))
+        Using partStream As Stream = packagePart.GetStream(IO.FileMode.Create)
+            CopyStream(PrtStream, partStream)
+        End Using
         Return packagePart.GetStream
     End Function
 
@@ -93,7 +95,9 @@ Public Module ModZip
         Dim packagePart As System.IO.Packaging.PackagePart = zip.CreatePart(packagePartURI, mimeType, CompressionOption.Normal)
         ' The whole file is read into memory before it is written.
         ByteArray = IO.File.ReadAllBytes(fileToAdd)
-        packagePart.GetStream(IO.FileMode.Create).Write(ByteArray, 0, ByteArray.Length)
+        Using partStream As Stream = packagePart.GetStream(IO.FileMode.Create)
+            partStream.Write(ByteArray, 0, ByteArray.Length)
+        End Using
     End Sub
 
     Public Function GetfromZip(ByVal zip As Package, ByVal PartName As String) As System.IO.Stream
