@@ -111,6 +111,8 @@ Public Class ctlPartLibraryPanelTree
             xdoc = New XPath.XPathDocument(strm)
         Catch ex As Exception
             MsgBox("Invalid File < " & filePath & " > is not XML file that can be treated as an ThermoFlo component.")
+            strm.Close()
+            CloseZip(thisPackage)
             Exit Sub
         End Try
 
