@@ -223,10 +223,12 @@ Public Class JobsFileTests
         frm.SaveSetupToolStripMenuItem.PerformClick()
     End Sub
 
-    ''' <summary>J22: Library Locations stores a new models folder and points the model dialogs at it.</summary>
+    ''' <summary>J22: Library Locations stores a new models folder and points the model dialogs at it, keeps the parts folder
+    ''' unless another is typed, and takes a typed one.</summary>
     <Fact>
     Public Sub LibraryLocationsSetsModelsFolder()
         Dim models As String = Directory.CreateDirectory(dir & "/models").FullName
+        Dim parts As String = GlbUtility.PART_PATH
         Using lib_ As New frmLibraryLocations
             lib_.Show()
             lib_.txtModelsLocation.Text = models
@@ -235,6 +237,15 @@ Public Class JobsFileTests
         Assert.Equal(models, GlbApplication.appInfo.modelsLocation)
         Assert.Equal(models & "\", frm.OpenFileDialogModel.InitialDirectory)
         Assert.Contains(models, IO.File.ReadAllText(GetDocumentsPath() & "appInfo.xml"))
+        Assert.Equal(parts, GlbUtility.PART_PATH)
+        For Each folder As String In {Directory.CreateDirectory(dir & "/parts").FullName, parts}
+            Using lib_ As New frmLibraryLocations
+                lib_.Show()
+                lib_.txtPartsLibLocation.Text = folder
+                lib_.btnApply.PerformClick()
+            End Using
+            Assert.Equal(folder, GlbApplication.appInfo.partsLocation)
+        Next
     End Sub
 
     Private Shared Sub Raise(ByVal target As Object, ByVal onEvent As String, ByVal args As EventArgs)

@@ -13,6 +13,8 @@ Public Class UpdateTests
         Assert.Equal({"b.dll", "c.dll", "a.dll"}, upd.GetNeededFiles(versionFile))
         upd.installedVersion = "2.0.9"
         Assert.Equal({"b.dll", "c.dll", "a.dll", "old.dll"}, upd.GetNeededFiles(versionFile))
+        File.WriteAllLines(versionFile, {"2.1.0 b.dll", "", "2.0.11 a.dll"})
+        Assert.Equal({"b.dll", "a.dll"}, upd.GetNeededFiles(versionFile))
     End Sub
 
     <Fact>
