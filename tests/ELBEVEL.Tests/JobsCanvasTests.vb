@@ -66,7 +66,7 @@ Public Class JobsCanvasTests
     End Function
 
     <Fact>
-    Public Sub J23J24DropPlacesPartsAndNode()
+    Public Sub DropPlacesPartsAndNode()
         Dim ep As Part = Drop("endpoint", 100, 100)
         Dim fb As Part = Drop("flowbar", 300, 100)
         Drop("ConnectionNode", 200, 200)
@@ -79,7 +79,7 @@ Public Class JobsCanvasTests
     End Sub
 
     <Fact>
-    Public Sub J25ClickAndRubberBandSelect()
+    Public Sub ClickAndRubberBandSelect()
         Dim ep As Part = Drop("endpoint", 100, 100)
         Dim fb As Part = Drop("flowbar", 300, 100)
         Drop("endpoint", 100, 300)
@@ -90,7 +90,7 @@ Public Class JobsCanvasTests
     End Sub
 
     <Fact>
-    Public Sub J26DragMovesAndArrowNudges()
+    Public Sub DragMovesAndArrowNudges()
         Dim ep As Part = Drop("endpoint", 100, 100)
         Drag(85, 90, 125, 110)
         Assert.Equal(New Point(119, 99), Icon(ep).getRect.Location)
@@ -100,7 +100,7 @@ Public Class JobsCanvasTests
     End Sub
 
     <Fact>
-    Public Sub J27J30ConnectPortsDirectlyOrThroughDefaultPipe()
+    Public Sub ConnectPortsDirectlyOrThroughDefaultPipe()
         Dim ep As Part = Drop("endpoint", 100, 100)
         Dim fb As Part = Drop("flowbar", 300, 100)
         Drag(100, 100, 250, 100)
@@ -122,7 +122,7 @@ Public Class JobsCanvasTests
     End Sub
 
     <Fact>
-    Public Sub J28DraggedNodeLinksOnlyInConnectionMode()
+    Public Sub DraggedNodeLinksOnlyInConnectionMode()
         Drop("ConnectionNode", 101, 101) : Drop("ConnectionNode", 101, 201)
         Dim ep1 As Part = Drop("endpoint", 300, 100), ep2 As Part = Drop("endpoint", 300, 200)
         Dim nds As List(Of FlowCnxNode) = GlbMain.CMod.getCurrWindowNodes
@@ -136,7 +136,7 @@ Public Class JobsCanvasTests
     End Sub
 
     <Fact>
-    Public Sub J31DeleteKeyDeletesSelectedPartAfterYes()
+    Public Sub DeleteKeyDeletesSelectedPartAfterYes()
         Dim ep As Part = Drop("endpoint", 100, 100)
         Mouse("Down", 85, 90) : Mouse("Up", 85, 90)
         Answering(Sub() Fire("ctlDrawWindow_KeyUp", New KeyEventArgs(Keys.Delete)))
@@ -144,7 +144,7 @@ Public Class JobsCanvasTests
     End Sub
 
     <Fact>
-    Public Sub J32J33J34ContextMenuOnConnectedPort()
+    Public Sub ContextMenuOnConnectedPort()
         Dim ep As Part = Drop("endpoint", 100, 100)
         Dim fb As Part = Drop("flowbar", 300, 100)
         Drag(100, 100, 250, 100)
@@ -164,7 +164,7 @@ Public Class JobsCanvasTests
     End Sub
 
     <Fact>
-    Public Sub J29J35J36ThermalPointOrPartUnderTheClick()
+    Public Sub ThermalPointOrPartUnderTheClick()
         Dim fb As Part = Drop("flowbar", 300, 100)
         ' In thermal mode the pipe's thermal point in the middle takes the click; dragged, it stays
         ' where the user put it until Reset User Position.
@@ -191,7 +191,7 @@ Public Class JobsCanvasTests
     End Sub
 
     <Fact>
-    Public Sub J37AlignLeftsAndTops()
+    Public Sub AlignLeftsAndTops()
         Dim a As Part = Drop("endpoint", 100, 100), b As Part = Drop("endpoint", 160, 300)
         Drag(60, 60, 400, 400)
         frm.AlignLeftsToolStripMenuItem.PerformClick()
@@ -200,7 +200,7 @@ Public Class JobsCanvasTests
     End Sub
 
     <Fact>
-    Public Sub J38DragRightHandleWidensCanvas()
+    Public Sub DragRightHandleWidensCanvas()
         Dim w As Integer = GlbMain.CMod.modelVariables.CanvasWidth
         Fire("pnlResizeRight_MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 3, 3, 0))
         Fire("pnlResizeRight_MouseMove", New MouseEventArgs(MouseButtons.Left, 1, 53, 3, 0))
@@ -221,7 +221,7 @@ Public Class JobsCanvasTests
     End Sub
 
     <Fact>
-    Public Sub J40BackgroundImageIsDrawn()
+    Public Sub BackgroundImageIsDrawn()
         Dim img As String = Path.Combine(Path.GetTempPath(), "bk" & Guid.NewGuid.ToString("N") & ".png")
         Using bmp As New Bitmap(10, 10)
             Graphics.FromImage(bmp).Clear(Color.Red)
@@ -238,7 +238,7 @@ Public Class JobsCanvasTests
     End Sub
 
     <Fact>
-    Public Sub J39PortRadiusAndGridTolerance()
+    Public Sub PortRadiusAndGridTolerance()
         Dim ep As Part = Drop("endpoint", 100, 100)
         ' A press 6 px off the port is the icon with the default radius, the port with radius 8.
         Dim r As Integer = GlbApplication.appInfo.portRadius
@@ -258,7 +258,7 @@ Public Class JobsCanvasTests
     End Sub
 
     <Fact>
-    Public Sub J42J43OpenTypeDefinitionAndElectroFloItem()
+    Public Sub OpenTypeDefinitionAndElectroFloItem()
         Dim ep As Part = Drop("endpoint", 100, 100)
         Mouse("Down", 85, 90, MouseButtons.Right)
         dw.OpenTypeDefinitionToolStripMenuItem.PerformClick()
@@ -281,7 +281,7 @@ Public Class JobsCanvasTests
     End Sub
 
     <Fact>
-    Public Sub J23DropOnPartReplacesItAndPortPartsAreRefused()
+    Public Sub DropOnPartReplacesItAndPortPartsAreRefused()
         Dim ep As Part = Drop("endpoint", 100, 100), fb As Part = Drop("flowbar", 300, 100)
         Dim ep2 As Part = Drop("endpoint", 400, 300)
         Drag(100, 100, 250, 100) : Drag(400, 300, 350, 100)
@@ -300,7 +300,7 @@ Public Class JobsCanvasTests
     End Sub
 
     <Fact>
-    Public Sub J25J26ShiftTogglesSelectionAndCtrlDragCopies()
+    Public Sub ShiftTogglesSelectionAndCtrlDragCopies()
         Dim ep As Part = Drop("endpoint", 100, 100), fb As Part = Drop("flowbar", 300, 100)
         Dim ep2 As Part = Drop("endpoint", 100, 300)
         Mouse("Down", 85, 90) : Mouse("Up", 85, 90)
@@ -322,7 +322,7 @@ Public Class JobsCanvasTests
     End Sub
 
     <Fact>
-    Public Sub J27DuplicateThermalLinkIsRefused()
+    Public Sub DuplicateThermalLinkIsRefused()
         Dim c1 As Part = Drop("capacitance", 100, 400), c2 As Part = Drop("capacitance", 300, 400)
         Dim c3 As Part = Drop("capacitance", 300, 500)
         ' The library's resistance type is the default resistance; a second link between the

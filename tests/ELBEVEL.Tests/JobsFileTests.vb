@@ -79,7 +79,7 @@ Public Class JobsFileTests
         Return file
     End Function
 
-    ''' <summary>J10, J15, J17: a new model is written at once; a part added and Save writes it; Close shows the start page.</summary>
+    ''' <summary>A new model is written at once; a part added and Save writes it; Close shows the start page.</summary>
     <Fact>
     Public Sub NewModelSaveAndClose()
         Dim file As String = NewModelFromMenu("new.adfl")
@@ -93,15 +93,15 @@ Public Class JobsFileTests
         frm.SaveToolStripMenuItem.PerformClick()
         Assert.Single(GlbLoadSave.DeserializeModel(file).parts)
         Assert.True(GlbUndo.undo.savedSinceLastCmd)
-        Assert.Equal(MsgBoxResult.No, frm.PromptSaveCmod())   ' J8: just saved, so no prompt
+        Assert.Equal(MsgBoxResult.No, frm.PromptSaveCmod())   ' just saved, so no prompt
 
         frm.CloseToolStripMenuItem.PerformClick()
         Assert.Null(GlbMain.CurrDCT)
         Assert.Equal({"Start Page"}, DockTitles().Distinct())
-        Assert.Equal(MsgBoxResult.No, frm.PromptSaveCmod())   ' J8: no model
+        Assert.Equal(MsgBoxResult.No, frm.PromptSaveCmod())   ' no model
     End Sub
 
-    ''' <summary>J15 over the model's own file: a model saved, made smaller and saved again reopens with the parts it kept.</summary>
+    ''' <summary>Save over the model's own file: a model saved, made smaller and saved again reopens with the parts it kept.</summary>
     <Fact>
     Public Sub SaveAfterDeletingPartsReopens()
         Dim file As String = NewModelFromMenu("shrink.adfl")
@@ -115,7 +115,7 @@ Public Class JobsFileTests
         Assert.Equal(2, GlbMain.CMod?.parts.Count)
     End Sub
 
-    ''' <summary>J11: a new complex part is a component model in an .adpt; the model-only menus hide.</summary>
+    ''' <summary>A new complex part is a component model in an .adpt; the model-only menus hide.</summary>
     <Fact>
     Public Sub NewComplexPart()
         Dim file As String = dir & "/cpx.adpt"
@@ -128,7 +128,7 @@ Public Class JobsFileTests
         Util.SwitchComponentMode(False)
     End Sub
 
-    ''' <summary>J12, J14: Open reads the model back and lists it first; a recent item opens it again.</summary>
+    ''' <summary>Open reads the model back and lists it first; a recent item opens it again.</summary>
     <Fact>
     Public Sub OpenModelAndRecentFile()
         Dim file As String = NewModelFromMenu("open.adfl")
@@ -149,7 +149,7 @@ Public Class JobsFileTests
         Assert.Equal(file, GlbMain.CMod.fileName)
     End Sub
 
-    ''' <summary>J12 on a legacy model file (.aflo, or .xml as the dialog offers): it is read, zipped beside it as .adfl, and renamed .old.</summary>
+    ''' <summary>Open on a legacy model file (.aflo, or .xml as the dialog offers): it is read, zipped beside it as .adfl, and renamed .old.</summary>
     <Theory>
     <InlineData("aflo")>
     <InlineData("xml")>
@@ -168,7 +168,7 @@ Public Class JobsFileTests
         Assert.False(IO.File.Exists(dir & "/old." & ext))
     End Sub
 
-    ''' <summary>J13, J2: a part file opens in the part editor (OpenFile as for a file named on the command line).</summary>
+    ''' <summary>A part file opens in the part editor (OpenFile as for a file named on the command line).</summary>
     <Fact>
     Public Sub OpenPartFile()
         Dim file As String = dir & "/ep.adpt"
@@ -178,7 +178,7 @@ Public Class JobsFileTests
         Assert.IsType(Of ctlRegularPart)(frm.DockPanel1.Contents.Cast(Of DockContent).First(Function(d) d.Text = "Full Model").Controls(0))
     End Sub
 
-    ''' <summary>J16, J19: Save As writes the model under the new name; Save Image writes the canvas.</summary>
+    ''' <summary>Save As writes the model under the new name; Save Image writes the canvas.</summary>
     <Fact>
     Public Sub SaveAsAndSaveImage()
         NewModelFromMenu("first.adfl")
@@ -196,7 +196,7 @@ Public Class JobsFileTests
         End Using
     End Sub
 
-    ''' <summary>J18: a recovery file is loaded and written back as the model.</summary>
+    ''' <summary>A recovery file is loaded and written back as the model.</summary>
     <Fact>
     Public Sub OpenRecoveryResavesTheModel()
         Dim file As String = NewModelFromMenu("rec.adfl")
@@ -212,7 +212,7 @@ Public Class JobsFileTests
         Assert.Single(GlbLoadSave.DeserializeModel(file).parts)
     End Sub
 
-    ''' <summary>J21: Save Setup writes the setup to Globals.xml.</summary>
+    ''' <summary>Save Setup writes the setup to Globals.xml.</summary>
     <Fact>
     Public Sub SaveSetupWritesGlobals()
         Dim old As String = GlbInterfaceSetup.iSetup.defaultPipe
@@ -223,7 +223,7 @@ Public Class JobsFileTests
         frm.SaveSetupToolStripMenuItem.PerformClick()
     End Sub
 
-    ''' <summary>J22: Library Locations stores a new models folder and points the model dialogs at it, keeps the parts folder
+    ''' <summary>Library Locations stores a new models folder and points the model dialogs at it, keeps the parts folder
     ''' unless another is typed, and takes a typed one.</summary>
     <Fact>
     Public Sub LibraryLocationsSetsModelsFolder()
@@ -252,7 +252,7 @@ Public Class JobsFileTests
         target.GetType().GetMethod(onEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {args})
     End Sub
 
-    ''' <summary>J8, J17: with unsaved work Close, Exit and closing the window ask; Cancel keeps the model, Yes saves it.</summary>
+    ''' <summary>With unsaved work Close, Exit and closing the window ask; Cancel keeps the model, Yes saves it.</summary>
     <Fact>
     Public Sub ExitAndCloseAskToSaveUnsavedWork()
         Dim file As String = NewModelFromMenu("exit.adfl")
@@ -276,7 +276,7 @@ Public Class JobsFileTests
         Assert.Empty(GlbUndo.undo.UndoStack)
     End Sub
 
-    ''' <summary>J9, J14: the Start Page lists the recent models and opens one; Create Part makes a type file and opens it, a cancelled dialog makes none.</summary>
+    ''' <summary>The Start Page lists the recent models and opens one; Create Part makes a type file and opens it, a cancelled dialog makes none.</summary>
     <Fact>
     Public Sub StartPageOpensRecentAndCreatesPart()
         Dim files As String() = {NewModelFromMenu("sp1.adfl"), dir & "/sp2.adfl"}
@@ -302,7 +302,7 @@ Public Class JobsFileTests
         Assert.Equal(dir & "/res.adpt", GlbApplication.appInfo.openedModels(0))
     End Sub
 
-    ''' <summary>J20: Print answers with its own box.</summary>
+    ''' <summary>Print answers with its own box.</summary>
     <Fact>
     Public Sub PrintShowsItsBox()
         AnswerNextWindow()

@@ -52,7 +52,7 @@ Public Class JobsLibraryTests
         End Using
     End Sub
 
-    ''' <summary>J44, J45, J54: the library lists the default parts, a folder node lists its parts by relative path.</summary>
+    ''' <summary>The library lists the default parts, a folder node lists its parts by relative path.</summary>
     <Fact>
     Public Sub LibraryListsDefaultPartsByFolderAndReloads()
         frm.CreateDefaultPartsToolStripMenuItem.PerformClick()
@@ -67,7 +67,7 @@ Public Class JobsLibraryTests
         Assert.Equal(2, pnl.ListView1.Items.Count)
     End Sub
 
-    ''' <summary>J52, J53: a created part type file is read back and becomes the type being edited.</summary>
+    ''' <summary>A created part type file is read back and becomes the type being edited.</summary>
     <Fact>
     Public Sub CreatedPartTypesOpenForEditing()
         For Each create As Func(Of String, DynaPartType) In New Func(Of String, DynaPartType)() {AddressOf Creator.Create_Resistance, AddressOf Creator.Create_HeatExchanger}
@@ -79,7 +79,7 @@ Public Class JobsLibraryTests
         Next
     End Sub
 
-    ''' <summary>J61 with J91's call: ElectroFlo exports the model, the complex part holds its bars and the model, and
+    ''' <summary>A complex part from an ElectroFlo model, with the run's call: ElectroFlo exports the model, the complex part holds its bars and the model, and
     ''' the run's input for that model is taken out of the part.</summary>
     <Fact>
     Public Sub ComplexPartFromElectroFloModel()
@@ -101,7 +101,7 @@ Public Class JobsLibraryTests
         Assert.Equal(File.ReadAllText(eflo), File.ReadAllText(inp))
     End Sub
 
-    ''' <summary>J60 after a complex part was closed: the bars of an EFlowBars file go into the new complex part.</summary>
+    ''' <summary>After a complex part was closed, the bars of an EFlowBars file go into the new complex part.</summary>
     <Fact>
     Public Sub EFlowBarsIntoNewComplexPartAfterClosingOne()
         Dim xml As String = Path.Combine(dir, "bars.xml")
@@ -117,7 +117,7 @@ Public Class JobsLibraryTests
         Assert.Equal(4, GlbMain.CMod.parts.Count)
     End Sub
 
-    ''' <summary>J119: the part wizard steps from the new component to Finish (icon page on the way); each Next saves it.</summary>
+    ''' <summary>The part wizard steps from the new component to Finish (icon page on the way); each Next saves it.</summary>
     <Fact>
     Public Sub PartWizardStepsToFinishAndSaves()
         Dim file As String = Path.Combine(dir, "wiz.adpt")
@@ -167,9 +167,9 @@ Public Class JobsLibraryTests
         Return pnl
     End Function
 
-    ''' <summary>J46: Modify Part starts the program on the part file (this second instance then meets the licence check).</summary>
+    ''' <summary>Modify Part starts the program on the part file (this second instance then meets the licence check).</summary>
     <Fact>
-    Public Sub J46ModifyPartStartsProgramOnPartFile()
+    Public Sub ModifyPartStartsProgramOnPartFile()
         Dim pnl = Library("endpoint")
         Dim file As String = GlbInterfaceSetup.iSetup.getPartTypeProto(pnl.ListView1.SelectedItems(0).Name).FileName
         Dim before = Process.GetProcesses().Select(Function(p) p.Id).ToList()
@@ -181,10 +181,10 @@ Public Class JobsLibraryTests
         Assert.Equal({Path.Combine(Path.GetDirectoryName(GetType(formSystemDisplay).Assembly.Location), "ELBEVEL.exe"), file}, args.Skip(1).Take(2))
     End Sub
 
-    ''' <summary>J47, J48: Copy writes the type under a new id to the chosen file; Delete of that copy removes it; with
+    ''' <summary>Copy writes the type under a new id to the chosen file; Delete of that copy removes it; with
     ''' nothing selected both do nothing.</summary>
     <Fact>
-    Public Sub J47J48CopyThenDeletePartType()
+    Public Sub CopyThenDeletePartType()
         Dim pnl = Library("resistance")
         Dim src As DynaComponentTypeProtoType = GlbInterfaceSetup.iSetup.getPartTypeProto(pnl.ListView1.SelectedItems(0).Name)
         Dim copy As String = Path.Combine(PART_PATH, "copy1.adpt")
@@ -208,9 +208,9 @@ Public Class JobsLibraryTests
         Assert.Equal(n - 1, pnl.ListView1.Items.Count)
     End Sub
 
-    ''' <summary>J49: Update Parts in Model makes new parts of the chosen type only, from the library's type.</summary>
+    ''' <summary>Update Parts in Model makes new parts of the chosen type only, from the library's type.</summary>
     <Fact>
-    Public Sub J49UpdatePartsInModelReplacesPartsOfThatType()
+    Public Sub UpdatePartsInModelReplacesPartsOfThatType()
         Dim pnl = Library("endpoint")
         Dim key As String = pnl.ListView1.SelectedItems(0).Name
         GlbMain.NewModel()
@@ -228,9 +228,9 @@ Public Class JobsLibraryTests
         Assert.Equal(old.Select(Function(p) p.Key).OrderBy(Function(k) k), now.Select(Function(p) p.Key).OrderBy(Function(k) k))
     End Sub
 
-    ''' <summary>J55: a type made from the selected part, as is and with user props folded into solver props.</summary>
+    ''' <summary>A type made from the selected part, as is and with user props folded into solver props.</summary>
     <Fact>
-    Public Sub J55PartTypeFromSelectedPart()
+    Public Sub PartTypeFromSelectedPart()
         Library("")
         GlbMain.NewModel()
         GlbDraw.currDraw.ClearDrawingWindow()
@@ -252,10 +252,10 @@ Public Class JobsLibraryTests
         Assert.DoesNotContain(f.userProps, Function(u) u.name = "Resistance")
     End Sub
 
-    ''' <summary>J56: the General tab's Modify takes name and line ends into the type (a non-number is refused), a number for a
+    ''' <summary>The General tab's Modify takes name and line ends into the type (a non-number is refused), a number for a
     ''' solver prop drops its user prop, Save writes it.</summary>
     <Fact>
-    Public Sub J56EditRegularTypeAndSave()
+    Public Sub EditRegularTypeAndSave()
         Dim file As String = Path.Combine(dir, "res.adpt")
         Creator.Create_Resistance(file)
         GlbUndo.undo.savedSinceLastCmd = True
@@ -283,10 +283,10 @@ Public Class JobsLibraryTests
         Assert.DoesNotContain(dpt.userProps, Function(u) u.name = "Resistance")
     End Sub
 
-    ''' <summary>J57, J58: in a new complex part two flow ports and a thermal port become the type's ports; their panels rename them
+    ''' <summary>In a new complex part two flow ports and a thermal port become the type's ports; their panels rename them
     ''' (its general tab names the type), and saving writes both.</summary>
     <Fact>
-    Public Sub J57J58ComplexPartWithFlowPortsSaved()
+    Public Sub ComplexPartWithFlowPortsSaved()
         Creator.Create_FlowPort(Path.Combine(PART_PATH, "fport.adpt"))
         Creator.Create_ThermalPort(Path.Combine(PART_PATH, "tport.adpt"))
         Library("")
@@ -316,11 +316,11 @@ Public Class JobsLibraryTests
         Assert.Equal({False, False, True}, saved.lstPorts.Select(Function(p) p.isThermal))
     End Sub
 
-    ''' <summary>J56 User Props and Form Layout, J62: a text box with a unit and a list box with two items are added (a name with
+    ''' <summary>User Props and Form Layout, and the part's properties form: a text box with a unit and a list box with two items are added (a name with
     ''' a space and a frame without a name are refused), the text box goes into a frame hidden while the list gives 0; the saved
     ''' type comes back so, and its part's properties form hides that frame until the list gives 1.</summary>
     <Fact>
-    Public Sub J56UserPropsAndFormLayoutToPartForm()
+    Public Sub UserPropsAndFormLayoutToPartForm()
         Dim file As String = Path.Combine(PART_PATH, "resup.adpt")
         Creator.Create_Resistance(file)
         GlbUndo.undo.savedSinceLastCmd = True

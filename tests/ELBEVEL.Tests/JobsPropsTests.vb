@@ -29,7 +29,7 @@ Public Class JobsPropsTests
     End Function
 
     <Fact>
-    Public Sub J62_PropertiesFormStoresValue()
+    Public Sub PropertiesFormStoresValue()
         Dim prt As Part = AddPart("SetTemperature")
         prt.ShowForm()
         Dim dck As DockContent = DockManager.UserPropsDockCont
@@ -43,7 +43,7 @@ Public Class JobsPropsTests
     End Sub
 
     <Fact>
-    Public Sub J63_SolverPropertiesShowEvaluatedValue()
+    Public Sub SolverPropertiesShowEvaluatedValue()
         Dim prt As Part = AddPart("SetTemperature")
         prt.setUserPropVal("Temperature", "25")
         GlbDraw.currDraw.partSelected = prt
@@ -54,7 +54,7 @@ Public Class JobsPropsTests
     End Sub
 
     <Fact>
-    Public Sub J64_FluidPartTakesLibraryFluid()
+    Public Sub FluidPartTakesLibraryFluid()
         Directory.CreateDirectory(GetFluidsPath() & "nist")
         File.WriteAllText(GetFluidsPath() & "nist\WATER.FLD", "")
         Dim prt As Part = AddPart("Fluid")
@@ -69,7 +69,7 @@ Public Class JobsPropsTests
     End Sub
 
     <Fact>
-    Public Sub J64_FluidPartTakesUserFluidFile()
+    Public Sub FluidPartTakesUserFluidFile()
         Dim prt As Part = AddPart("Fluid")
         prt.ShowForm()
         Dim sel As ctlFluidSelect = All(Docked("Set Fluid")).OfType(Of ctlFluidSelect).Single()
@@ -84,7 +84,7 @@ Public Class JobsPropsTests
     End Sub
 
     <Fact>
-    Public Sub J71_ModelParametersApply()
+    Public Sub ModelParametersApply()
         frm.ModelPropertiesToolStripMenuItem.PerformClick()
         Dim ctl As ctlModelProps = GlbMain.GetModelPropsControl()
         Shown(Sub()
@@ -97,7 +97,7 @@ Public Class JobsPropsTests
     End Sub
 
     <Fact>
-    Public Sub J73_SolverParametersApply()
+    Public Sub SolverParametersApply()
         GlbMain.CMod.modelVariables.IsStopFlow = 0
         frm.SolverParamsToolStripMenuItem.PerformClick()
         Dim ctl As ctlSolverParameters = GlbMain.GetSolverParamsControl()
@@ -112,7 +112,7 @@ Public Class JobsPropsTests
     End Sub
 
     <Fact>
-    Public Sub J68_ModelTableCreated()
+    Public Sub ModelTableCreated()
         frm.ShowModelTables()
         Dim ctl As ctlTable = All(Docked("Tables")).OfType(Of ctlTable).Single()
         Shown(Sub()
@@ -129,7 +129,7 @@ Public Class JobsPropsTests
     End Sub
 
     <Fact>
-    Public Sub J75_ModifySeveralParts()
+    Public Sub ModifySeveralParts()
         Dim p1 As Part = AddPart("SetTemperature"), p2 As Part = AddPart("SetTemperature")
         GlbDraw.currDraw.lstPartsSelected.AddRange({p1, p2})
         frm.ModifySelectedPartsToolStripMenuItem.PerformClick()
@@ -143,7 +143,7 @@ Public Class JobsPropsTests
     End Sub
 
     <Fact>
-    Public Sub J76_InputsOverviewListsPartInputs()
+    Public Sub InputsOverviewListsPartInputs()
         Dim prt As Part = AddPart("SetTemperature")
         prt.setUserPropVal("Temperature", "")
         frm.ModelPartInputsViewToolStripMenuItem.PerformClick()
@@ -153,7 +153,7 @@ Public Class JobsPropsTests
     End Sub
 
     <Fact>
-    Public Sub J78_ModelTreeListsParts()
+    Public Sub ModelTreeListsParts()
         Dim prt As Part = AddPart("SetTemperature")
         frm.TreeviewToolStripMenuItem.PerformClick()
         Dim tree As TreeView = Nothing
@@ -162,7 +162,7 @@ Public Class JobsPropsTests
     End Sub
 
     <Fact>
-    Public Sub J79_RangeLimitsSaved()
+    Public Sub RangeLimitsSaved()
         Dim f As New frmPartValueRangeCheck
         f.Show()
         f.dgvRangeValues.Item(1, 5).Value = "0.5"
@@ -172,7 +172,7 @@ Public Class JobsPropsTests
 
 
     <Fact>
-    Public Sub J65_MixtureFromTheMixPanel()
+    Public Sub MixtureFromTheMixPanel()
         Directory.CreateDirectory(GetFluidsPath() & "nist")
         File.WriteAllText(GetFluidsPath() & "nist\WATER.FLD", "")
         File.WriteAllText(GetFluidsPath() & "nist\ETHANOL.FLD", "")
@@ -193,7 +193,7 @@ Public Class JobsPropsTests
     End Sub
 
     <Fact>
-    Public Sub J66_FluidsEditorModifiesFluid()
+    Public Sub FluidsEditorModifiesFluid()
         If Not Util.ObjectExistsInList("Oil", GlbInterfaceSetup.iSetup.fluids) Then
             With GlbInterfaceSetup.iSetup.units
                 Call New GlbFluid.Fluid().create_fluid("Oil", "[0 900 2000 2000 0.15 0.1 0]", .temperatureUnits(0), .densityUnits(0), .specificHeatUnits(0), .specificHeatUnits(0), .conductivityUnits(0), .viscosityUnits(0), .temperatureUnits(0), "0", .specificHeatUnits(0))
@@ -211,7 +211,7 @@ Public Class JobsPropsTests
     End Sub
 
     <Fact>
-    Public Sub J67_MaterialsEditorCreatesMaterialFile()
+    Public Sub MaterialsEditorCreatesMaterialFile()
         Dim name As String = "mat" & Guid.NewGuid.ToString("N").Substring(0, 6)
         frm.MaterialsToolStripMenuItem1.PerformClick()
         Dim f As frmMaterial = Global.ELBEVEL.My.MyProject.Forms.frmMaterial
@@ -242,7 +242,7 @@ Public Class JobsPropsTests
     End Sub
 
     <Fact>
-    Public Sub J69_LoadCasesVariableWithParametricValue()
+    Public Sub LoadCasesVariableWithParametricValue()
         frm.LoadCasesToolStripMenuItem.PerformClick()
         Dim f As frmLoadCases = Global.ELBEVEL.My.MyProject.Forms.frmLoadCases
         f.txtAddVariable.Text = "q1"
@@ -275,7 +275,7 @@ Public Class JobsPropsTests
     End Sub
 
     <Fact>
-    Public Sub J74_AdvancedParametersWriteModelVariables()
+    Public Sub AdvancedParametersWriteModelVariables()
         ' ShowModelParameters shows this control in a modal form; the form is shown here without waiting.
         Dim ctl As New ctlModel
         Using host As New Form
@@ -289,7 +289,7 @@ Public Class JobsPropsTests
     End Sub
 
     <Fact>
-    Public Sub J77_ModelListViewRowPerFlowBar()
+    Public Sub ModelListViewRowPerFlowBar()
         Dim dir As String = Path.GetDirectoryName(GlbMain.CMod.fileName.Replace("\", "/")).Replace("/", "\")
         Dim bar As New Part(PartTypes.BaseTypeCreator.Create_FlowBar(dir & "\flowbar" & Guid.NewGuid.ToString("N") & ".adpt", False))
         Util.AddPart(bar)
@@ -303,7 +303,7 @@ Public Class JobsPropsTests
 
 
     <Fact>
-    Public Sub J70_CalculatorButtonOfPropertiesFormDocksCalculator()
+    Public Sub CalculatorButtonOfPropertiesFormDocksCalculator()
         Dim prt As Part = AddPart("SetTemperature")
         prt.setUserPropVal("Temperature", "7")
         prt.ShowForm()
@@ -316,7 +316,7 @@ Public Class JobsPropsTests
 
     ' The ribbon's unit gallery converts the ambient box with this, then lists the presets in the new unit.
     <Fact>
-    Public Sub J72_AmbientUnitChangeConvertsTheBox()
+    Public Sub AmbientUnitChangeConvertsTheBox()
         Dim c = GlbUnit.Unit.getUnit("Celsius", "temperature"), f = GlbUnit.Unit.getUnit("Fahrenheit", "temperature")
         Dim txt As String = "20"
         Util.Convert_Value_From_Unit_AtoB(txt, c, f)
@@ -324,10 +324,10 @@ Public Class JobsPropsTests
         Assert.Equal(-40.0F, Util.Get_Value_From_SI(-40.0F, f), 3)
     End Sub
 
-    ' J68: a name that differs only in case is refused; a table pasted from the clipboard reaches the
+    ' A name that differs only in case is refused; a table pasted from the clipboard reaches the
     ' model whole; charting a value that does not parse reports it.
     <Fact>
-    Public Sub J68_PastedTableDuplicateNameAndUnparsedValue()
+    Public Sub PastedTableDuplicateNameAndUnparsedValue()
         frm.ShowModelTables()
         Dim ctl As ctlTable = All(Docked("Tables")).OfType(Of ctlTable).Single()
         Shown(Sub()
@@ -353,10 +353,10 @@ Public Class JobsPropsTests
         Assert.Equal({"Name already exists", "Missing close parenthesis in '2*('"}, msgs.Select(Function(m) m.Split(vbCr(0), vbLf(0))(0)))
     End Sub
 
-    ' J69: a variable left empty in a load case is saved as an empty value, which the run's expansion
+    ' A variable left empty in a load case is saved as an empty value, which the run's expansion
     ' of parametric values into load cases reads.
     <Fact>
-    Public Sub J69_EmptyValueInTwoLoadCasesReachesTheRun()
+    Public Sub EmptyValueInTwoLoadCasesReachesTheRun()
         frm.LoadCasesToolStripMenuItem.PerformClick()
         Dim f As frmLoadCases = Global.ELBEVEL.My.MyProject.Forms.frmLoadCases
         For Each v In {"q1", "q2"}

@@ -114,7 +114,7 @@ Public Class JobsRunTests
         Return Directory.GetFiles(dir.Replace("\", "/"), pattern).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray()
     End Function
 
-    ' J81, J82: Set Sensor Pt for the selection (flow bars only) and the canvas "Add Sensor" panel.
+    ' Set Sensor Pt for the selection (flow bars only) and the canvas "Add Sensor" panel.
     <Fact>
     Public Sub SensorsForSelectedFlowBarsAndFromTheCanvas()
         Shown(Sub()
@@ -135,7 +135,7 @@ Public Class JobsRunTests
               End Sub)
     End Sub
 
-    ' J83: Sensor Functions opens with the selected part's key; a function needs a part key.
+    ' Sensor Functions opens with the selected part's key; a function needs a part key.
     <Fact>
     Public Sub SensorFunctionOfTheSelectedPart()
         Shown(Sub()
@@ -155,7 +155,7 @@ Public Class JobsRunTests
               End Sub)
     End Sub
 
-    ' J85, J86: Add Task, the task list, Go To Task (the part's general tab), Completed and Delete.
+    ' Add Task, the task list, Go To Task (the part's general tab), Completed and Delete.
     <Fact>
     Public Sub TaskAddedListedOpenedCompletedAndDeleted()
         Shown(Sub()
@@ -184,7 +184,7 @@ Public Class JobsRunTests
               End Sub)
     End Sub
 
-    ' J87, J91-J93: the quick run's path: input, errors list, still run?, Solver Manager, view results?
+    ' The quick run's path: input, errors list, still run?, Solver Manager, view results?
     <Fact>
     Public Sub QuickRunListsErrorsRunsAndShowsResults()
         Shown(Sub()
@@ -201,7 +201,7 @@ Public Class JobsRunTests
               End Sub)
     End Sub
 
-    ' J88 (advanced: an input file run as it is), J92: declining "view results?" keeps the model without results.
+    ' An input file run as it is (the Run dialog's advanced run); declining "view results?" keeps the model without results.
     <Fact>
     Public Sub GivenInputRunsAndDecliningToViewLeavesNoResults()
         reply = DialogResult.No
@@ -221,7 +221,7 @@ Public Class JobsRunTests
               End Sub)
     End Sub
 
-    ' J88, J89, J94: the Run dialog with a swept load case, the sweep's sensor summary, and Create Run Input.
+    ' The Run dialog with a swept load case, the sweep's sensor summary, and Create Run Input.
     <Fact>
     Public Sub RunDialogSweepsLoadCaseAndCreatesEachInput()
         Shown(Sub()
@@ -248,7 +248,7 @@ Public Class JobsRunTests
               End Sub)
     End Sub
 
-    ' J96, J97: Show Results reads the chosen .OUT; the model's own read says when there is none.
+    ' Show Results reads the chosen .OUT; the model's own read says when there is none.
     <Fact>
     Public Sub ShowResultsReadsTheChosenFile()
         Shown(Sub()
@@ -270,7 +270,7 @@ Public Class JobsRunTests
               End Sub)
     End Sub
 
-    ' J98, J101: each result mode sets the colour key to the results' range; a user range is put in order.
+    ' Each result mode sets the colour key to the results' range; a user range is put in order.
     <Fact>
     Public Sub ResultModesSetTheColourKeyRange()
         Shown(Sub()
@@ -295,7 +295,7 @@ Public Class JobsRunTests
               End Sub)
     End Sub
 
-    ' J84, J102, J103: sensor graphs of the results, filtered in the Sensor Selection panel; the empty plot.
+    ' Sensor graphs of the results, filtered in the Sensor Selection panel; the empty plot.
     <Fact>
     Public Sub SensorGraphShowsSensorAndFilterHidesIt()
         Shown(Sub()
@@ -322,7 +322,7 @@ Public Class JobsRunTests
               End Sub)
     End Sub
 
-    ' J105: the canvas "Result" of a flow bar lists its nodes; other parts get a message.
+    ' The canvas "Result" of a flow bar lists its nodes; other parts get a message.
     <Fact>
     Public Sub PartResultOfFlowBarOnly()
         Shown(Sub()
@@ -340,7 +340,7 @@ Public Class JobsRunTests
               End Sub)
     End Sub
 
-    ' J106: Report Preferences with only "Web Page" ticked writes the HTML report and no Word document.
+    ' Report Preferences with only "Web Page" ticked writes the HTML report and no Word document.
     <Fact>
     Public Sub ReportPreferencesWriteTheChosenDocuments()
         Shown(Sub()
@@ -357,7 +357,7 @@ Public Class JobsRunTests
                   Assert.Empty(Files("*.doc"))
               End Sub)
     End Sub
-    ' J88, J92, J94 from the Run menu: two fixed load cases run as one batch; with none chosen nothing runs.
+    ' A run from the Run menu: two fixed load cases run as one batch; with none chosen nothing runs.
     <Fact>
     Public Sub RunMenuRunsTwoLoadCasesAsBatchAndRefusesNone()
         Shown(Sub()
@@ -385,7 +385,7 @@ Public Class JobsRunTests
               End Sub)
     End Sub
 
-    ' J91, J93, J92: a bad expression is listed and "still run?" No stops; Yes runs from the chosen restart file,
+    ' A bad expression is listed and "still run?" No stops; Yes runs from the chosen restart file,
     ' and the Solver Manager's buttons signal the solver.
     <Fact>
     Public Sub RestartRunAfterErrorsAndSolverManagerSignals()
@@ -418,7 +418,8 @@ Public Class JobsRunTests
               End Sub)
     End Sub
 
-    ' J96, J102, J105, J106 without results, then J98/J101 in another unit: each says so or goes on without them.
+    ' Show Results, sensor graphs, a part's Result and the report without results, then the colour key and its
+    ' user range in another unit: each says so or goes on without them.
     <Fact>
     Public Sub ResultJobsWithoutResultsAndColourKeyInFahrenheit()
         Shown(Sub()

@@ -237,7 +237,7 @@ Public Class JobsViewTests
         Assert.False(File.Exists(GlbLicense.GetLicenseFileLocation()))
     End Sub
 
-    ''' <summary>J114: a middle click on a part's tab header in the complex part editor closes that tab and unregisters its editor.</summary>
+    ''' <summary>A middle click on a part's tab header in the complex part editor closes that tab and unregisters its editor.</summary>
     <Fact>
     Public Sub MiddleClickClosesSubPartTab()
         WithDockPanelShown(Sub()
@@ -262,7 +262,7 @@ Public Class JobsViewTests
                            End Sub)
     End Sub
 
-    ''' <summary>J116, J117: each command snapshots the model; Undo steps back a command at a time until no snapshot is
+    ''' <summary>Each command snapshots the model; Undo steps back a command at a time until no snapshot is
     ''' left, Redo steps forward until nothing is left to redo.</summary>
     <Fact>
     Public Sub UndoAndRedoStepThroughCommands()

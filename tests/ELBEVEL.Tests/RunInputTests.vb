@@ -201,7 +201,7 @@ Public Class RunInputTests
         Assert.True(doc.IndexOf("**Two bars**") > 0 AndAlso doc.IndexOf("2 Flow Bars") > doc.IndexOf("**Two bars**"))
     End Sub
 
-    ''' <summary>J91 with coupled parts: two parts of a library complex part made from an ElectroFlo model, between two
+    ''' <summary>The run's input with coupled parts: two parts of a library complex part made from an ElectroFlo model, between two
     ''' end points (no model), each get their model's input through ElectroFlo, and the main input lists the two models.</summary>
     <Fact>
     Public Sub CoupledPartsWriteTheirElectroFloInputs()

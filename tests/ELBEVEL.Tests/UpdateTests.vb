@@ -42,7 +42,7 @@ Public Class UpdateTests
         Assert.False(File.Exists(Path.Combine(progDir, "old.dll")))
     End Sub
 
-    ''' <summary>J122: after updating, the updater starts the ELBEVEL.exe of its program folder by a path joined with the system's separator (Mono finds the program's assemblies by it).</summary>
+    ''' <summary>After updating, the updater starts the ELBEVEL.exe of its program folder by a path joined with the system's separator (Mono finds the program's assemblies by it).</summary>
     <Fact>
     Public Sub UpdaterRestartsTheProgramFromItsProgramFolder()
         Dim target As String = New TES_Update.Form1().GetTESLocation() & "ELBEVEL.exe"
