@@ -49,13 +49,12 @@ Partial Public Module GlbRun
                 End If
 
                 '10/15/2014 -------
-                Dim oldKey = _IVstr
                 oldTblInstNameForDic = inpTableInst.getTableInstNameForDict(tblInst, tblInst.IVstr)
                 tblInst.IVstr = _IVstr
-                If oldIVstr <> oldKey Then
+                If oldIVstr <> _IVstr Then
                     'this means that a T# variable name was actually replaced in the table with something else like 1 or another T#
                     'so old key and new key have a different number. So need to remove the current dictionary and place it in a new one.
-                    newTblInstNameForDic = inpTableInst.getTableInstNameForDict(tblInst, oldKey)
+                    newTblInstNameForDic = inpTableInst.getTableInstNameForDict(tblInst, _IVstr)
 
                     If Not Util.DicHas(Me.dicTableInstances, newTblInstNameForDic) Then
                         'create a new dictionary with just this one entry and add to dicTableInstances
