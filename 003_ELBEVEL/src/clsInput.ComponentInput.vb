@@ -382,7 +382,6 @@ Partial Public Module GlbRun
                     End If
                     If objFluid.fluidType = "3" Then
                         'Handle User Mixtures distinctly
-                        Dim sMixType As String = "1"
                         ' Text between double quotes alternates percent and fluid name, and empty
                         ' pieces are dropped. Any text left between the quotes counts as a token
                         ' too.
@@ -391,7 +390,7 @@ Partial Public Module GlbRun
                         ' conversion rounds to even, so 3 tokens give nf = 2, and lst(3) then
                         ' raises IndexOutOfRangeException. With 4 tokens, nf = 2.
                         Dim nf As Integer = lst.Length * 0.5
-                        SW.WriteLine(cnt & "             " & sMixType & "           MIXTURE")
+                        SW.WriteLine(cnt & "             1           MIXTURE")
                         SW.WriteLine(nf & " = Number of Fluids")
                         For i As Integer = 0 To nf - 1
                             ' The percent string is converted implicitly, so "50" becomes 0.5.
