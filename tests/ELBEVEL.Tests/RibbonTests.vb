@@ -18,8 +18,8 @@ Public Class RibbonTests
         Assert.NotNull(baml)
 
         Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        While Not Directory.Exists(Path.Combine(dir.FullName, "003_ELBEVEL")) : dir = dir.Parent : End While
-        Dim src As String = Path.Combine(dir.FullName, "003_ELBEVEL", "src")
+        While Not Directory.Exists(Path.Combine(dir.FullName, "ELBEVEL")) : dir = dir.Parent : End While
+        Dim src As String = Path.Combine(dir.FullName, "ELBEVEL", "src")
         Dim removed As String = File.ReadAllText(Path.Combine(src, "ELBEVEL.vbproj"))
         Dim targets As New HashSet(Of String)
         For Each f In Directory.GetFiles(src, "*.vb")
