@@ -380,6 +380,8 @@ Public Class JobsLibraryTests
         Assert.False(geo.Visible)
         form.GetPartControl("Mode").adDrop.getCbo.SelectedIndex = 1
         Assert.True(geo.Visible)
+        Answer("")   ' "Values changed will not be saved. Is this OK?": Yes
+        GlbDocks.DockManager.UserPropsDockCont.Close()
     End Sub
 
 End Class
