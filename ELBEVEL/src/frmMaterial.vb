@@ -165,9 +165,11 @@ Public Class frmMaterial
         Try
             Dim m As GlbMaterial.Material = cboMat.SelectedItem
             If m Is Nothing Then Throw New Exception("No material selected to delete.")
-            ' Only the combo's items change here; LoadMaterials refills them from
-            ' iSetup.materials.
+            ' The material leaves the stored list and its file too, so LoadMaterials does not
+            ' bring it back.
             cboMat.Items.Remove(m)
+            iSetup.materials.Remove(m)
+            IO.File.Delete(m.fileName)
             If cboMat.Items.Count > 0 Then cboMat.SelectedIndex = 0
         Catch ex As Exception
             Util.PrintErr(ex, False, "")

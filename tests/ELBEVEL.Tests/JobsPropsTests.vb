@@ -223,6 +223,18 @@ Public Class JobsPropsTests
         Dim m As GlbMaterial.Material = GlbInterfaceSetup.iSetup.materials.Last()
         Assert.Equal({name, "2700", "200"}, {m.Name, CStr(m.Rho), CStr(m.TempDepProps(0).K)})
         Assert.True(File.Exists(GetMaterialsPath() & name & ".matl"))
+        ' Deleted in Modify, it stays gone after Create and back, and its file goes.
+        frm.MaterialsToolStripMenuItem1.PerformClick()
+        f = Global.ELBEVEL.My.MyProject.Forms.frmMaterial
+        f.rdbModify.Checked = True
+        f.cboMat.SelectedItem = m
+        f.btnDelete.PerformClick()
+        f.rdbCreate.Checked = True
+        f.rdbModify.Checked = True
+        Assert.DoesNotContain(m, f.cboMat.Items.Cast(Of GlbMaterial.Material))
+        f.Close()
+        Assert.DoesNotContain(m, GlbInterfaceSetup.iSetup.materials)
+        Assert.False(File.Exists(GetMaterialsPath() & name & ".matl"))
     End Sub
 
 
