@@ -129,6 +129,7 @@ Public Class ctlPartLibraryPanelTree
                     iSetup.addPartType(pt)
                 Catch ex As Exception
                     MsgBox("Unable to add part. Please check < " & pt.FileName & " > and make sure it is not duplicate")
+                    Exit Sub
                 End Try
 
                 ListView1.SmallImageList.Images.Add(pt.img)
@@ -157,6 +158,7 @@ Public Class ctlPartLibraryPanelTree
                     iSetup.addPartType(pt)
                 Catch ex As Exception
                     MsgBox("Unable to add part. Please check < " & pt.FileName & " > and make sure it is not duplicate")
+                    Exit Sub
                 End Try
 
                 ListView1.SmallImageList.Images.Add(pt.img)

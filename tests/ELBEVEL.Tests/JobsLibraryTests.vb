@@ -63,6 +63,18 @@ Public Class JobsLibraryTests
         Dim paths = pnl.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text.Replace("/", "\")).ToList()
         Assert.Equal(6, paths.Count)
         Assert.Contains("default\flowbar.adpt", paths)
+        ' A second file with a listed part's id is refused ("Unable to add part") and gets no item.
+        Dim dup As String = Path.Combine(PART_PATH, "dup")
+        Directory.CreateDirectory(dup)
+        File.Copy(Path.Combine(PART_PATH, "default", "flowbar.adpt"), Path.Combine(dup, "flowbar.adpt"), True)
+        Using boxes = AnswerBoxes()
+            frm.ReloadPartsTreeToolStripMenuItem.PerformClick()
+            boxes.Cancel()
+        End Using
+        Directory.Delete(dup, True)
+        Assert.Single(pnl.ListView1.Items.Cast(Of ListViewItem), Function(i) i.SubItems(2).Text.Replace("/", "\").EndsWith("\flowbar.adpt"))
+        frm.ReloadPartsTreeToolStripMenuItem.PerformClick()
+        pnl.SelectTreeNode(defaultNode)
         pnl.FilterItemsByString("PORT")
         Assert.Equal(2, pnl.ListView1.Items.Count)
     End Sub
