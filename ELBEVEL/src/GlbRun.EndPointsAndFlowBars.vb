@@ -217,7 +217,7 @@ nextP2:
                                     Else
                                         FB.setEP2(ep)
                                     End If
-                                Case GlbParts.PartTypeEnum.Compressor, GlbParts.PartTypeEnum.Condenser, GlbParts.PartTypeEnum.Evaporator, GlbParts.PartTypeEnum.Valve, GlbParts.PartTypeEnum.Turbine, GlbParts.PartTypeEnum.Pump, GlbParts.PartTypeEnum.Pipe, GlbParts.PartTypeEnum.Boiler
+                                Case GlbParts.PartTypeEnum.Compressor, GlbParts.PartTypeEnum.Condenser, GlbParts.PartTypeEnum.Evaporator, GlbParts.PartTypeEnum.Valve, GlbParts.PartTypeEnum.Turbine, GlbParts.PartTypeEnum.Pump, GlbParts.PartTypeEnum.Pipe, GlbParts.PartTypeEnum.Boiler, GlbParts.PartTypeEnum.MixingChamber, GlbParts.PartTypeEnum.Divider
                                     Dim FB As inpFlowbarTC = getMdlPartFromDictionary(cnx.part)
                                     If Object.ReferenceEquals(cnx.part.lstFlowCnxPts(0), cnx) Then
                                         FB.setInlet(ep, Me)
@@ -303,7 +303,7 @@ nextP2:
                                 FB.setEP2(iep)
                             End If
                         End If
-                    Case GlbParts.PartTypeEnum.Compressor, GlbParts.PartTypeEnum.Condenser, GlbParts.PartTypeEnum.Evaporator, GlbParts.PartTypeEnum.Valve, GlbParts.PartTypeEnum.Turbine, GlbParts.PartTypeEnum.Pump, GlbParts.PartTypeEnum.Pipe, GlbParts.PartTypeEnum.Boiler
+                    Case GlbParts.PartTypeEnum.Compressor, GlbParts.PartTypeEnum.Condenser, GlbParts.PartTypeEnum.Evaporator, GlbParts.PartTypeEnum.Valve, GlbParts.PartTypeEnum.Turbine, GlbParts.PartTypeEnum.Pump, GlbParts.PartTypeEnum.Pipe, GlbParts.PartTypeEnum.Boiler, GlbParts.PartTypeEnum.MixingChamber, GlbParts.PartTypeEnum.Divider
                         Dim FB As inpFlowbarTC = getMdlPartFromDictionary(cnx.part)
                         If netw.lstFBs.Contains(FB) Then
                             If Object.ReferenceEquals(cnx.part.lstFlowCnxPts(0), cnx) Then

@@ -127,6 +127,25 @@ Public Class RunInputTests
         Assert.Equal("5000", res.flowbarResults(1).thermoResult.pressureDrop)
     End Sub
 
+    ''' <summary>A pump feeds a mixing chamber that feeds an end point: the chamber's inlet is the pump's outlet junction, its outlet the end point.</summary>
+    <Fact>
+    Public Sub MixingChamberTakesItsJunctions()
+        Dim io As DynaPartType = BaseTypeCreator.Create_InletOutletThermo(dir & "\io.adpt")
+        Dim a As Part = Add(io), pmp As Part = Add(BaseTypeCreator.Create_Pump(dir & "\pump.adpt"))
+        Dim mix As Part = Add(BaseTypeCreator.Create_MixingChamber(dir & "\mix.adpt")), b As Part = Add(io)
+        Join(a.lstFlowCnxPts(0), pmp.lstFlowCnxPts(0))
+        Join(pmp.lstFlowCnxPts(1), mix.lstFlowCnxPts(0))       ' two flow elements, joined by a new mid point
+        Join(mix.lstFlowCnxPts(1), b.lstFlowCnxPts(0))         ' a flow element and an end point
+        SetVals(a, "Pressure", "100000", "Temperature", "20", "Mass_Flow_Rate", "2")
+        SetVals(pmp, "Pressure_Ratio", "3", "Efficiency", "0.8")
+        Dim inp As New GlbRun.clsInput
+        ' The chamber's type has no Pressure_Ratio or Pressure_Drop: each gives its "Problem evaluating property" box.
+        Answering(Sub() WriteInput(inp))
+        Dim bar = Function(prt As Part) inp.lstTCFlowbars.Single(Function(f) f.prt Is prt)
+        Assert.Same(bar(pmp).Outlet, bar(mix).Inlet)
+        Assert.Same(b, bar(mix).Outlet.prt)
+    End Sub
+
     <Fact>
     Public Sub MissingFluidFileIsListedAsError()
         PumpAndPipe("user\nowhere.prp")
