@@ -1116,6 +1116,8 @@ Public Module GlbLoadSave
         '' Open Stream, but don't convert yet to avoid crash:
         Dim filepath As String = fileName
         Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
+        ' The file may come from elsewhere: only the types a model is made of are read from it.
+        formatter.Binder = New RecoveryBinder
         Dim cmodstream As New IO.FileStream(filepath, System.IO.FileMode.Open)
         Dim mdl As Model = Nothing
         Try
@@ -1152,6 +1154,30 @@ Public Module GlbLoadSave
         formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.ShowModelTabs()
         formSystemDisplay.CtlRibbon1.AdFloTestRibbon1.MaximizeRibbon()
     End Sub
+
+    ''' <summary>
+    ''' Binds the types a saved model is made of: this program's classes, enums, plain values,
+    ''' System.Drawing values, and arrays and generic collections of them. Any other type stops
+    ''' the read before an object of it is made.
+    ''' </summary>
+    Private Class RecoveryBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            Dim t As Type = Type.GetType(typeName & ", " & assemblyName)
+            If t Is Nothing OrElse Not IsModelType(t) Then
+                Throw New System.Runtime.Serialization.SerializationException("Type < " & typeName & " > is not part of a model.")
+            End If
+            Return t
+        End Function
+
+        Private Shared Function IsModelType(ByVal t As Type) As Boolean
+            If t.IsArray Then Return IsModelType(t.GetElementType())
+            If t.IsGenericType Then Return t.Namespace = "System.Collections.Generic" AndAlso t.GetGenericArguments().All(AddressOf IsModelType)
+            Return t.Assembly Is GetType(Model).Assembly OrElse t.IsEnum OrElse t.IsPrimitive OrElse t Is GetType(String) OrElse
+                (t.IsValueType AndAlso t.Namespace = "System.Drawing")
+        End Function
+    End Class
 
     ''' <summary>
     ''' Loads model into GUI and displays it.

@@ -210,6 +210,13 @@ Public Class JobsFileTests
         frm.OpenRecoveryToolStripMenuItem.PerformClick()
         Assert.Single(GlbMain.CMod.parts)
         Assert.Single(GlbLoadSave.DeserializeModel(file).parts)
+
+        ' A file holding another object than a model is refused before that object is made.
+        Dim other As String = dir & "/other.cmod"
+        Using s As IO.FileStream = IO.File.Create(other)
+            Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(s, New Version(1, 2))
+        End Using
+        Assert.Throws(Of Runtime.Serialization.SerializationException)(Sub() GlbLoadSave.OpenRecovery(other))
     End Sub
 
     ''' <summary>Save Setup writes the setup to Globals.xml.</summary>
